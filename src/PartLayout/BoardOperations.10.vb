@@ -88,10 +88,10 @@ Partial Module BoardOperations
             ' Subcircuits are hit-tested in board coordinates by IsMouseOverPart. All other parts
             ' are tested in mouse coordinates against mouseArea.
             If partTemp.part.partType = Subcircuitt Then
-                boardArea.X = Workspace.SessionState.convertMouseToBoardPositionX(mouseArea.X)
-                boardArea.Y = Workspace.SessionState.convertMouseToBoardPositionY(mouseArea.Y)
-                boardArea.Width = Workspace.SessionState.convertMouseToBoardPositionX(mouseArea.Width)
-                boardArea.Height = Workspace.SessionState.convertMouseToBoardPositionX(mouseArea.Height)
+                boardArea.X = MainForm.convertMouseToBoardPositionX(mouseArea.X)
+                boardArea.Y = MainForm.convertMouseToBoardPositionY(mouseArea.Y)
+                boardArea.Width = MainForm.convertMouseToBoardPositionX(mouseArea.Width)
+                boardArea.Height = MainForm.convertMouseToBoardPositionX(mouseArea.Height)
 
                 collisionFlag = IsMouseOverPart(partTemp, boardArea)
             Else

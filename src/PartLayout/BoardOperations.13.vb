@@ -218,7 +218,7 @@ Partial Module BoardOperations
                 location = InStrRev(value, "i")
             End If
             ' The found letter and everything after it are cut off before the sign is searched.
-            value = Left(value, location - 1)
+            value = Strings.Left(value, location - 1)
             If InStrRev(value, "+-") = 0 And InStrRev(value, "-") = 0 Then
                 complexImpedance.re = 0.0
                 complexImpedance.im = 0.0
@@ -229,10 +229,10 @@ Partial Module BoardOperations
                     location = InStrRev(value, "-")
                 End If
 
-                tempText = Left(value, location - 1)
+                tempText = Strings.Left(value, location - 1)
 
                 complexImpedance.re = Val(tempText)
-                tempText = Right(value, Len(value) - location + 1)
+                tempText = Strings.Right(value, Len(value) - location + 1)
 
                 complexImpedance.im = Val(tempText)
 
@@ -270,7 +270,7 @@ Partial Module BoardOperations
     ''' </summary>
     Public Function GetLastSegment(ByVal absoluteName As String) As String
         Dim index As Integer = absoluteName.LastIndexOf("\")
-        Return Right(absoluteName, Len(absoluteName) - index - 1)
+        Return Strings.Right(absoluteName, Len(absoluteName) - index - 1)
     End Function
 
     ''' <summary>

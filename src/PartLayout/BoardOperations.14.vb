@@ -295,10 +295,10 @@ Partial Module BoardOperations
             boardComponents1(partNumberCount) = partObject
             partTypeLine = AppAccessors.Forms.MainForm.partsListBox.Items(partNumberCount)
             CheckPartTypeNumber = InStr(partTypeLine, ":", CompareMethod.Text)
-            Dim listPartTypeNumber As Integer = CInt(Left(partTypeLine, CheckPartTypeNumber))
+            Dim listPartTypeNumber As Integer = CInt(Strings.Left(partTypeLine, CheckPartTypeNumber))
             ' Keeps the text after the first colon and puts the new number in front, so
             ' "3:Resistor" at index 0 becomes "1:Resistor".
-            partTypeLine = Right(partTypeLine, Len(partTypeLine) - CheckPartTypeNumber)
+            partTypeLine = Strings.Right(partTypeLine, Len(partTypeLine) - CheckPartTypeNumber)
             partTypeLine = (partNumberCount + 1) & ":" & partTypeLine
             AppAccessors.Forms.MainForm.partsListBox.Items(partNumberCount) = partTypeLine
             ' The parts form copy is updated only while it exists and is not disposed.

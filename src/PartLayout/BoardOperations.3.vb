@@ -126,7 +126,7 @@ Partial Module BoardOperations
                         ' A three-port data row spans three physical lines, so the next two are
                         ' appended, joined with quote characters. Comment, option and empty lines
                         ' are not joined.
-                        If Left(ichip, 1) <> "!" And Left(ichip, 1) <> "#" And Left(ichip, 1) <> "" Then
+                        If Strings.Left(ichip, 1) <> "!" And Strings.Left(ichip, 1) <> "#" And Strings.Left(ichip, 1) <> "" Then
                             ichip = Chr(34) & ichip & Chr(34) & xStreamreader.ReadLine
                             ichip = Chr(34) & ichip & Chr(34) & xStreamreader.ReadLine & Chr(34)
                         End If
@@ -135,7 +135,7 @@ Partial Module BoardOperations
                         ichip.Trim(" ")
                         ' A four-port data row spans four physical lines, so the next three are
                         ' appended the same way.
-                        If Left(ichip, 1) <> "!" And Left(ichip, 1) <> "#" And Left(ichip, 1) <> "" Then
+                        If Strings.Left(ichip, 1) <> "!" And Strings.Left(ichip, 1) <> "#" And Strings.Left(ichip, 1) <> "" Then
                             ichip = Chr(34) & ichip & Chr(34) & xStreamreader.ReadLine
                             ichip = Chr(34) & ichip & Chr(34) & xStreamreader.ReadLine
                             ichip = Chr(34) & ichip & Chr(34) & xStreamreader.ReadLine & Chr(34)
@@ -145,7 +145,7 @@ Partial Module BoardOperations
                 ' original case.
                 pDevice.sParameterText = pDevice.sParameterText & ichip & vbCrLf
                 ichip = ichip.ToUpper
-                Select Case Left(ichip, 1)
+                Select Case Strings.Left(ichip, 1)
                     Case "#"
                         Select Case IOption
                             Case 0

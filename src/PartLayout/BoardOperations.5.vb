@@ -23,15 +23,15 @@ Partial Module BoardOperations
                     Case 1
                         ' Ro is divided by 1000 where other dimensions are not. For example, Ro
                         ' 2000 with partScale 1 gives a 2 by 2 box.
-                        partBoundary.Width = partObject.radialStub.Ro * Frmmain.partScale / 1000
-                        partBoundary.Height = partObject.radialStub.Ro * Frmmain.partScale / 1000
+                        partBoundary.Width = partObject.radialStub.OuterRadius * Frmmain.partScale / 1000
+                        partBoundary.Height = partObject.radialStub.OuterRadius * Frmmain.partScale / 1000
                         ' Rotation 1 centres the box on X and extends it upward from Y. Rotation 5
                         ' extends it downward.
                         partBoundary.X = partObject.part.positionX - partBoundary.Width / 2
                         partBoundary.Y = partObject.part.positionY - partBoundary.Height
                     Case 5
-                        partBoundary.Width = partObject.radialStub.Ro * Frmmain.partScale / 1000
-                        partBoundary.Height = partObject.radialStub.Ro * Frmmain.partScale / 1000
+                        partBoundary.Width = partObject.radialStub.OuterRadius * Frmmain.partScale / 1000
+                        partBoundary.Height = partObject.radialStub.OuterRadius * Frmmain.partScale / 1000
                         partBoundary.X = partObject.part.positionX - partBoundary.Width / 2
                         partBoundary.Y = partObject.part.positionY
                 End Select
@@ -120,15 +120,15 @@ Partial Module BoardOperations
             If partObject.part.partType = Frmmain.Radial_Stubb Then
                 Select Case partObject.part.rotation
                     Case 3
-                        partBoundary.Width = partObject.radialStub.Ro * Frmmain.partScale / 1000
-                        partBoundary.Height = partObject.radialStub.Ro * Frmmain.partScale / 1000
+                        partBoundary.Width = partObject.radialStub.OuterRadius * Frmmain.partScale / 1000
+                        partBoundary.Height = partObject.radialStub.OuterRadius * Frmmain.partScale / 1000
                         ' Rotation 3 extends the box right from X, and rotation 7 extends it left.
                         ' Both are centred on Y.
                         partBoundary.X = partObject.part.positionX
                         partBoundary.Y = partObject.part.positionY - partBoundary.Height / 2
                     Case 7
-                        partBoundary.Width = partObject.radialStub.Ro * Frmmain.partScale / 1000
-                        partBoundary.Height = partObject.radialStub.Ro * Frmmain.partScale / 1000
+                        partBoundary.Width = partObject.radialStub.OuterRadius * Frmmain.partScale / 1000
+                        partBoundary.Height = partObject.radialStub.OuterRadius * Frmmain.partScale / 1000
                         partBoundary.X = partObject.part.positionX - partBoundary.Width
                         partBoundary.Y = partObject.part.positionY - partBoundary.Height / 2
                 End Select

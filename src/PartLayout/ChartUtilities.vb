@@ -30,7 +30,7 @@ Namespace PartLayout
                 'frequency range
                 dIndex = compString.IndexOf(ResourceStrings.GetString(55979))
                 ' This value goes to the form-level field, not to a ByRef argument.
-                Frmmain.lossTangent = BoardOperations.ParseFloatOrZero(Left(compString, dIndex))
+                Frmmain.lossTangent = BoardOperations.ParseFloatOrZero(Strings.Left(compString, dIndex))
                 ' The unit search runs on an upper-case copy, so a unit matches in any case
                 ' provided the resource text is upper case.
                 dstring = compString.ToUpper
@@ -55,12 +55,12 @@ Namespace PartLayout
                     index2 = dstring.IndexOf(ResourceStrings.GetString(55982))
                 End If
                 ' With no unit match, index2 stays 0 and dstring becomes empty.
-                dstring = Left(dstring, index2)
+                dstring = Strings.Left(dstring, index2)
                 ' This takes the characters after the separator up to the unit. Example: a
                 ' separator at index 3 and a unit at index 8 (both 0-based) leave indexes 4 to 7,
                 ' and "2.45" with the 1000 multiplier gives 2450. Exactly one character after
                 ' dIndex is skipped, so a longer separator leaves its tail in the number text.
-                frequencyValue = BoardOperations.ParseFloatOrZero(Right(dstring, (dstring.Length - dIndex - 1))) * frequencyRange
+                frequencyValue = BoardOperations.ParseFloatOrZero(Strings.Right(dstring, (dstring.Length - dIndex - 1))) * frequencyRange
             End If
         End Sub
 

@@ -84,11 +84,11 @@ Partial Module GerberWriter
                 My.Forms.MainForm.ZViewCellToolStripTextBox.Text = Frmmain.zLevel
                 Frmmain.AntennaLogFlag = reader.ReadBoolean
                 If Frmmain.AntennaLogFlag = True Then
-                    My.Forms.DisplayMenu.LinearDisplayToolStripMenuItem.Checked = False
-                    My.Forms.DisplayMenu.LogDisplayToolStripMenuItem.Checked = True
+                    My.Forms.AntennaData.LinearDisplayToolStripMenuItem.Checked = False
+                    My.Forms.AntennaData.LogDisplayToolStripMenuItem.Checked = True
                 Else
-                    My.Forms.DisplayMenu.LinearDisplayToolStripMenuItem.Checked = True
-                    My.Forms.DisplayMenu.LogDisplayToolStripMenuItem.Checked = False
+                    My.Forms.AntennaData.LinearDisplayToolStripMenuItem.Checked = True
+                    My.Forms.AntennaData.LogDisplayToolStripMenuItem.Checked = False
                 End If
 
                 Frmmain.FDTDAntennaCenter.x = reader.ReadSingle

@@ -27,17 +27,17 @@ Partial Module GerberWriter
         padName = br.ReadString
         partObject.part = ReadPart(br)
         ssList = br.ReadString()
-        partObject.radialStub.Ri = br.ReadSingle
-        partObject.radialStub.Ro = br.ReadSingle
+        partObject.radialStub.InnerRadius = br.ReadSingle
+        partObject.radialStub.OuterRadius = br.ReadSingle
         partObject.radialStub.Ereff = br.ReadSingle
         partObject.radialStub.width = br.ReadSingle
-        partObject.radialStub.Zo = br.ReadSingle
-        partObject.radialStub.Zl = br.ReadSingle
+        partObject.radialStub.CharacteristicImpedance = br.ReadSingle
+        partObject.radialStub.LoadImpedance = br.ReadSingle
         partObject.radialStub.theta = br.ReadSingle
-        partObject.radialStub.t = br.ReadSingle
+        partObject.radialStub.Thickness = br.ReadSingle
         partObject.radialStub.value = br.ReadSingle
-        partObject.radialStub.Er = br.ReadSingle
-        partObject.radialStub.d = br.ReadSingle
+        partObject.radialStub.RelativePermittivity = br.ReadSingle
+        partObject.radialStub.Distance = br.ReadSingle
         partObject.radialStub.frequency = br.ReadSingle
         partObject.radialStub.designFrequency = br.ReadSingle
         partObject.radialStub.bottomPos = br.ReadSingle
@@ -63,16 +63,16 @@ Partial Module GerberWriter
         partObject.vias.width = br.ReadSingle
         partObject.vias.length = br.ReadSingle
         partObject.vias.Inductance = br.ReadSingle
-        partObject.vias.R = br.ReadSingle
+        partObject.vias.Resistance = br.ReadSingle
         partObject.vias.Ereff = br.ReadSingle
         partObject.vias.orientationVertical = br.ReadBoolean
-        partObject.vias.Zo = br.ReadSingle
-        partObject.vias.Zl = br.ReadSingle
-        partObject.vias.t = br.ReadSingle
-        partObject.vias.p = br.ReadSingle
-        partObject.vias.Er = br.ReadSingle
+        partObject.vias.CharacteristicImpedance = br.ReadSingle
+        partObject.vias.LoadImpedance = br.ReadSingle
+        partObject.vias.Thickness = br.ReadSingle
+        partObject.vias.Resistivity = br.ReadSingle
+        partObject.vias.RelativePermittivity = br.ReadSingle
         partObject.vias.diameter = br.ReadSingle
-        partObject.vias.d = br.ReadSingle
+        partObject.vias.SubstrateHeight = br.ReadSingle
         partObject.vias.frequency = br.ReadSingle
         partObject.vias.bottomPos = br.ReadSingle
         partObject.vias.rightPos = br.ReadSingle
@@ -301,7 +301,7 @@ Partial Module GerberWriter
             If Frmmain.AntennaLogFlag Then
                 ' The same flag chose the header text above, so the header always names the scale
                 ' the values use.
-                temp5 = My.Forms.DisplayMenu.Log10OrLinear(fieldData(frequencyIndex, j, column))
+                temp5 = My.Forms.AntennaData.Log10OrLinear(fieldData(frequencyIndex, j, column))
             Else
                 temp5 = fieldData(frequencyIndex, j, column)
             End If

@@ -128,10 +128,10 @@ Module GerberWriter
                 s1 = sr.ReadLine
                 ' A line without the separator makes pos -1, and Left then throws.
                 pos = s1.IndexOf(ResourceStrings.GetString(59631))
-                s2 = Left(s1, pos - 1)
+                s2 = Strings.Left(s1, pos - 1)
                 s2 = s2.ToLower
                 s2 = s2.Trim
-                s1 = Right(s1, s1.Length - pos - 1)
+                s1 = Strings.Right(s1, s1.Length - pos - 1)
                 s1 = s1.Trim
                 ' Keys that match no case are skipped. If a key appears twice, the later line
                 ' wins.

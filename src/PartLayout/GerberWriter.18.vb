@@ -53,7 +53,7 @@ Partial Friend Module GerberWriter
                     inputStream.Close()
                     Dim outputName As String = BoardOperations.GetLastSegment(filePath)
                     If outputName.Contains(ResourceStrings.GetString(37746)) Or outputName.Contains(ResourceStrings.GetString(62042)) Then
-                        outputName = Left(outputName, outputName.Length - 4)
+                        outputName = Strings.Left(outputName, outputName.Length - 4)
                     End If
                     outputName += ResourceStrings.GetString(62051)
                     ' FileMode.Create truncates the existing file, so the converted design

@@ -46,7 +46,7 @@ Partial Module GerberWriter
 
                         mppp = partObject.multipleDevice.padArray.padArrayList(i)
 
-                        If mppp.drawtype = PadClass.drawtypeEnum.rectangle Then
+                        If mppp.drawtype = Frmmain.DrawTypeEnum.rectangle Then
 
                             ' The pour aperture is widened by copperPourGap on each side: a width
                             ' of 1.0 with a gap of 0.2 gives 1.4.

@@ -17,13 +17,13 @@ Partial Module GerberWriter
         ' The frequency count and the antenna bounds are written before the current blocks because
         ' those blocks size their loops from these values.
         binwriter.Write(NoOfAntennaFrequencies)
-        binwriter.Write(antenna.Start_i)
-        binwriter.Write(antenna.End_i)
-        binwriter.Write(antenna.Start_j)
-        binwriter.Write(antenna.End_j)
-        binwriter.Write(antenna.Start_k)
-        binwriter.Write(antenna.End_k)
-        binwriter.Write(antenna.Depth)
+        binwriter.Write(Frmmain.antenna.Start_i)
+        binwriter.Write(Frmmain.antenna.End_i)
+        binwriter.Write(Frmmain.antenna.Start_j)
+        binwriter.Write(Frmmain.antenna.End_j)
+        binwriter.Write(Frmmain.antenna.Start_k)
+        binwriter.Write(Frmmain.antenna.End_k)
+        binwriter.Write(Frmmain.antenna.Depth)
 
         binwriter.Write(noOfAngles)
         binwriter.Write(FDTDAntennaCenter.x)
@@ -46,8 +46,8 @@ Partial Module GerberWriter
         ' the same order. Example: 2 frequencies, i from 0 to 3 and k from 0 to 1 give 2*4*2*16 =
         ' 256 values here.
         For freq As Integer = 0 To NoOfAntennaFrequencies - 1
-            For i As Integer = antenna.Start_i To antenna.End_i
-                For k As Integer = antenna.Start_k To antenna.End_k
+            For i As Integer = Frmmain.antenna.Start_i To Frmmain.antenna.End_i
+                For k As Integer = Frmmain.antenna.Start_k To Frmmain.antenna.End_k
                     binwriter.Write(CurrentJxyPositive(freq, i, k).re)
                     binwriter.Write(CurrentJxyPositive(freq, i, k).im)
                     binwriter.Write(CurrentJxyNegative(freq, i, k).re)
@@ -72,8 +72,8 @@ Partial Module GerberWriter
         ' previous one walked i.
         binwriter.Write(GetString(58772))
         For freq As Integer = 0 To NoOfAntennaFrequencies - 1
-            For j As Integer = antenna.Start_j To antenna.End_j
-                For k As Integer = antenna.Start_k To antenna.End_k
+            For j As Integer = Frmmain.antenna.Start_j To Frmmain.antenna.End_j
+                For k As Integer = Frmmain.antenna.Start_k To Frmmain.antenna.End_k
                     binwriter.Write(CurrentMyxPositive(freq, j, k).re)
                     binwriter.Write(CurrentMyxPositive(freq, j, k).im)
                     binwriter.Write(CurrentMyxNegative(freq, j, k).re)
@@ -97,8 +97,8 @@ Partial Module GerberWriter
         ' Here the indices are (freq, i, j), and k is not used.
         binwriter.Write(GetString(58797))
         For freq As Integer = 0 To NoOfAntennaFrequencies - 1
-            For i As Integer = antenna.Start_i To antenna.End_i
-                For j As Integer = antenna.Start_j To antenna.End_j
+            For i As Integer = Frmmain.antenna.Start_i To Frmmain.antenna.End_i
+                For j As Integer = Frmmain.antenna.Start_j To Frmmain.antenna.End_j
                     binwriter.Write(CurrentMxzPositive(freq, i, j).re)
                     binwriter.Write(CurrentMxzPositive(freq, i, j).im)
                     binwriter.Write(CurrentMxzNegative(freq, i, j).re)

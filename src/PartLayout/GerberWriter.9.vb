@@ -246,7 +246,7 @@ Partial Module GerberWriter
                         ' This keeps the text from the marker onward. For example, a 10-character
                         ' name with the marker at index 3 keeps its last 7 characters. If the
                         ' marker is missing, IndexOf gives -1 and Right returns the whole string.
-                        RC2 = Right(RC2, RC2.Length - u) 'This extracts the name without the index
+                        RC2 = Strings.Right(RC2, RC2.Length - u) 'This extracts the name without the index
 
                         'now you need to update the node values
                         RC2 = CStr(partNumber.Item(partNamelistLength)) + RC2

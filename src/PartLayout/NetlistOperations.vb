@@ -1394,9 +1394,9 @@ Module NetlistOperations
                         dataObject.vias.length = dataObject.part.length
                         dataObject.vias.partNumber = dataObject.part.partNumber
                         dataObject.vias.partTypeNumber = dataObject.part.partTypeNumber
-                        dataObject.vias.Zl = dataObject.part.Value
-                        dataObject.vias.Zo = Frmmain.CharacteristicImpedance
-                        dataObject.vias.Er = Frmmain.Permittivity
+                        dataObject.vias.LoadImpedance = dataObject.part.Value
+                        dataObject.vias.CharacteristicImpedance = Frmmain.CharacteristicImpedance
+                        dataObject.vias.RelativePermittivity = Frmmain.Permittivity
                         dataObject.vias.Ereff = dataObject.part.Ereff
                         dataObject.vias.nodes(1) = dataObject.part.node1
                         dataObject.vias.nodes(2) = dataObject.part.node2

@@ -412,7 +412,7 @@ Partial Module PartPlacement
             Loop
 
             'the text after the separator
-            char1 = Right$(debug, debug.Length - len1)
+            char1 = Strings.Right$(debug, debug.Length - len1)
 
             ' Option Compare Text makes this comparison ignore case.
             If char1 = value Then
@@ -432,7 +432,7 @@ Partial Module PartPlacement
             ' Exit For leaves debug2 and len1 on the matching entry, so the reused type number is
             ' the text before that entry's separator.
             debug = debug2
-            junction.part.partTypeNumber = CInt(Left$(debug, len1 - 1))
+            junction.part.partTypeNumber = CInt(Strings.Left$(debug, len1 - 1))
         End If
 
 

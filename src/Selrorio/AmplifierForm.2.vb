@@ -204,7 +204,7 @@ Partial Public Class AmplifierForm
 
             FrequencyLabel.Text = My.Resources.Frequency_2 & frequencyRangeString
 
-            sFrequency = cartesianPictureBox.PtoX(e.X)
+            sFrequency = cartesianPictureBox.FrequencyFromMouse(e.X)
 
             ' Clamping keeps the interpolation inside the plotted range, so a pointer past either
             ' axis end shows the end value.

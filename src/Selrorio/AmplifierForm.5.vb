@@ -500,16 +500,16 @@ Partial Public Class AmplifierForm
             ' doLumped fills the shared lumped values from the impedance text. Its size is then
             ' overwritten with a fixed 2 mm by 3 mm.
             MainForm.partsFrm.doLumped(InputImpedanceTextBox.Text, realImaginaryFlag)
-            lumped.width = 2 'mm
-            lumped.length = 3
+            Frmmain.lumped.width = 2 'mm
+            Frmmain.lumped.length = 3
             ' The part stores meters and the list text shows millimeters, e.g. 2 mm is stored as
             ' 0.002 and shown as 2.
-            tempPart.part.width = lumped.width / 1000 'convert to meters
-            tempPart.part.length = lumped.length / 1000
-            tempPart.part.Value = lumped.value
-            tempPart.part.valueImaginary = lumped.valueImaginary
+            tempPart.part.width = Frmmain.lumped.width / 1000 'convert to meters
+            tempPart.part.length = Frmmain.lumped.length / 1000
+            tempPart.part.Value = Frmmain.lumped.value
+            tempPart.part.valueImaginary = Frmmain.lumped.valueImaginary
             tempPart.part.partType = Lumpedd
-            tempPart.part.RCL = lumped.RCL
+            tempPart.part.RCL = Frmmain.lumped.RCL
 
             Dim addString As String
 
@@ -534,14 +534,14 @@ Partial Public Class AmplifierForm
             BoardOperations.SetMicrostripPart(tempPart, MainForm.microStripLine)
             MainForm.partsFrm.doLumped(OutputImpedanceTextBox.Text, realImaginaryFlag)
             ' Fixed footprint in mm, converted to meters below, the same as for the input part.
-            lumped.width = 2 'mm
-            lumped.length = 3
-            tempPart.part.width = lumped.width / 1000 'convert to meters
-            tempPart.part.length = lumped.length / 1000
-            tempPart.part.Value = lumped.value
-            tempPart.part.valueImaginary = lumped.valueImaginary
+            Frmmain.lumped.width = 2 'mm
+            Frmmain.lumped.length = 3
+            tempPart.part.width = Frmmain.lumped.width / 1000 'convert to meters
+            tempPart.part.length = Frmmain.lumped.length / 1000
+            tempPart.part.Value = Frmmain.lumped.value
+            tempPart.part.valueImaginary = Frmmain.lumped.valueImaginary
             tempPart.part.partType = Lumpedd
-            tempPart.part.RCL = lumped.RCL
+            tempPart.part.RCL = Frmmain.lumped.RCL
 
             Dim addString As String
 

@@ -51,7 +51,7 @@ Public Class AntennaData
             ' The plot object is resized on every paint so it draws at the current box size.
             cartesianPictureBox4.Height = CartesianPictureBox.Height
             cartesianPictureBox4.Width = CartesianPictureBox.Width
-            cartesianPictureBox4.PlotThePoints(e, FDTDSParameterData, PlotClass.Colours.COMPLEXSPARAMETER)
+            cartesianPictureBox4.PlotThePoints(e, FDTDSParameterData, CartesianPlot.Colours.COMPLEXSPARAMETER)
             ' The restore runs only when PlotThePoints returns normally; after an exception the
             ' catch leaves the flag True.
             FDTDModeFlag = plotFlag
@@ -776,7 +776,7 @@ Public Class AntennaData
 
                 StepToolStripLabel.Text = "stepping"
                 MainForm.InfoTextBox.Text = "stepping"
-                MainForm.fdtd.CalculateFarfields(antennaFrequencyNumber, NoOfAntennaFrequencies, noOfAngles, antenna)
+                MainForm.fdtd.CalculateFarfields(antennaFrequencyNumber, NoOfAntennaFrequencies, noOfAngles, Frmmain.antenna)
                 StepToolStripLabel.Text = ""
                 MainForm.InfoTextBox.Text = ""
             End If
@@ -941,7 +941,7 @@ Public Class AntennaData
         MainForm.InfoTextBox.Text = "stepping"
         StepToolStripLabel.Text = "stepping"
         ' Recomputes the current index only; the Cartesian plot is not repainted.
-        MainForm.fdtd.CalculateFarfields(antennaFrequencyNumber, NoOfAntennaFrequencies, noOfAngles, antenna)
+        MainForm.fdtd.CalculateFarfields(antennaFrequencyNumber, NoOfAntennaFrequencies, noOfAngles, Frmmain.antenna)
         StepToolStripLabel.Text = ""
         MainForm.InfoTextBox.Text = ""
         XYPolarPictureBox.Refresh()
@@ -986,7 +986,7 @@ Public Class AntennaData
             ' FDTDNoOfPoints must be nonzero; otherwise CInt or the Value setter throws, and with
             ' no Try here the flag stays True.
             ToolStripProgressBar1.Value = CInt(frequencies / FDTDNoOfPoints * 100)
-            MainForm.fdtd.CalculateFarfields(frequencies, NoOfAntennaFrequencies, noOfAngles, antenna)
+            MainForm.fdtd.CalculateFarfields(frequencies, NoOfAntennaFrequencies, noOfAngles, Frmmain.antenna)
         Next
         AntennaDataEraseFlag = False
         ToolStripProgressBar1.Value = 0
@@ -1120,7 +1120,7 @@ Public Class AntennaData
         Try
             If Me.cartesianPictureBox4.cursorOnFlag Then
                 ' The plot's default member is indexed with the pointer X.
-                frequency = Me.cartesianPictureBox4(e.X)
+                frequency = Me.cartesianPictureBox4.FrequencyFromMouse(e.X)
                 ' The clamp uses the limits stored on the previous move, since they are refreshed
                 ' from sMax and sMin only further down.
                 If frequency < maxMin.minFrequency Then

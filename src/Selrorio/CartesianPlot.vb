@@ -10,6 +10,14 @@ Namespace Selrorio
 ''' </summary>
 Public Class CartesianPlot
 
+    ''' <summary>
+    ''' What a plot shows, passed to PlotThePoints as its number of axis digits. Complex
+    ''' S-parameters use 3, as the main window's plot does.
+    ''' </summary>
+    Public Enum Colours
+        COMPLEXSPARAMETER = 3
+    End Enum
+
 #Region "GRAPHICAL ATTRIBUTES"
     'The graphical attributes are the height, offset etc
     'of the plot measured in pixels.
@@ -336,7 +344,7 @@ Public Class CartesianPlot
 
     End Function
 
-    Public Sub PlotAxis(ByRef e As System.Windows.Forms.PaintEventArgs, ByVal frequencyUnit As String, ByRef cursor As Boolean, ByVal mouseX As Integer, ByVal noOfDigits As Integer, ByVal maxMin As Frmmain.MaxMinMagAng, ByVal verticalLabel As String)
+    Public Sub PlotAxis(ByRef e As System.Windows.Forms.PaintEventArgs, ByVal frequencyUnit As String, Optional ByRef cursor As Boolean = False, Optional ByVal mouseX As Integer = 0, Optional ByVal noOfDigits As Integer = 0, Optional ByVal maxMin As Frmmain.MaxMinMagAng = Nothing, Optional ByVal verticalLabel As String = "")
         Dim i As Single
         Dim j As Single
         Dim widthPixels As Single

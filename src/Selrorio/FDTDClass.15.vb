@@ -221,7 +221,7 @@ Partial Public Class FDTDClass
 
         ' The cell size cancels, leaving Lambda = 1/(4·maxFrequency). For example, 10 GHz gives 25
         ' ps, and PulseDelay becomes 112.5 ps.
-        Lambda = c0 / (2 * maxFrequency * CellSizeX) * CellSizeX / (2 * c0)
+        Lambda = SpeedOfLight / (2 * maxFrequency * CellSizeX) * CellSizeX / (2 * SpeedOfLight)
         PulseDelay = 4.5 * Lambda
         For j As Single = 0 To _time Step TimeStep
             func_t = Gauss(j, PulseDelay, Lambda)
@@ -380,7 +380,7 @@ Partial Public Class FDTDClass
 
         ' With tempdf and tempdx unequal this reduces to tempdx / (4·maxFrequency·tempdf), so the
         ' pulse width depends on the ratio of the chosen cell sizes.
-        Lambda = c0 / (2 * maxFrequency * tempdf) * tempdx / (2 * c0)    '15cm
+        Lambda = SpeedOfLight / (2 * maxFrequency * tempdf) * tempdx / (2 * SpeedOfLight)    '15cm
         PulseDelay = 4.5 * Lambda   'with dt = 1.6ns. last value = 9 (the larger the value the longer into the simulation the highest peak appears for an idea pulse)
         Dim index As Integer = 0
         Dim m1 As Integer = 0

@@ -10,6 +10,10 @@ Partial Public Class FDTDClass
     ''' </summary>
     Public Const voltage As Integer = 0
     Public Const current As Integer = 1
+    ''' <summary>
+    ''' Values of Frmmain.sweepVariableString set by the view-plane items: azimuth, radius, theta.
+    ''' </summary>
+    Public Const Phi As String = "am", Radius As String = "r", Theta As String = "th"
 
     Public Sub run(ByVal fdtdAntennaFlag As Boolean, ByVal boardComponentsTop As ArrayList)
 

@@ -4,7 +4,6 @@ Partial Public Class FDTDClass
 
     Public previousI() As Single, fourierCounter, test As Integer
     Public Const inn As Integer = 0, out As Integer = 1
-    Public Const voltage As Integer = 0, current As Integer = 1
 
     Public wireHeightFdtd As Integer ' used in metal grid initialisation, for zHeight of wire conductivity
     Public FDTDdeviceFlag As Boolean

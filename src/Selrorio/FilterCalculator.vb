@@ -141,11 +141,11 @@ Public Class FilterCalculator
             End Select
             Dim Z As Single
             Z = ParseFloatOrZero(ImpedanceTextBox.Text)
-            microStripLine.Er = Frmmain.Permittivity
-            microStripLine.d = Frmmain.boardThickness
-            microStripLine.Zo = Frmmain.CharacteristicImpedance
-            microStripLine.Zl = Z
-            microStripLine.t = Frmmain.copperThickness
+            MainForm.microStripLine.Er = Frmmain.Permittivity
+            MainForm.microStripLine.d = Frmmain.boardThickness
+            MainForm.microStripLine.Zo = Frmmain.CharacteristicImpedance
+            MainForm.microStripLine.Zl = Z
+            MainForm.microStripLine.t = Frmmain.copperThickness
 
             wb1 = ParseFloatOrZero(CuttoffFrequency1TextBox.Text) * cuttoffOneG * 2 * Math.PI
             wb2 = ParseFloatOrZero(CuttoffFrequency2TextBox.Text) * cuttoffOneG * 2 * Math.PI
@@ -170,8 +170,8 @@ Public Class FilterCalculator
 
 
                         wb = wb1
-                        microStripLine.theta = 45
-                        microStripLine.frequency = wb / (2 * Math.PI)
+                        MainForm.microStripLine.theta = 45
+                        MainForm.microStripLine.frequency = wb / (2 * Math.PI)
                         For n = 1 To numberArms
                             If n Mod 2 = 0 Then
                                 ' L = g * Z / wc. With g = 1.414, Z = 50 and 2 GHz: 70.7 /
@@ -188,7 +188,7 @@ Public Class FilterCalculator
                                 ' The line impedance is scaled from 50 ohms. SendButton_Click
                                 ' repeats the same even/odd rule, so the two must change together
                                 ' or the sent parts stop matching the transmission view.
-                                microStripLine.Zl = M_i(n) * 50
+                                MainForm.microStripLine.Zl = M_i(n) * 50
                             Else
                                 ' C = g / (Z * wc). With g = 1.414, Z = 50 and 2 GHz: 2.25 pF.
                                 reactance_i(n) = M_i(n) / Z / wb
@@ -200,15 +200,15 @@ Public Class FilterCalculator
                                 lumpedString = lumpedString & GetPartString(n, n, mantisaC, width, length, 45, prefixLetter, valString, True, txtInput & ";" & FootPrintComboBox.SelectedItem) & ";" & vbNewLine
                                 m = Int(n / 2) + 1
                                 length_i(m) = reactance_i(n)
-                                microStripLine.Zl = 50 / M_i(n)
+                                MainForm.microStripLine.Zl = 50 / M_i(n)
                             End If
-                            microStripLine.Synthesize()
+                            MainForm.microStripLine.Synthesize()
                             ' CInt(100 * x) / 100 rounds to two decimals, and CInt rounds halves
                             ' to even. Length is scaled by 1000 first, so 0.01234 prints as 12.34.
                             ' A value outside the Integer range raises and ends in the Catch
                             ' below.
-                            transmissionString = transmissionString & n & " - " & CInt(100 * microStripLine.Zl) / 100 & ";" _
-                                & CInt(100 * microStripLine.theta) / 100 & ";" & CInt(100 * microStripLine.width) / 100 & ";" & CInt(100 * microStripLine.length * 1000) / 100 & ";" & vbNewLine
+                            transmissionString = transmissionString & n & " - " & CInt(100 * MainForm.microStripLine.Zl) / 100 & ";" _
+                                & CInt(100 * MainForm.microStripLine.theta) / 100 & ";" & CInt(100 * MainForm.microStripLine.width) / 100 & ";" & CInt(100 * MainForm.microStripLine.length * 1000) / 100 & ";" & vbNewLine
                         Next
                     Case "High Pass"
                         ' High pass swaps the packing: capacitors are at even n in length_i(n/2),
@@ -219,8 +219,8 @@ Public Class FilterCalculator
                         ReDim length_i(m)
                         wb = wb1
 
-                        microStripLine.theta = 45
-                        microStripLine.frequency = wb / (2 * Math.PI)
+                        MainForm.microStripLine.theta = 45
+                        MainForm.microStripLine.frequency = wb / (2 * Math.PI)
 
                         For n = 1 To numberArms
                             If n Mod 2 = 0 Then
@@ -235,7 +235,7 @@ Public Class FilterCalculator
                                 lumpedString = lumpedString & GetPartString(n, n, mantisaC, width, length, 45, prefixLetter, valString, True, txtInput & ";" & FootPrintComboBox.SelectedItem) & ";" & vbNewLine
                                 m = Int(n / 2)
                                 length_i(m) = reactance_i(n)
-                                microStripLine.Zl = 50 / M_i(n)
+                                MainForm.microStripLine.Zl = 50 / M_i(n)
                             Else
                                 ' L = Z / (g * wc). With g = 1.414, Z = 50 and 2 GHz: 2.81 nH.
                                 reactance_i(n) = Z / M_i(n) / wb
@@ -247,11 +247,11 @@ Public Class FilterCalculator
                                 lumpedString = lumpedString & GetPartString(n, n, mantisaC, width, length, 45, prefixLetter, valString, True, txtInput & ";" & FootPrintComboBox.SelectedItem) & ";" & vbNewLine
                                 m = Int(n / 2) + 1
                                 impedance_i(m) = reactance_i(n)
-                                microStripLine.Zl = M_i(n) * 50
+                                MainForm.microStripLine.Zl = M_i(n) * 50
                             End If
-                            microStripLine.Synthesize()
-                            transmissionString = transmissionString & n & " - " & CInt(100 * microStripLine.Zl) / 100 & ";" _
-                                & CInt(100 * microStripLine.theta) / 100 & ";" & CInt(100 * microStripLine.width) / 100 & ";" & CInt(100 * microStripLine.length * 1000) / 100 & ";" & vbNewLine
+                            MainForm.microStripLine.Synthesize()
+                            transmissionString = transmissionString & n & " - " & CInt(100 * MainForm.microStripLine.Zl) / 100 & ";" _
+                                & CInt(100 * MainForm.microStripLine.theta) / 100 & ";" & CInt(100 * MainForm.microStripLine.width) / 100 & ";" & CInt(100 * MainForm.microStripLine.length * 1000) / 100 & ";" & vbNewLine
                         Next
                     Case "Band Pass"
                         ' The coupled-line branch is taken whatever the cutoff order. The
@@ -263,13 +263,13 @@ Public Class FilterCalculator
                             ' 0.857.
                             wb = (wb2 - wb1) / 2 + wb1
                             s = (wb2 - wb1) / wb
-                            microCoupled.Er = Frmmain.Permittivity
-                            microCoupled.d = Frmmain.boardThickness
-                            microCoupled.Zo = Frmmain.CharacteristicImpedance 'characteristic impedence
-                            microCoupled.theta = 90 ' length in degrees
-                            microCoupled.frequency = wb / (2 * Math.PI)
-                            microCoupled.coupling = 0
-                            microCoupled.t = Frmmain.copperThickness
+                            MainForm.microCoupled.RelativePermittivity = Frmmain.Permittivity
+                            MainForm.microCoupled.SubstrateHeight = Frmmain.boardThickness
+                            MainForm.microCoupled.CharacteristicImpedance = Frmmain.CharacteristicImpedance 'characteristic impedence
+                            MainForm.microCoupled.theta = 90 ' length in degrees
+                            MainForm.microCoupled.frequency = wb / (2 * Math.PI)
+                            MainForm.microCoupled.coupling = 0
+                            MainForm.microCoupled.Thickness = Frmmain.copperThickness
 
                             ' End section 0. Z * aprime_i(0) is the normalized value fed to both
                             ' expressions below. With g = 1.414 and s = 0.857 it is sqrt(0.952) =
@@ -281,15 +281,15 @@ Public Class FilterCalculator
 
                             ' B_i feeds Zoo and s_i feeds Zoe; SendButton_Click reads both arrays
                             ' back for indices 0..numberArms.
-                            microCoupled.Zoo = B_i(0)
-                            microCoupled.Zoe = s_i(0)
-                            microCoupled.coupling = 0 'coupling amount (space between lines)
-                            microCoupled.Synthesize() 'given zoo and zoe, calculates width, length and separation
+                            MainForm.microCoupled.OddImpedance = B_i(0)
+                            MainForm.microCoupled.EvenImpedance = s_i(0)
+                            MainForm.microCoupled.coupling = 0 'coupling amount (space between lines)
+                            MainForm.microCoupled.Synthesize() 'given zoo and zoe, calculates width, length and separation
 
-                            coupledString = 1 & " - " & CInt(100 * microCoupled.Zoo) / 100 & ";" _
-                            & CInt(100 * microCoupled.Zoe) / 100 & ";" & CInt(100 * microCoupled.theta) / 100 _
-                            & ";" & CInt(100 * microCoupled.width) / 100 _
-                            & ";" & CInt(100 * microCoupled.length * 1000) / 100 & ";" & CInt(100 * microCoupled.separation) / 100 & ";" & vbNewLine
+                            coupledString = 1 & " - " & CInt(100 * MainForm.microCoupled.OddImpedance) / 100 & ";" _
+                            & CInt(100 * MainForm.microCoupled.EvenImpedance) / 100 & ";" & CInt(100 * MainForm.microCoupled.theta) / 100 _
+                            & ";" & CInt(100 * MainForm.microCoupled.width) / 100 _
+                            & ";" & CInt(100 * MainForm.microCoupled.length * 1000) / 100 & ";" & CInt(100 * MainForm.microCoupled.separation) / 100 & ";" & vbNewLine
 
                             ' The first normalized line is the source term, fixed at 1.
                             normalizedString = 1 & " - " & 1 & ";" & vbNewLine
@@ -302,15 +302,15 @@ Public Class FilterCalculator
                                 B_i(n) = Z * (1 - Z * aprime_i(n) + (Z * aprime_i(n)) ^ 2)
                                 s_i(n) = Z * (1 + Z * aprime_i(n) + (Z * aprime_i(n)) ^ 2)
 
-                                microCoupled.Zoo = B_i(n)
-                                microCoupled.Zoe = s_i(n)
-                                microCoupled.coupling = 0 'coupling amount (space between lines)
-                                microCoupled.Synthesize() 'given zoo and zoe, calculates width, length and separation
+                                MainForm.microCoupled.OddImpedance = B_i(n)
+                                MainForm.microCoupled.EvenImpedance = s_i(n)
+                                MainForm.microCoupled.coupling = 0 'coupling amount (space between lines)
+                                MainForm.microCoupled.Synthesize() 'given zoo and zoe, calculates width, length and separation
 
-                                coupledString = coupledString & n + 1 & " - " & CInt(100 * microCoupled.Zoo) / 100 & ";" _
-                                & CInt(100 * microCoupled.Zoe) / 100 & ";" & CInt(100 * microCoupled.theta) / 100 _
-                                & ";" & CInt(100 * microCoupled.width) / 100 _
-                                & ";" & CInt(100 * microCoupled.length * 1000) / 100 & ";" & CInt(100 * microCoupled.separation) / 100 & ";" & vbNewLine
+                                coupledString = coupledString & n + 1 & " - " & CInt(100 * MainForm.microCoupled.OddImpedance) / 100 & ";" _
+                                & CInt(100 * MainForm.microCoupled.EvenImpedance) / 100 & ";" & CInt(100 * MainForm.microCoupled.theta) / 100 _
+                                & ";" & CInt(100 * MainForm.microCoupled.width) / 100 _
+                                & ";" & CInt(100 * MainForm.microCoupled.length * 1000) / 100 & ";" & CInt(100 * MainForm.microCoupled.separation) / 100 & ";" & vbNewLine
 
                                 normalizedString = normalizedString & n + 1 & " - " & M_i(n) & ";" & vbNewLine
                             Next n
@@ -321,15 +321,15 @@ Public Class FilterCalculator
                             B_i(numberArms) = Z * (1 - Z * aprime_i(numberArms) + (Z * aprime_i(numberArms)) ^ 2)
                             s_i(numberArms) = Z * (1 + Z * aprime_i(numberArms) + (Z * aprime_i(numberArms)) ^ 2)
 
-                            microCoupled.Zoo = B_i(numberArms)
-                            microCoupled.Zoe = s_i(numberArms)
-                            microCoupled.coupling = 0 'coupling amount (space between lines)
-                            microCoupled.Synthesize() 'given zoo and zoe, calculates width, length and separation
+                            MainForm.microCoupled.OddImpedance = B_i(numberArms)
+                            MainForm.microCoupled.EvenImpedance = s_i(numberArms)
+                            MainForm.microCoupled.coupling = 0 'coupling amount (space between lines)
+                            MainForm.microCoupled.Synthesize() 'given zoo and zoe, calculates width, length and separation
 
-                            coupledString = coupledString & numberArms + 1 & " - " & CInt(100 * microCoupled.Zoo) / 100 & ";" _
-                            & CInt(100 * microCoupled.Zoe) / 100 & ";" & CInt(100 * microCoupled.theta) / 100 _
-                            & ";" & CInt(100 * microCoupled.width) / 100 _
-                            & ";" & CInt(100 * microCoupled.length * 1000) / 100 & ";" & CInt(100 * microCoupled.separation) / 100 & ";" & vbNewLine
+                            coupledString = coupledString & numberArms + 1 & " - " & CInt(100 * MainForm.microCoupled.OddImpedance) / 100 & ";" _
+                            & CInt(100 * MainForm.microCoupled.EvenImpedance) / 100 & ";" & CInt(100 * MainForm.microCoupled.theta) / 100 _
+                            & ";" & CInt(100 * MainForm.microCoupled.width) / 100 _
+                            & ";" & CInt(100 * MainForm.microCoupled.length * 1000) / 100 & ";" & CInt(100 * MainForm.microCoupled.separation) / 100 & ";" & vbNewLine
 
                             normalizedString = normalizedString & numberArms + 1 & " - " & M_i(numberArms) & ";" & vbNewLine
 
@@ -338,9 +338,9 @@ Public Class FilterCalculator
                             ' the line frequency is the arithmetic centre. For 2 and 5 GHz: wb =
                             ' 1.885e10 rad/s, wc = 2 * pi * 3.162 GHz = 1.987e10 rad/s.
                             wb = wb2 - wb1
-                            microStripLine.theta = 90
+                            MainForm.microStripLine.theta = 90
 
-                            microStripLine.frequency = ((wb2 - wb1) / 2 + wb1) / (2 * Math.PI)
+                            MainForm.microStripLine.frequency = ((wb2 - wb1) / 2 + wb1) / (2 * Math.PI)
                             wc = Math.Sqrt(wb1 * wb2)
 
                             ' Band arrays hold one L and one C per arm at index n, unlike the
@@ -357,14 +357,14 @@ Public Class FilterCalculator
                                     impedance_i(n) = reactance_i(n)
                                     length_i(n) = 1 / (wc ^ 2) / impedance_i(n)
 
-                                    microStripLine.Zl = M_i(n) * 50
+                                    MainForm.microStripLine.Zl = M_i(n) * 50
 
                                     normalizedString = normalizedString & n & " - " & M_i(n) & ";" & vbNewLine
                                 Else
                                     reactance_i(n) = M_i(n) / Z / wb
                                     length_i(n) = reactance_i(n)
                                     impedance_i(n) = 1 / (wc ^ 2) / length_i(n)
-                                    microStripLine.Zl = 50 / M_i(n)
+                                    MainForm.microStripLine.Zl = 50 / M_i(n)
 
                                     normalizedString = normalizedString & n & " - " & M_i(n) & ";" & vbNewLine
                                 End If
@@ -380,11 +380,11 @@ Public Class FilterCalculator
                                 prefixLetter = manExpC.prefixLetter
                                 valString = "F"
                                 lumpedString = lumpedString & GetPartString(n, n, mantisaC, width, length, 45, prefixLetter, valString, True, txtInput & ";" & FootPrintComboBox.SelectedItem) & ";" & vbNewLine
-                                microStripLine.Synthesize()
+                                MainForm.microStripLine.Synthesize()
 
-                                transmissionString = transmissionString & n & " - " & CInt(100 * microStripLine.Zl) / 100 & ";" _
-                                 & CInt(100 * microStripLine.theta) / 100 & ";" & CInt(100 * microStripLine.width) / 100 _
-                                 & ";" & CInt(100 * microStripLine.length * 1000) / 100 & ";" & vbNewLine
+                                transmissionString = transmissionString & n & " - " & CInt(100 * MainForm.microStripLine.Zl) / 100 & ";" _
+                                 & CInt(100 * MainForm.microStripLine.theta) / 100 & ";" & CInt(100 * MainForm.microStripLine.width) / 100 _
+                                 & ";" & CInt(100 * MainForm.microStripLine.length * 1000) / 100 & ";" & vbNewLine
                             Next n
                         End If
 
@@ -392,9 +392,9 @@ Public Class FilterCalculator
                         ' Band stop needs wb2 > wb1; otherwise the strings stay empty.
                         If wb2 > wb1 Then
                             wb = wb2 - wb1
-                            microStripLine.theta = 90
+                            MainForm.microStripLine.theta = 90
 
-                            microStripLine.frequency = ((wb2 - wb1) / 2 + wb1) / (2 * Math.PI)
+                            MainForm.microStripLine.frequency = ((wb2 - wb1) / 2 + wb1) / (2 * Math.PI)
                             wc = Math.Sqrt(wb1 * wb2)
 
                             ReDim impedance_i(numberArms)
@@ -410,14 +410,14 @@ Public Class FilterCalculator
                                     impedance_i(n) = 1 / (wc ^ 2) / length_i(n)
                                     lumpedString = lumpedString & n & " - C = " & length_i(n) & ", L = " & impedance_i(n) & ";" & vbNewLine
                                     normalizedString = normalizedString & n & " - " & M_i(n) & ";" & vbNewLine
-                                    microStripLine.Zl = 50 / M_i(n)
+                                    MainForm.microStripLine.Zl = 50 / M_i(n)
                                 Else
                                     reactance_i(n) = Z / M_i(n) / wb
                                     impedance_i(n) = reactance_i(n)
                                     length_i(n) = 1 / (wc ^ 2) / impedance_i(n)
                                     lumpedString = lumpedString & n & " - L = " & impedance_i(n) & ", C = " & length_i(n) & ";" & vbNewLine
                                     normalizedString = normalizedString & n & " - " & M_i(n) & ";" & vbNewLine
-                                    microStripLine.Zl = M_i(n) * 50
+                                    MainForm.microStripLine.Zl = M_i(n) * 50
                                 End If
 
                                 manExpC = SeparateIntoMantisaAndExponent(impedance_i(n))
@@ -431,11 +431,11 @@ Public Class FilterCalculator
                                 prefixLetter = manExpC.prefixLetter
                                 valString = "F"
                                 lumpedString = lumpedString & GetPartString(n, n, mantisaC, width, length, 45, prefixLetter, valString, True, txtInput & ";" & FootPrintComboBox.SelectedItem) & ";" & vbNewLine
-                                microStripLine.Synthesize()
+                                MainForm.microStripLine.Synthesize()
 
-                                transmissionString = transmissionString & n & " - " & CInt(100 * microStripLine.Zl) / 100 & ";" _
-                                & CInt(100 * microStripLine.theta) / 100 & ";" & CInt(100 * microStripLine.width) / 100 _
-                                & ";" & CInt(100 * microStripLine.length * 1000) / 100 & ";" & vbNewLine
+                                transmissionString = transmissionString & n & " - " & CInt(100 * MainForm.microStripLine.Zl) / 100 & ";" _
+                                & CInt(100 * MainForm.microStripLine.theta) / 100 & ";" & CInt(100 * MainForm.microStripLine.width) / 100 _
+                                & ";" & CInt(100 * MainForm.microStripLine.length * 1000) / 100 & ";" & vbNewLine
                             Next n
                         End If
                 End Select
@@ -504,13 +504,13 @@ Public Class FilterCalculator
 
                     ' Recomputes the arithmetic centre and overwrites the wb that Calculate left.
                     wb = (wb2 - wb1) / 2 + wb1
-                    microCoupled.Er = Frmmain.Permittivity
-                    microCoupled.d = Frmmain.boardThickness
-                    microCoupled.Zo = Frmmain.CharacteristicImpedance 'characteristic impedence
-                    microCoupled.theta = 90 ' length in degrees
-                    microCoupled.frequency = wb / (2 * Math.PI)
-                    microCoupled.coupling = 0
-                    microCoupled.t = Frmmain.copperThickness
+                    MainForm.microCoupled.RelativePermittivity = Frmmain.Permittivity
+                    MainForm.microCoupled.SubstrateHeight = Frmmain.boardThickness
+                    MainForm.microCoupled.CharacteristicImpedance = Frmmain.CharacteristicImpedance 'characteristic impedence
+                    MainForm.microCoupled.theta = 90 ' length in degrees
+                    MainForm.microCoupled.frequency = wb / (2 * Math.PI)
+                    MainForm.microCoupled.coupling = 0
+                    MainForm.microCoupled.Thickness = Frmmain.copperThickness
 
                     coupledString = ""
 
@@ -518,112 +518,112 @@ Public Class FilterCalculator
                     ' numberArms + 1 sections built in Calculate.
                     For n = 0 To numberArms
 
-                        microCoupled.Zoo = B_i(n)
-                        microCoupled.Zoe = s_i(n)
-                        microCoupled.coupling = 0 'coupling amount (space between lines)
-                        microCoupled.Synthesize() 'given zoo and zoe, calculates width, length and separation
+                        MainForm.microCoupled.OddImpedance = B_i(n)
+                        MainForm.microCoupled.EvenImpedance = s_i(n)
+                        MainForm.microCoupled.coupling = 0 'coupling amount (space between lines)
+                        MainForm.microCoupled.Synthesize() 'given zoo and zoe, calculates width, length and separation
 
                         Dim part As New partObjectClass()
-                        SetCoupledMicrostripPart(part, microCoupled)
+                        SetCoupledMicrostripPart(part, MainForm.microCoupled)
                         ' The list entry is rebuilt on each pass. Each part is added to
                         ' Frmmain.parts and its string to partsListBox in the same pass, so the
                         ' two stay index-aligned.
                         coupledString = Frmmain.pNumber & " - " & textInput & ";" & n + 1 & ";" _
-                        & CInt(100 * microCoupled.Zoo) / 100 & ";" & CInt(100 * microCoupled.Zoe) / 100 & ";" & CInt(100 * microCoupled.theta) / 100 _
-                        & ";" & CInt(100 * microCoupled.width) / 100 _
-                        & ";" & CInt(100 * microCoupled.length * 1000) / 100 & ";" & CInt(100 * microCoupled.separation) / 100 & ";" & vbNewLine
+                        & CInt(100 * MainForm.microCoupled.OddImpedance) / 100 & ";" & CInt(100 * MainForm.microCoupled.EvenImpedance) / 100 & ";" & CInt(100 * MainForm.microCoupled.theta) / 100 _
+                        & ";" & CInt(100 * MainForm.microCoupled.width) / 100 _
+                        & ";" & CInt(100 * MainForm.microCoupled.length * 1000) / 100 & ";" & CInt(100 * MainForm.microCoupled.separation) / 100 & ";" & vbNewLine
 
                         Dim count As Integer = Frmmain.parts.Add(part)
-                        Dim xx As Integer = partsListBox.Items.Add(coupledString)
+                        Dim xx As Integer = MainForm.partsListBox.Items.Add(coupledString)
                     Next
                 Case "Microstrip line"
-                    microStripLine.Er = Frmmain.Permittivity
-                    microStripLine.d = Frmmain.boardThickness
-                    microStripLine.Zo = Frmmain.CharacteristicImpedance
-                    microStripLine.t = Frmmain.copperThickness
+                    MainForm.microStripLine.Er = Frmmain.Permittivity
+                    MainForm.microStripLine.d = Frmmain.boardThickness
+                    MainForm.microStripLine.Zo = Frmmain.CharacteristicImpedance
+                    MainForm.microStripLine.t = Frmmain.copperThickness
 
                     Select Case TypeComboBox.Text
 
                         Case "Low Pass"
-                            microStripLine.theta = 45
+                            MainForm.microStripLine.theta = 45
                             ' wb still holds wb1 from a low-pass or high-pass Calculate.
-                            microStripLine.frequency = wb / (2 * Math.PI)
+                            MainForm.microStripLine.frequency = wb / (2 * Math.PI)
 
                             ' Same even/odd impedance rule as the transmission output in
                             ' Calculate.
                             For n = 1 To numberArms
                                 If n Mod 2 = 0 Then
-                                    microStripLine.Zl = M_i(n) * 50
+                                    MainForm.microStripLine.Zl = M_i(n) * 50
                                 Else
-                                    microStripLine.Zl = 50 / M_i(n)
+                                    MainForm.microStripLine.Zl = 50 / M_i(n)
                                 End If
 
-                                microStripLine.Synthesize() 'given char. impedance calcs width and length
+                                MainForm.microStripLine.Synthesize() 'given char. impedance calcs width and length
 
                                 'Creation of part from microstrip used for parts form
                                 Dim part As New partObjectClass()
-                                SetMicrostripPart(part, microStripLine)
+                                SetMicrostripPart(part, MainForm.microStripLine)
                                 AddPartsToListBoxes(part, n, False, textInput)
 
 
                             Next n
 
                         Case "High Pass"
-                            microStripLine.theta = 45
-                            microStripLine.frequency = wb / (2 * Math.PI)
+                            MainForm.microStripLine.theta = 45
+                            MainForm.microStripLine.frequency = wb / (2 * Math.PI)
 
                             For n = 1 To numberArms
                                 If n Mod 2 = 0 Then
-                                    microStripLine.Zl = 50 / M_i(n)
+                                    MainForm.microStripLine.Zl = 50 / M_i(n)
                                 Else
-                                    microStripLine.Zl = M_i(n) * 50
+                                    MainForm.microStripLine.Zl = M_i(n) * 50
                                 End If
 
-                                microStripLine.Synthesize() 'given char. impedance calcs width and length
+                                MainForm.microStripLine.Synthesize() 'given char. impedance calcs width and length
 
                                 'Creation of part from microstrip used for parts form
                                 Dim part As New partObjectClass()
-                                SetMicrostripPart(part, microStripLine)
+                                SetMicrostripPart(part, MainForm.microStripLine)
                                 AddPartsToListBoxes(part, n, False, textInput)
 
 
                             Next n
 
                         Case "Band Pass"
-                            microStripLine.theta = 90
-                            microStripLine.frequency = ((wb2 - wb1) / 2 + wb1) / (2 * Math.PI)
+                            MainForm.microStripLine.theta = 90
+                            MainForm.microStripLine.frequency = ((wb2 - wb1) / 2 + wb1) / (2 * Math.PI)
 
                             For n = 1 To numberArms
                                 If n Mod 2 = 0 Then
-                                    microStripLine.Zl = M_i(n) * 50
+                                    MainForm.microStripLine.Zl = M_i(n) * 50
                                 Else
-                                    microStripLine.Zl = 50 / M_i(n)
+                                    MainForm.microStripLine.Zl = 50 / M_i(n)
                                 End If
 
-                                microStripLine.Synthesize()
+                                MainForm.microStripLine.Synthesize()
 
                                 'Creation of part from microstrip used for parts form
                                 Dim part As New partObjectClass()
-                                SetMicrostripPart(part, microStripLine)
+                                SetMicrostripPart(part, MainForm.microStripLine)
                                 AddPartsToListBoxes(part, n, False, textInput)
 
 
                             Next n
                         Case "Band Stop"
-                            microStripLine.theta = 90
-                            microStripLine.frequency = ((wb2 - wb1) / 2 + wb1) / (2 * Math.PI)
+                            MainForm.microStripLine.theta = 90
+                            MainForm.microStripLine.frequency = ((wb2 - wb1) / 2 + wb1) / (2 * Math.PI)
 
                             For n = 1 To numberArms
                                 If n Mod 2 = 0 Then
-                                    microStripLine.Zl = 50 / M_i(n)
+                                    MainForm.microStripLine.Zl = 50 / M_i(n)
                                 Else
-                                    microStripLine.Zl = M_i(n) * 50
+                                    MainForm.microStripLine.Zl = M_i(n) * 50
                                 End If
 
-                                microStripLine.Synthesize()
+                                MainForm.microStripLine.Synthesize()
                                 'Creation of part from microstrip used for parts form
                                 Dim part As New partObjectClass()
-                                SetMicrostripPart(part, microStripLine)
+                                SetMicrostripPart(part, MainForm.microStripLine)
                                 AddPartsToListBoxes(part, n, False, textInput)
 
                             Next n
@@ -646,7 +646,7 @@ Public Class FilterCalculator
                                 ' The part starts as a copy of the current line's fields, and the
                                 ' lumped fields below overwrite what applies to a discrete
                                 ' component.
-                                SetMicrostripPart(part, microStripLine)
+                                SetMicrostripPart(part, MainForm.microStripLine)
                                 part.part.width = Frmmain.lumped.width / 1000
                                 part.part.length = Frmmain.lumped.length / 1000
                                 part.part.length2 = Frmmain.lumped.length2 / 1000
@@ -672,7 +672,7 @@ Public Class FilterCalculator
                                     part.part.RCL = "F"
                                     part.part.drawColour = Frmmain.capacitorPen
                                 End If
-                                partsFrm.DoStringOffsets(part.part, part.part.RCL)
+                                MainForm.partsFrm.DoStringOffsets(part.part, part.part.RCL)
                                 AddPartsToListBoxes(part, n, True, textInput)
 
 
@@ -682,7 +682,7 @@ Public Class FilterCalculator
                         Case "High Pass"
                             For n = 1 To numberArms
                                 Dim part As New partObjectClass()
-                                SetMicrostripPart(part, microStripLine)
+                                SetMicrostripPart(part, MainForm.microStripLine)
                                 part.part.width = Frmmain.lumped.width / 1000
                                 part.part.length = Frmmain.lumped.length / 1000
                                 part.part.length2 = Frmmain.lumped.length2 / 1000
@@ -709,7 +709,7 @@ Public Class FilterCalculator
                                     part.part.RCL = "H"
                                     part.part.drawColour = Frmmain.inductorPen
                                 End If
-                                partsFrm.DoStringOffsets(part.part, part.part.RCL)
+                                MainForm.partsFrm.DoStringOffsets(part.part, part.part.RCL)
                                 AddPartsToListBoxes(part, n, True, textInput)
                             Next
                         ' Each arm adds two parts with the same number n, capacitor first and
@@ -719,7 +719,7 @@ Public Class FilterCalculator
 
                                 'Add capacitor part
                                 Dim partLonger As New partObjectClass()
-                                SetMicrostripPart(partLonger, microStripLine)
+                                SetMicrostripPart(partLonger, MainForm.microStripLine)
                                 partLonger.part.width = Frmmain.lumped.width / 1000
                                 partLonger.part.length = Frmmain.lumped.length / 1000
                                 partLonger.part.length2 = Frmmain.lumped.length2 / 1000
@@ -734,13 +734,13 @@ Public Class FilterCalculator
                                 partLonger.part.prefixLetter = manExp.prefixLetter
                                 partLonger.part.RCL = "F"
                                 partLonger.part.drawColour = Frmmain.capacitorPen
-                                partsFrm.DoStringOffsets(partLonger.part, partLonger.part.RCL)
+                                MainForm.partsFrm.DoStringOffsets(partLonger.part, partLonger.part.RCL)
 
                                 AddPartsToListBoxes(partLonger, n, True, textInput)
 
                                 'Add inductor part
                                 Dim partShorter As New partObjectClass()
-                                SetMicrostripPart(partShorter, microStripLine)
+                                SetMicrostripPart(partShorter, MainForm.microStripLine)
                                 partShorter.part.width = Frmmain.lumped.width / 1000
                                 partShorter.part.length = Frmmain.lumped.length / 1000
                                 partShorter.part.length2 = Frmmain.lumped.length2 / 1000
@@ -753,7 +753,7 @@ Public Class FilterCalculator
                                 partShorter.part.prefixLetter = manExp.prefixLetter
                                 partShorter.part.RCL = "H"
                                 partShorter.part.drawColour = Frmmain.inductorPen
-                                partsFrm.DoStringOffsets(partShorter.part, partLonger.part.RCL)
+                                MainForm.partsFrm.DoStringOffsets(partShorter.part, partLonger.part.RCL)
 
                                 AddPartsToListBoxes(partShorter, n, True, textInput)
                             Next
@@ -761,12 +761,12 @@ Public Class FilterCalculator
             End Select
             ' A closed form is disposed, so a new one is made. Otherwise the open form is reused
             ' and brought forward.
-            If IsNothing(partsFrm) OrElse partsFrm.IsDisposed Then
-                partsFrm = New partsForm
+            If IsNothing(MainForm.partsFrm) OrElse MainForm.partsFrm.IsDisposed Then
+                MainForm.partsFrm = New partsForm
             End If
-            partsFrm.Show()
-            partsFrm.Activate()
-            partsFrm.BringToFront()
+            MainForm.partsFrm.Show()
+            MainForm.partsFrm.Activate()
+            MainForm.partsFrm.BringToFront()
         Catch ex As Exception
             ShowErrorMessage("Error sending parts to part list boxes / displaying parts form", ex)
         End Try
@@ -845,7 +845,7 @@ Public Class FilterCalculator
         Try
             Dim parttoAddstring As String = GetPartString(Frmmain.pNumber, number, part.part.Value, part.part.width, part.part.length, part.part.theta, part.part.prefixLetter, part.part.RCL, lumpedflag, textInput)
             Dim count As Integer = Frmmain.parts.Add(part)
-            Dim xx As Integer = partsListBox.Items.Add(parttoAddstring)
+            Dim xx As Integer = MainForm.partsListBox.Items.Add(parttoAddstring)
         Catch ex As Exception
             ShowErrorMessage("Error adding lumped parts to list box", ex)
         End Try

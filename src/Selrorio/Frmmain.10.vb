@@ -60,8 +60,8 @@ Partial Public Class Frmmain
                 ' 200, 0.5 + 0.2j lands at pixel (300, 160). po is in the same units, so it is
                 ' scaled by radius too.
                 ChartUtilities.DrawCircle(e, specificGainPen, CSng((1 + ro.re) * radius), CSng((1 - ro.im) * radius), (po * radius))
-                Dim dataSpecific As data
-                dataSpecific = New data
+                Dim dataSpecific As ListItemData
+                dataSpecific = New ListItemData
                 dataSpecific.real = Me.specificGainPosition.re
                 dataSpecific.imaginary = Me.specificGainPosition.im
                 dataSpecific.brush = specificGainPen.Brush

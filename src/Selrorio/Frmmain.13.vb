@@ -91,7 +91,7 @@ Partial Public Class Frmmain
     End Sub
 
 
-    Private Sub ExportFdtdsParameters(sender As Object, e As EventArgs) Handles FDTDSParametersToolStripMenuItem.Click
+    Private Sub ExportFdtdsParameters2(sender As Object, e As EventArgs) Handles FDTDSParametersToolStripMenuItem.Click
 
         SaveFileDialog1.Title = PartLayout.ResourceStrings.GetString(38439)
 

@@ -108,6 +108,16 @@ Partial Public Class Frmmain
 
     'Mutual Inductors
     Public Shared MutualInductorss As String = "MutualInductor"
+
+    'Lumped component letters in part.RCL, as LumpedRCL reads them
+    Public Shared Resistorr As String = "R"
+    Public Shared toleranceResistor As String = Resistorr
+    Public Shared Capacitorr As String = "C"
+    Public Shared Inductorr As String = "L"
+
+    'The two lines of a coupled part, as PlotWindow's draw calls name them
+    Public Shared coupledSym1 As String = "lumpedPlot"
+    Public Shared coupledSym3 As String = "coupled"
 #End Region
 
 #Region "Part Control"
@@ -142,6 +152,10 @@ Partial Public Class Frmmain
     ''' assigned. Drawing with an unfilled slot fails.
     ''' </summary>
     Public Shared currentNodeColour(4) As Pen
+    ''' <summary>
+    ''' Free part numbers, handed out smallest first by FindNextNumber. The list must exist before
+    ''' FindNextNumber runs, or that method ends in its error message.
+    ''' </summary>
     Public Shared unusedNumber As New ArrayList
     Public Shared unUsedNodeNo As New ArrayList
 
@@ -382,6 +396,13 @@ Partial Public Class Frmmain
     ''' the same state.
     ''' </summary>
     Public Shared license As New LogicNP.CryptoLicensing.CryptoLicense
+
+    ''' <summary>
+    ''' Frees the process-wide licence before a new check and when the program closes.
+    ''' </summary>
+    Public Shared Sub ReleaseLicense()
+        license.Dispose()
+    End Sub
 #End Region
 
 #Region "Editor Module Active Flag"

@@ -27,8 +27,8 @@ Partial Public Class Frmmain
             LayerToolStripLabel.Text = "Top"
             partsFrm.LengthTextBox.Text = "0.00254"
             partsFrm.WidthTextBox.Text = "0.00254"
-            My.Forms.FilterCalculatorWindow.LengthTextBox.Text = "0.00254"
-            My.Forms.FilterCalculatorWindow.WidthTextBox.Text = "0.00254"
+            My.Forms.FilterCalculator.LengthTextBox.Text = "0.00254"
+            My.Forms.FilterCalculator.WidthTextBox.Text = "0.00254"
             backColour = System.Drawing.Color.FromArgb(240, 240, 240)
             PictureBox1mode = PictureBoxMode.none
             'On start-up pass the numerical and circuitBoard dimensions to the graphics class

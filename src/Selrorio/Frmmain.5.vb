@@ -221,7 +221,7 @@ Partial Public Class Frmmain
                 If TopLayerFlag Then
                     copperPourBottom.Draw(e, xScale, yScale, False, copperPourBottom.copperArrayList, copperPourBottom.boardArrayList, copperPourBottom.viasArraylist, multipleViasArrayList)
                     copperPourTop.Draw(e, xScale, yScale, True, copperPourTop.copperArrayList, copperPourTop.boardArrayList, copperPourTop.viasArraylist, multipleViasArrayList)
-                    LayoutBoxMain.Dopicturebox1Paint(e, boardComponentsTop, False, True, copperPourFlagTop, containscopperPourFlagTop)
+                    LayoutBoxMain.Dopicturebox1Paint2(e, boardComponentsTop, False, True, copperPourFlagTop, containscopperPourFlagTop)
                 Else
                     copperPourBottom.Draw(e, xScale, yScale, True, copperPourBottom.copperArrayList, copperPourBottom.boardArrayList, copperPourBottom.viasArraylist, multipleViasArrayList)
                     copperPourTop.Draw(e, xScale, yScale, False, copperPourTop.copperArrayList, copperPourTop.boardArrayList, copperPourTop.viasArraylist, multipleViasArrayList)

@@ -536,7 +536,7 @@ Partial Public Class Frmmain
                                                     If currentpartObject.part.partType = Devicee Or currentpartObject.part.partType = Antennaa Or currentpartObject.part.partType = IdealTransformerr Or currentpartObject.part.partType = MutualInductorss Or (currentpartObject.part.partType = Lumpedd And partCollisionFlag = False) Then
 
                                                         'Place the part name label
-                                                        Labels.DoStringOffsets(currentpartObject.part, ResourceStrings.GetString(20978))
+                                                        partsFrm.DoStringOffsets(currentpartObject.part, ResourceStrings.GetString(20978))
 
                                                         Dim lastObject As partObjectClass
                                                         ' The label follows the last board item, so this

@@ -10,61 +10,6 @@ Namespace Selrorio
 Partial Public Class Frmmain
 
     Inherits System.Windows.Forms.Form
-    Friend LastEventArgs As System.EventArgs
-    Public partsFrm As partsForm
-    Public propertiesDataForm As PropertiesData
-    Public fdtd As FDTDClass
-    ''' <summary>
-    ''' These fields are Shared, so there is one copy per process that every instance and other
-    ''' classes read and write.
-    ''' </summary>
-    Public Shared courantFactor As Single
-    Public Shared Permittivity As Single
-    Public Shared CharacteristicImpedance As Single
-    Public Shared boardThickness As Single
-    Public Shared coupling As Single
-    Public Shared portNumber As Integer
-    Public Shared cursorOffset As PointF
-    Public partType As String
-    Public radialStub As RadialStubClass
-    Public Shared circuitBoardHeight As Single
-    Public Shared partNumber As Integer
-    Public Shared nextpartNumber As Integer
-    Public Shared cursorMode As cursorType
-    Public Shared stopSimulation As Boolean
-    Public Shared noOfAngles As Integer
-    Public Shared borderX As Integer
-    Public Shared borderY As Integer
-    Public Shared borderZ As Integer
-    Public Shared FDTDmarginX As Integer
-    Public Shared FDTDmarginY As Integer
-    Public Shared FDTDmarginZ As Integer
-    Public Shared copyCut As CopyCutEnum
-    Public Shared PML_Depth As Integer
-    Public Shared steps As Integer
-    Public Shared CellSizeX As Single
-    Public Shared CellSizeY As Single
-    Public Shared CellSizeZ As Single
-    Public Shared displayTimeSteps As Integer
-    Public Shared _sizeOfX As Integer
-    Public Shared _sizeOfY As Integer
-    Public Shared _sizeOfZ As Integer
-    Public Shared TimeStep As Single
-    Public Shared Radial_Stubb As String
-    Public Shared currentpartObject As partObjectClass
-    Public Shared LayoutBoxMain As PlotWindow
-    ''' <summary>
-    ''' Free part numbers, handed out smallest first by FindNextNumber. The list must exist before
-    ''' FindNextNumber runs, or that method ends in its error message.
-    ''' </summary>
-    Public Shared unusedNumber As ArrayList
-
-    Friend WithEvents Panel1 As System.Windows.Forms.Panel
-    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
-    Friend WithEvents MessageRichTextBox As System.Windows.Forms.RichTextBox
-    Friend WithEvents PositionToolStripStatusLabel As System.Windows.Forms.ToolStripStatusLabel
-    Friend WithEvents OnToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents OffToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
 
     Public Sub FillpartDataWindow(ByVal currentpart As partObjectClass, ByVal pointX As Single, ByVal pointY As Single)
         ' Any failure stops filling at that field. Boxes set before it keep their new values,

@@ -7,8 +7,6 @@ Namespace Selrorio
 Partial Public Class Frmmain
     Inherits System.Windows.Forms.Form
 
-    Public Const SpeedOfLight As Single = 2.9979245E+08
-
     Private Sub OnCartesianPlotMouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox3.MouseMove
         Try
             Dim unitSqString As String = ""
@@ -16,7 +14,7 @@ Partial Public Class Frmmain
 
             If cartesianPictureBox3.cursorOnFlag Then
                 ' Converts the pixel column into a value on the plot's x axis.
-                frequency = cartesianPictureBox3(e.X) 'get cursor position in frequency
+                frequency = cartesianPictureBox3.FrequencyFromMouse(e.X) 'get cursor position in frequency
                 'set maxMin here so that if initial run parameters are changed graph changes with them
                 If componentSweepFlag = False Then
                     If FDTDModeFlag = False Then
@@ -335,6 +333,14 @@ Partial Public Class Frmmain
         Catch ex As Exception
             ChartUtilities.ShowErrorMessage(ResourceStrings.GetString(37577), ex)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Sizes the check list picture box, inside the scrolling Panel2, to hold all its entries,
+    ''' never smaller than the size it had at start-up.
+    ''' </summary>
+    Public Sub CheckListPictureBoxExpand(ByVal needed As Size)
+        CheckListPictureBox.Size = New Size(Math.Max(needed.Width, checkListPictureBoxMinSize.Width), Math.Max(needed.Height, checkListPictureBoxMinSize.Height))
     End Sub
 
     Public Sub GetSParamertesFromFrequency(ByVal frequency As Single, ByRef parameterData As SParameterDataClass)

@@ -63,6 +63,10 @@ Partial Public Class Frmmain
     Public mousePosY As Integer
     Public carteasianCursor As Boolean
 
+    ''' <summary>
+    ''' These fields are Shared, so there is one copy per process that every instance and other
+    ''' classes read and write.
+    ''' </summary>
     Public Shared courantFactor As Single
     Public Shared Permittivity As Single
     Public Shared CharacteristicImpedance As Single

@@ -37,7 +37,7 @@ Public Class MeasurmentPort
     End Property
     Public ReadOnly Property type() As String
         Get
-            Return My.Resources.st_102
+            Return Frmmain.Portt
         End Get
     End Property
     Private xPosTemp As Single

@@ -192,7 +192,7 @@ Public Class Microstrip
         Get
             ' New sets the flag True, so a fresh part reports itself as microstrip.
             If microstripOrWireFlag Then
-                Return My.Resources.st_58
+                Return Frmmain.Microstriplinee
             Else
                 Return Frmmain.Wiree
             End If

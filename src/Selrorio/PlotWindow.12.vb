@@ -8,7 +8,7 @@ Partial Public Class PlotWindow
     ''' node, colour and offsets in drawImage.
     ''' </summary>
     Sub PlaceOneNode(part As partClass, partcolour As Pen)
-        Dim imagePath As String = PlotWindow.openImageUp
+        Dim imagePath As Bitmap = MainForm.openImageUp
         Dim brushcolour As New Drawing.SolidBrush(partcolour.Color)
         Dim mousePosX As Single
         Dim mousePosY As Single
@@ -51,15 +51,15 @@ Partial Public Class PlotWindow
         mousePosY = drawy1 + yOffset + length
 
         ' Converted back so the stored node is in board units.
-        d.pointA.X = PlotWindow.convertMouseToBoardPositionX(mousePosX)
-        d.pointA.Y = PlotWindow.convertMouseToBoardPositionY(mousePosY)
+        d.pointA.X = MainForm.convertMouseToBoardPositionX(mousePosX)
+        d.pointA.Y = MainForm.convertMouseToBoardPositionY(mousePosY)
 
-        PlotWindow.drawImage.position.X = part.positionX
-        PlotWindow.drawImage.position.Y = part.positionY
-        PlotWindow.drawImage.nodePosition1 = d.pointA
-        PlotWindow.drawImage.nodeColour1 = partcolour
-        PlotWindow.drawImage.xOffset = xOffset
-        PlotWindow.drawImage.yOffset = yOffset
+        MainForm.drawImage.position.X = part.positionX
+        MainForm.drawImage.position.Y = part.positionY
+        MainForm.drawImage.nodePosition1 = d.pointA
+        MainForm.drawImage.nodeColour1 = partcolour
+        MainForm.drawImage.xOffset = xOffset
+        MainForm.drawImage.yOffset = yOffset
     End Sub
 
 End Class

@@ -66,11 +66,11 @@ Partial Public Class PlotWindow
                     Else
                         RCL = part.part.RCL
                         Select Case RCL
-                            Case Resistor, toleranceResistor
+                            Case Resistorr, toleranceResistor
                                 A = Frmmain.resistorPen
-                            Case Capacitor
+                            Case Capacitorr
                                 A = Frmmain.capacitorPen
-                            Case Inductor
+                            Case Inductorr
                                 A = Frmmain.inductorPen
                             ' An unknown RCL value leaves A as the lumped pen, and that pen is
                             ' still stored in drawColour.

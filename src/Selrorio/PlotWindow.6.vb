@@ -335,8 +335,8 @@ Partial Public Class PlotWindow
         If part.offsetNodePositionFlag1 = True Then
             e.Graphics.DrawLine(x1Colour, c(0), c(1))
             ' Board positions are recorded only for nodes whose offset flag is set.
-            rectP.SegmentA.pointA.X = convertMouseToBoardPositionX(lx)
-            rectP.SegmentA.pointA.Y = convertMouseToBoardPositionY(_partRect.Y)
+            rectP.SegmentA.pointA.X = MainForm.convertMouseToBoardPositionX(lx)
+            rectP.SegmentA.pointA.Y = MainForm.convertMouseToBoardPositionY(_partRect.Y)
         End If
 
         c(0).X = lx - Frmmain.connectingCrosses / 2
@@ -358,8 +358,8 @@ Partial Public Class PlotWindow
 
         If part.offsetNodePositionFlag2 = True Then
             e.Graphics.DrawLine(x2Colour, c(0), c(1))
-            rectP.SegmentA.pointB.X = convertMouseToBoardPositionX(lx)
-            rectP.SegmentA.pointB.Y = convertMouseToBoardPositionY(ly)
+            rectP.SegmentA.pointB.X = MainForm.convertMouseToBoardPositionX(lx)
+            rectP.SegmentA.pointB.Y = MainForm.convertMouseToBoardPositionY(ly)
         End If
 
         c(0).Y = ly + cross
@@ -393,8 +393,8 @@ Partial Public Class PlotWindow
 
         If part.offsetNodePositionFlag3 = True Then
             e.Graphics.DrawLine(x3Colour, c(0), c(1))
-            rectP.SegmentB.pointA.X = convertMouseToBoardPositionX(_partRect.X)
-            rectP.SegmentB.pointA.Y = convertMouseToBoardPositionY(ly)
+            rectP.SegmentB.pointA.X = MainForm.convertMouseToBoardPositionX(_partRect.X)
+            rectP.SegmentB.pointA.Y = MainForm.convertMouseToBoardPositionY(ly)
         End If
 
         c(0).X = _partRect.X + cross
@@ -417,8 +417,8 @@ Partial Public Class PlotWindow
 
         If part.offsetNodePositionFlag4 = True Then
             e.Graphics.DrawLine(x4Colour, c(0), c(1))
-            rectP.SegmentB.pointB.X = convertMouseToBoardPositionX(lx)
-            rectP.SegmentB.pointB.Y = convertMouseToBoardPositionY(ly)
+            rectP.SegmentB.pointB.X = MainForm.convertMouseToBoardPositionX(lx)
+            rectP.SegmentB.pointB.Y = MainForm.convertMouseToBoardPositionY(ly)
         End If
 
         c(0).Y = ly + cross
@@ -428,47 +428,47 @@ Partial Public Class PlotWindow
             e.Graphics.DrawLine(x4Colour, c(0), c(1))
         End If
 
-        drawImage.position.X = part.positionX
-        drawImage.position.Y = part.positionY
-        drawImage.rectangle1 = _partRect
-        drawImage.fillFlag = fillFlag
-        drawImage.colour = partColour
-        drawImage.brush = s
-        drawImage.nodePosition1 = rectP.SegmentA.pointA
-        drawImage.nodePosition2 = rectP.SegmentA.pointB
-        drawImage.nodePosition3 = rectP.SegmentB.pointA
-        drawImage.nodePosition4 = rectP.SegmentB.pointB
-        drawImage.nodeColour1 = x1Colour
-        drawImage.nodeColour2 = x2Colour
-        drawImage.nodeColour3 = x3Colour
-        drawImage.nodeColour4 = x4Colour
+        MainForm.drawImage.position.X = part.positionX
+        MainForm.drawImage.position.Y = part.positionY
+        MainForm.drawImage.rectangle1 = _partRect
+        MainForm.drawImage.fillFlag = fillFlag
+        MainForm.drawImage.colour = partColour
+        MainForm.drawImage.brush = s
+        MainForm.drawImage.nodePosition1 = rectP.SegmentA.pointA
+        MainForm.drawImage.nodePosition2 = rectP.SegmentA.pointB
+        MainForm.drawImage.nodePosition3 = rectP.SegmentB.pointA
+        MainForm.drawImage.nodePosition4 = rectP.SegmentB.pointB
+        MainForm.drawImage.nodeColour1 = x1Colour
+        MainForm.drawImage.nodeColour2 = x2Colour
+        MainForm.drawImage.nodeColour3 = x3Colour
+        MainForm.drawImage.nodeColour4 = x4Colour
         ' Takes the start of node 4's last stroke, not the label point p.
-        drawImage.stringPosition1.X = c(0).X
-        drawImage.stringPosition1.Y = c(0).Y
+        MainForm.drawImage.stringPosition1.X = c(0).X
+        MainForm.drawImage.stringPosition1.Y = c(0).Y
 
-        drawImage.drawString = part.partTypeNumber
-        drawImage.stringColour = Brushes.White
+        MainForm.drawImage.drawString = part.partTypeNumber
+        MainForm.drawImage.stringColour = Brushes.White
 
-        part.positionX = drawImage.position.X
-        part.positionY = drawImage.position.Y
-        part.nodePosition1 = drawImage.nodePosition1
-        part.nodePosition2 = drawImage.nodePosition2
-        part.nodePosition3 = drawImage.nodePosition3
-        part.nodePosition4 = drawImage.nodePosition4
+        part.positionX = MainForm.drawImage.position.X
+        part.positionY = MainForm.drawImage.position.Y
+        part.nodePosition1 = MainForm.drawImage.nodePosition1
+        part.nodePosition2 = MainForm.drawImage.nodePosition2
+        part.nodePosition3 = MainForm.drawImage.nodePosition3
+        part.nodePosition4 = MainForm.drawImage.nodePosition4
 
-        part.drawPosition1 = drawImage.rectangle1
+        part.drawPosition1 = MainForm.drawImage.rectangle1
         ' rectangle2 and stringPosition2 are not set in this method, so the part receives whatever
         ' drawImage already held.
-        part.drawPosition2 = drawImage.rectangle2
-        part.drawFillFlag = drawImage.fillFlag
-        part.drawColour = drawImage.colour
-        part.drawStringBrush = drawImage.brush
-        part.drawStringPosition1 = drawImage.stringPosition1
-        part.drawStringPosition2 = drawImage.stringPosition2
-        part.drawString = drawImage.drawString
+        part.drawPosition2 = MainForm.drawImage.rectangle2
+        part.drawFillFlag = MainForm.drawImage.fillFlag
+        part.drawColour = MainForm.drawImage.colour
+        part.drawStringBrush = MainForm.drawImage.brush
+        part.drawStringPosition1 = MainForm.drawImage.stringPosition1
+        part.drawStringPosition2 = MainForm.drawImage.stringPosition2
+        part.drawString = MainForm.drawImage.drawString
         ' Assigned a second time, so the stored string brush is the white string colour rather
         ' than s.
-        part.drawStringBrush = drawImage.stringColour
+        part.drawStringBrush = MainForm.drawImage.stringColour
 
         Return rectP
     End Function

@@ -23,7 +23,7 @@ Partial Public Class PlotWindow
         Dim xOffset, yOffset, xOffset2, yOffset2, xPos, yPos As Single
         Dim img As Bitmap
 
-        img = Global.Support.AppAccessors.Forms2.MainForm.openImageUp
+        img = Global.PartLayout.AppAccessors.Forms2.MainForm.openImageUp
 
         Dim boardScale As Single = Frmmain.partScale / 10
 
@@ -31,25 +31,25 @@ Partial Public Class PlotWindow
         ' openImageUp with all offsets at 0.
         Select Case part.rotation
             Case 1
-                img = Global.Support.AppAccessors.Forms2.MainForm.openImageUp
+                img = Global.PartLayout.AppAccessors.Forms2.MainForm.openImageUp
                 xOffset = -8
                 yOffset = -16
                 xOffset2 = 8
                 yOffset2 = 0
             Case 3
-                img = Global.Support.AppAccessors.Forms2.MainForm.openImageRight
+                img = Global.PartLayout.AppAccessors.Forms2.MainForm.openImageRight
                 xOffset = 0
                 yOffset = -8
                 xOffset2 = 16
                 yOffset2 = 8
             Case 5
-                img = Global.Support.AppAccessors.Forms2.MainForm.openImageDown
+                img = Global.PartLayout.AppAccessors.Forms2.MainForm.openImageDown
                 xOffset = -8
                 yOffset = 0
                 xOffset2 = 8
                 yOffset2 = 16
             Case 7
-                img = Global.Support.AppAccessors.Forms2.MainForm.openImageLeft
+                img = Global.PartLayout.AppAccessors.Forms2.MainForm.openImageLeft
                 xOffset = -16
                 yOffset = -8
                 xOffset2 = 0
@@ -64,8 +64,8 @@ Partial Public Class PlotWindow
             yPos = convertBoardToMouseY(part.nodePosition1.Y)
             ' The stored position is the node moved by the offset in zoomed pixels. For example,
             ' rotation 3 with zoom 2 puts it 32 pixels right of and 16 below the node.
-            part.positionX = Global.Support.AppAccessors.Forms2.MainForm.convertMouseToBoardPositionX(xPos + (xOffset2 * Frmmain.LayoutBoxMain.zoom))
-            part.positionY = Global.Support.AppAccessors.Forms2.MainForm.convertMouseToBoardPositionY(yPos + (yOffset2 * Frmmain.LayoutBoxMain.zoom))
+            part.positionX = Global.PartLayout.AppAccessors.Forms2.MainForm.convertMouseToBoardPositionX(xPos + (xOffset2 * Frmmain.LayoutBoxMain.zoom))
+            part.positionY = Global.PartLayout.AppAccessors.Forms2.MainForm.convertMouseToBoardPositionY(yPos + (yOffset2 * Frmmain.LayoutBoxMain.zoom))
         ElseIf Frmmain.boardClickWindowflag = False Then
             ' Reverses the offset added at 67 and 75, scaled by the clipboard-to-board width
             ' ratio. With equal widths the ratio is 1. A zero board width makes this Single
@@ -75,8 +75,8 @@ Partial Public Class PlotWindow
         Else
             xPos = convertBoardToMouseX(Frmmain.nodePositionPoint.X)
             yPos = convertBoardToMouseY(Frmmain.nodePositionPoint.Y)
-            part.positionX = Global.Support.AppAccessors.Forms2.MainForm.convertMouseToBoardPositionX(xPos + (xOffset2 * Frmmain.LayoutBoxMain.zoom))
-            part.positionY = Global.Support.AppAccessors.Forms2.MainForm.convertMouseToBoardPositionY(yPos + (yOffset2 * Frmmain.LayoutBoxMain.zoom))
+            part.positionX = Global.PartLayout.AppAccessors.Forms2.MainForm.convertMouseToBoardPositionX(xPos + (xOffset2 * Frmmain.LayoutBoxMain.zoom))
+            part.positionY = Global.PartLayout.AppAccessors.Forms2.MainForm.convertMouseToBoardPositionY(yPos + (yOffset2 * Frmmain.LayoutBoxMain.zoom))
         End If
 
         'part has position drawn
@@ -175,8 +175,8 @@ Partial Public Class PlotWindow
         End If
 
         If part.offsetNodePositionFlag1 Then
-            p.pointA.X = Global.Support.AppAccessors.Forms2.MainForm.convertMouseToBoardPositionX(xModPos)
-            p.pointA.Y = Global.Support.AppAccessors.Forms2.MainForm.convertMouseToBoardPositionY(yModPos)
+            p.pointA.X = Global.PartLayout.AppAccessors.Forms2.MainForm.convertMouseToBoardPositionX(xModPos)
+            p.pointA.Y = Global.PartLayout.AppAccessors.Forms2.MainForm.convertMouseToBoardPositionY(yModPos)
             ' Two diagonals through the node make the X. With connectingCrosses 10 it is 10 by 10
             ' pixels.
             nodePos1.X = (xModPos - crossSize)
@@ -208,13 +208,13 @@ Partial Public Class PlotWindow
 
         ' Mirrors the part just drawn into MainForm.drawImage. xOffset and yOffset are stored as
         ' in the table, not multiplied by zoom.
-        Global.Support.AppAccessors.Forms2.MainForm.drawImage.position.X = part.positionX
-        Global.Support.AppAccessors.Forms2.MainForm.drawImage.position.Y = part.positionY
-        Global.Support.AppAccessors.Forms2.MainForm.drawImage.nodePosition1 = p.pointA
-        Global.Support.AppAccessors.Forms2.MainForm.drawImage.nodeColour1 = x1Colour
-        Global.Support.AppAccessors.Forms2.MainForm.drawImage.image = img
-        Global.Support.AppAccessors.Forms2.MainForm.drawImage.xOffset = xOffset
-        Global.Support.AppAccessors.Forms2.MainForm.drawImage.yOffset = yOffset
+        Global.PartLayout.AppAccessors.Forms2.MainForm.drawImage.position.X = part.positionX
+        Global.PartLayout.AppAccessors.Forms2.MainForm.drawImage.position.Y = part.positionY
+        Global.PartLayout.AppAccessors.Forms2.MainForm.drawImage.nodePosition1 = p.pointA
+        Global.PartLayout.AppAccessors.Forms2.MainForm.drawImage.nodeColour1 = x1Colour
+        Global.PartLayout.AppAccessors.Forms2.MainForm.drawImage.image = img
+        Global.PartLayout.AppAccessors.Forms2.MainForm.drawImage.xOffset = xOffset
+        Global.PartLayout.AppAccessors.Forms2.MainForm.drawImage.yOffset = yOffset
 
 
         ' The node is kept in board coordinates so the paste branch can rebuild the position from
@@ -230,12 +230,12 @@ Partial Public Class PlotWindow
     ''' </summary>
     Public Sub saveCursorPosition(ByRef cursorPos(,) As Single, ByVal nodePos As Frmmain.dPoints, ByVal whichPlace As String)
         Select Case whichPlace
-            Case Global.Support.ResourceStrings.GetString(76959)
+            Case Global.PartLayout.ResourceStrings.GetString(76959)
                 cursorPos(0, 0) = nodePos.pointA.X
                 cursorPos(0, 1) = nodePos.pointA.Y
                 cursorPos(1, 0) = nodePos.pointB.X
                 cursorPos(1, 1) = nodePos.pointB.Y
-            Case Global.Support.ResourceStrings.GetString(65391)
+            Case Global.PartLayout.ResourceStrings.GetString(65391)
                 cursorPos(2, 0) = nodePos.pointA.X
                 cursorPos(2, 1) = nodePos.pointA.Y
                 cursorPos(3, 0) = nodePos.pointB.X

@@ -16,7 +16,7 @@ Public Class QFactorForm1
         If Q > 0 Then
             Frmmain.QFactor = Q
             ' Redraws the chart so it uses the new Q at once.
-            PlotWindow.SmithPictureBox.Refresh()
+            MainForm.SmithPictureBox.Refresh()
             Me.Close()
         Else
             Beep()

@@ -77,6 +77,8 @@ Public Class RadialStubClass
     Public pointArray(14) As PointF
     Public copperPourPointArray(14) As PointF
     Public RadialStubArrayList As New ArrayList
+    ' port array list contains the Sparameter port numbers
+    Public portArray As New ArrayList
 
     Default Public Property matrixNodes(ByVal n As Integer) As Integer
         Get
@@ -464,7 +466,7 @@ Public Class RadialStubClass
             pointA = copperMousePosArray(0)
             firstPoint = pointA
 
-            For r = 1 To 14
+            For r As Integer = 1 To 14
                 pointB = copperMousePosArray(r)
                 DrawLine(pointA, pointB, dummyPartsGrid, sizeOfx, sizeOfY, dx, dy, layerNumber)
                 pointA = pointB
@@ -516,7 +518,7 @@ Public Class RadialStubClass
             pointA = mousePosArray(0)
             firstPoint = pointA
 
-            For r = 1 To 14
+            For r As Integer = 1 To 14
                 pointB = mousePosArray(r)
                 DrawLine(pointA, pointB, dummyPartsGrid, sizeOfx, sizeOfY, dx, dy, layerNumber)
                 pointA = pointB

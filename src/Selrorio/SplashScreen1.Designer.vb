@@ -66,7 +66,7 @@ Partial NotInheritable Class SplashScreen1
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(8.0!, 16.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.BackgroundImage = Global.My.Resources.Resources.SelrorioLogoThisOne
+        Me.BackgroundImage = Global.PartLayout.ImageResources.SelrorioLogoThisOne
         Me.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
         Me.ClientSize = New System.Drawing.Size(496, 489)
         Me.ControlBox = False

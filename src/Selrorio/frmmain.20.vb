@@ -51,7 +51,33 @@ Partial Public Class Frmmain
     Enum DrawTypeEnum
         circle
         rectangle
+        square
     End Enum
+    ''' <summary>
+    ''' The node of a part (1 to 4) that nodeData.currentpartNode names.
+    ''' </summary>
+    Enum partNode
+        one = 1
+        two = 2
+        three = 3
+        four = 4
+    End Enum
+    ''' <summary>
+    ''' SaveSubcircuit marks a connected node of a part inside a device-saved subcircuit with -2.
+    ''' </summary>
+    Enum nodeNumberEnum
+        subcircuitSymbol = -2
+    End Enum
+    ''' <summary>
+    ''' The cursor mode in which the part on the cursor follows the mouse over the board.
+    ''' </summary>
+    Public Enum CursorModeEnum
+        Board = cursorType.CursorOn
+    End Enum
+    ''' <summary>
+    ''' While cursorMode has this value the node positions of the part on the cursor are recorded.
+    ''' </summary>
+    Public Const modeCursor As cursorType = cursorType.CursorOn
     Enum PadClassDrawTypeEnum
         circle
         rectangle

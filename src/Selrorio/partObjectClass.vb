@@ -16,6 +16,10 @@ Public Class partObjectClass
     Public multipleDevice As New MultipleDeviceClass
     Public copperPour As New CopperPourClass
     Public offsetCopperPour As New CopperPourClass
+    ''' <summary>
+    ''' The font the part classes draw their text in.
+    ''' </summary>
+    Public Shared partFontName As String = "Verdana"
 
 
     ''' <summary>

@@ -48,12 +48,12 @@ Partial Public Class partsForm
                     ''''''microstripline parameters''''''
                     ''''''''''''''''''''''''''''''''''''
 
-                    Frmmain.microCoupled.Zo = BoardOperations.ParseFloatOrZero(ImpedanceTextBox.Text)
-                    Frmmain.microCoupled.Er = BoardOperations.ParseFloatOrZero(ErTextBox.Text)
+                    Frmmain.microCoupled.CharacteristicImpedance = BoardOperations.ParseFloatOrZero(ImpedanceTextBox.Text)
+                    Frmmain.microCoupled.RelativePermittivity = BoardOperations.ParseFloatOrZero(ErTextBox.Text)
                     Frmmain.microCoupled.frequency = BoardOperations.ParseFloatOrZero(DesignFrequencyTextBox.Text) * Frmmain.frequencyRange
                     Frmmain.microCoupled.theta = BoardOperations.ParseFloatOrZero(AngleTextBox.Text)
-                    Frmmain.microCoupled.d = BoardOperations.ParseFloatOrZero(hTextBox.Text) / 1000
-                    Frmmain.microCoupled.t = BoardOperations.ParseFloatOrZero(ThicknessTextBox.Text) / 1000
+                    Frmmain.microCoupled.SubstrateHeight = BoardOperations.ParseFloatOrZero(hTextBox.Text) / 1000
+                    Frmmain.microCoupled.Thickness = BoardOperations.ParseFloatOrZero(ThicknessTextBox.Text) / 1000
 
                     ' An empty or exactly "0" coupling field means the entered Zoe and Zoo are
                     ' used and coupling is set to 0. This only happens when at least one of the
@@ -62,8 +62,8 @@ Partial Public Class partsForm
                     If CouplingTextBox.Text = "" Or CouplingTextBox.Text = "0" Then
                         If Not (ErevenTextBox.Text = "" And EroddTextBox.Text = "") Then
 
-                            Frmmain.microCoupled.Zoe = BoardOperations.ParseFloatOrZero(ZoeTextBox.Text)
-                            Frmmain.microCoupled.Zoo = BoardOperations.ParseFloatOrZero(ZooTextBox.Text)
+                            Frmmain.microCoupled.EvenImpedance = BoardOperations.ParseFloatOrZero(ZoeTextBox.Text)
+                            Frmmain.microCoupled.OddImpedance = BoardOperations.ParseFloatOrZero(ZooTextBox.Text)
 
                             Frmmain.microCoupled.coupling = 0
                         End If
@@ -83,8 +83,8 @@ Partial Public Class partsForm
                     EreffTextBox.Text = Frmmain.microCoupled.Ereff
                     ErevenTextBox.Text = Frmmain.microCoupled.EreffEven
                     EroddTextBox.Text = Frmmain.microCoupled.EreffOdd
-                    ZoeTextBox.Text = Frmmain.microCoupled.Zoe
-                    ZooTextBox.Text = Frmmain.microCoupled.Zoo
+                    ZoeTextBox.Text = Frmmain.microCoupled.EvenImpedance
+                    ZooTextBox.Text = Frmmain.microCoupled.OddImpedance
                     ' Coupling is written back so a later synthesis with a nonzero value takes the
                     ' coupling branch instead of Zoe and Zoo.
                     CouplingTextBox.Text = Frmmain.microCoupled.coupling
@@ -94,10 +94,10 @@ Partial Public Class partsForm
                     ' Frequency is passed as typed here and for the radial stub, without the
                     ' frequencyRange factor the line cases apply.
                     Frmmain.currentpartObject.vias.frequency = BoardOperations.ParseFloatOrZero(DesignFrequencyTextBox.Text)
-                    Frmmain.currentpartObject.vias.Er = BoardOperations.ParseFloatOrZero(ErTextBox.Text)
-                    Frmmain.currentpartObject.vias.d = BoardOperations.ParseFloatOrZero(hTextBox.Text) / 1000 ' h
-                    Frmmain.currentpartObject.vias.Zl = BoardOperations.ParseFloatOrZero(ImpedanceTextBox.Text)
-                    Frmmain.currentpartObject.vias.t = BoardOperations.ParseFloatOrZero(ThicknessTextBox.Text) / 1000 ' t
+                    Frmmain.currentpartObject.vias.RelativePermittivity = BoardOperations.ParseFloatOrZero(ErTextBox.Text)
+                    Frmmain.currentpartObject.vias.SubstrateHeight = BoardOperations.ParseFloatOrZero(hTextBox.Text) / 1000 ' h
+                    Frmmain.currentpartObject.vias.LoadImpedance = BoardOperations.ParseFloatOrZero(ImpedanceTextBox.Text)
+                    Frmmain.currentpartObject.vias.Thickness = BoardOperations.ParseFloatOrZero(ThicknessTextBox.Text) / 1000 ' t
 
                     Frmmain.currentpartObject.vias.Synthesize()
 
@@ -224,11 +224,11 @@ Partial Public Class partsForm
                     ''''''microstripline coupled parameters''''''
                     '''''''''''''''''
                     '''''''''''''''''
-                    Frmmain.microCoupled.Er = BoardOperations.ParseFloatOrZero(ErTextBox.Text)
+                    Frmmain.microCoupled.RelativePermittivity = BoardOperations.ParseFloatOrZero(ErTextBox.Text)
                     Frmmain.microCoupled.frequency = BoardOperations.ParseFloatOrZero(DesignFrequencyTextBox.Text) * Frmmain.frequencyRange
                     Frmmain.microCoupled.theta = BoardOperations.ParseFloatOrZero(AngleTextBox.Text)
-                    Frmmain.microCoupled.d = BoardOperations.ParseFloatOrZero(hTextBox.Text) / 1000
-                    Frmmain.microCoupled.t = BoardOperations.ParseFloatOrZero(ThicknessTextBox.Text) / 1000
+                    Frmmain.microCoupled.SubstrateHeight = BoardOperations.ParseFloatOrZero(hTextBox.Text) / 1000
+                    Frmmain.microCoupled.Thickness = BoardOperations.ParseFloatOrZero(ThicknessTextBox.Text) / 1000
                     ' Analysis of coupled lines needs separation as well, which synthesis computes
                     ' instead of reading.
                     Frmmain.microCoupled.separation = BoardOperations.ParseFloatOrZero(sTextBox.Text) / 1000
@@ -236,8 +236,8 @@ Partial Public Class partsForm
                     Frmmain.microCoupled.length = BoardOperations.ParseFloatOrZero(LengthTextBox.Text) / 1000
                     Frmmain.microCoupled.Analyse()
                     CouplingTextBox.Text = Frmmain.microCoupled.coupling
-                    ZoeTextBox.Text = Frmmain.microCoupled.Zoe
-                    ZooTextBox.Text = Frmmain.microCoupled.Zoo
+                    ZoeTextBox.Text = Frmmain.microCoupled.EvenImpedance
+                    ZooTextBox.Text = Frmmain.microCoupled.OddImpedance
                     ErevenTextBox.Text = Frmmain.microCoupled.EreffEven
                     EroddTextBox.Text = Frmmain.microCoupled.EreffOdd
                     EreffTextBox.Text = Frmmain.microCoupled.Ereff

@@ -263,14 +263,14 @@ Partial Public Class partsForm
 
                 ' Via values are read from part.vias, and its dimensions are shown times 1000 like
                 ' the other lengths.
-                ErTextBox.Text = CStr(part.vias.Er)
-                hTextBox.Text = CStr(part.vias.d * 1000.0!)
+                ErTextBox.Text = CStr(part.vias.RelativePermittivity)
+                hTextBox.Text = CStr(part.vias.SubstrateHeight * 1000.0!)
                 LengthTextBox.Text = CStr(part.part.length * 1000.0!)
                 WidthTextBox.Text = CStr(part.part.width * 1000.0!)
                 LumpedTextBox.Text = CStr(part.vias.diameter * 1000.0!)
-                ImpedanceTextBox.Text = CStr(part.vias.Zl)
-                ThicknessTextBox.Text = CStr(part.vias.t * 1000.0!)
-                ResistanceTextBox.Text = CStr(part.vias.p)
+                ImpedanceTextBox.Text = CStr(part.vias.LoadImpedance)
+                ThicknessTextBox.Text = CStr(part.vias.Thickness * 1000.0!)
+                ResistanceTextBox.Text = CStr(part.vias.Resistivity)
                 DesignFrequencyTextBox.Text = CStr(part.part.designFrequency / Frmmain.frequencyRange)
 
             Case Frmmain.Wiree

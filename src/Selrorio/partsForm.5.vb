@@ -154,9 +154,9 @@ Partial Public Class partsForm
                 Case 2
                     FillInBlanksOfCurrentpart(partTempForm)
                     partTempForm.part.partTypeNumber = pNumber
-                    partTempForm.part.zoe = My.Forms.MainForm.microCoupled.Zoe
-                    partTempForm.part.zoo = My.Forms.MainForm.microCoupled.Zoo
-                    partTempForm.part.Zo = My.Forms.MainForm.microCoupled.Zo
+                    partTempForm.part.zoe = My.Forms.MainForm.microCoupled.EvenImpedance
+                    partTempForm.part.zoo = My.Forms.MainForm.microCoupled.OddImpedance
+                    partTempForm.part.Zo = My.Forms.MainForm.microCoupled.CharacteristicImpedance
                     partTempForm.part.coupling = My.Forms.MainForm.microCoupled.coupling
                     partTempForm.part.width = BoardOperations.ParseFloatOrZero(WidthTextBox.Text) / 1000
                     partTempForm.part.length = BoardOperations.ParseFloatOrZero(LengthTextBox.Text) / 1000
@@ -458,22 +458,22 @@ Partial Public Class partsForm
                     partTempForm.part.partType = Frmmain.Radial_Stubb
                     partTempForm.part.rotation = 1
                     partTempForm.radialStub.theta = BoardOperations.ParseFloatOrZero(AngleTextBox.Text)
-                    partTempForm.radialStub.Ri = BoardOperations.ParseFloatOrZero(LumpedTextBox.Text)
+                    partTempForm.radialStub.InnerRadius = BoardOperations.ParseFloatOrZero(LumpedTextBox.Text)
                     partTempForm.radialStub.frequency = BoardOperations.ParseFloatOrZero(DesignFrequencyTextBox.Text)
-                    partTempForm.radialStub.Er = BoardOperations.ParseFloatOrZero(ErTextBox.Text)
-                    partTempForm.radialStub.d = BoardOperations.ParseFloatOrZero(hTextBox.Text) / 1000
+                    partTempForm.radialStub.RelativePermittivity = BoardOperations.ParseFloatOrZero(ErTextBox.Text)
+                    partTempForm.radialStub.Distance = BoardOperations.ParseFloatOrZero(hTextBox.Text) / 1000
                     partTempForm.part.length = BoardOperations.ParseFloatOrZero(LengthTextBox.Text) / 1000
                     ' LumpedTextBox supplies both Ri and the initial stub width.
                     partTempForm.radialStub.width = BoardOperations.ParseFloatOrZero(LumpedTextBox.Text)
                     partTempForm.radialStub.designFrequency = BoardOperations.ParseFloatOrZero(DesignFrequencyTextBox.Text) * Frmmain.frequencyRange
-                    partTempForm.radialStub.Zo = BoardOperations.ParseFloatOrZero(CharacteristicImpedanceTextBox.Text)
+                    partTempForm.radialStub.CharacteristicImpedance = BoardOperations.ParseFloatOrZero(CharacteristicImpedanceTextBox.Text)
                     partTempForm.part.designFrequency = BoardOperations.ParseFloatOrZero(DesignFrequencyTextBox.Text) * Frmmain.frequencyRange
                     ' Synthesize must run after all radialStub inputs are set. The part width and
                     ' the Ro shown in the label are read from its results.
                     partTempForm.radialStub.Synthesize()
                     partTempForm.part.width = partTempForm.radialStub.width * 1000
                     partTempForm.part.orientationVertical = True
-                    circuitString = CStr(pNumber) & ResourceStrings.GetString(74418) & CStr(partTempForm.radialStub.frequency) & ResourceStrings.GetString(74445) & CStr(partTempForm.radialStub.theta) & ResourceStrings.GetString(74456) & CStr(CInt(partTempForm.radialStub.Ri * 100) / 100) & ResourceStrings.GetString(74481) & CStr(CInt(partTempForm.radialStub.Ro * 100) / 100) & ResourceStrings.GetString(14931)
+                    circuitString = CStr(pNumber) & ResourceStrings.GetString(74418) & CStr(partTempForm.radialStub.frequency) & ResourceStrings.GetString(74445) & CStr(partTempForm.radialStub.theta) & ResourceStrings.GetString(74456) & CStr(CInt(partTempForm.radialStub.InnerRadius * 100) / 100) & ResourceStrings.GetString(74481) & CStr(CInt(partTempForm.radialStub.OuterRadius * 100) / 100) & ResourceStrings.GetString(14931)
                 Case 9
                     FillInBlanksOfCurrentpart(partTempForm)
                     partTempForm.part.partTypeNumber = pNumber
@@ -481,18 +481,18 @@ Partial Public Class partsForm
                     partTempForm.part.partType = Frmmain.Viass
                     partTempForm.part.rotation = 1
                     partTempForm.part.orientationVertical = True
-                    partTempForm.vias.Er = BoardOperations.ParseFloatOrZero(ErTextBox.Text)
-                    partTempForm.vias.d = BoardOperations.ParseFloatOrZero(hTextBox.Text) / 1000
+                    partTempForm.vias.RelativePermittivity = BoardOperations.ParseFloatOrZero(ErTextBox.Text)
+                    partTempForm.vias.SubstrateHeight = BoardOperations.ParseFloatOrZero(hTextBox.Text) / 1000
 
                     partTempForm.part.length = BoardOperations.ParseFloatOrZero(LengthTextBox.Text) / 1000
                     partTempForm.part.width = BoardOperations.ParseFloatOrZero(WidthTextBox.Text) / 1000
                     partTempForm.vias.diameter = BoardOperations.ParseFloatOrZero(LumpedTextBox.Text) / 1000
-                    partTempForm.vias.Zl = BoardOperations.ParseFloatOrZero(ImpedanceTextBox.Text)
-                    partTempForm.vias.Zo = BoardOperations.ParseFloatOrZero(CharacteristicImpedanceTextBox.Text)
+                    partTempForm.vias.LoadImpedance = BoardOperations.ParseFloatOrZero(ImpedanceTextBox.Text)
+                    partTempForm.vias.CharacteristicImpedance = BoardOperations.ParseFloatOrZero(CharacteristicImpedanceTextBox.Text)
                     ' For vias, DeviceTextBox holds t and ResistanceTextBox holds p. The text
                     ' boxes are shared between part types.
-                    partTempForm.vias.t = BoardOperations.ParseFloatOrZero(DeviceTextBox.Text) / 1000
-                    partTempForm.vias.p = BoardOperations.ParseFloatOrZero(ResistanceTextBox.Text)
+                    partTempForm.vias.Thickness = BoardOperations.ParseFloatOrZero(DeviceTextBox.Text) / 1000
+                    partTempForm.vias.Resistivity = BoardOperations.ParseFloatOrZero(ResistanceTextBox.Text)
                     partTempForm.part.designFrequency = BoardOperations.ParseFloatOrZero(DesignFrequencyTextBox.Text) * Frmmain.frequencyRange
                     ' Synthesize runs only after Er, d, diameter, Zl, Zo, t and p have all been
                     ' set.
