@@ -248,6 +248,81 @@ Partial Public Class Frmmain
     Public Sub New()
         InitializeComponent()
     End Sub
+
+    ''' <summary>
+    ''' Start-up: the settings file in the user's folder is read where it exists, the drawing,
+    ''' board, substrate and FDTD values get their defaults, and BootUp prepares the empty board.
+    ''' Nothing else sets these before a project is opened or a dialog is used.
+    ''' </summary>
+    Private Sub Frmmain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        Try
+            ' Drawing: board, copper, selection and node crosses; outlines on the other layer are black.
+            boardBrush = New SolidBrush(Color.DarkGreen)
+            copperPen = New Pen(Color.BlanchedAlmond)
+            selectedPen = New Pen(Color.Red)
+            partOutLineColour = New Pen(Color.Black)
+            connectingCrossesInactive = New Pen(Color.Gray)
+            connectingCrossesActive = New Pen(Color.Green)
+            connectingCrosses = 10
+            copperPourGap = 2
+            alignmentLinesOffset = 1
+            ' A 25 mm board, as SetUpLayOutScreen scales it, with 10 mm of air above it for FDTD.
+            circuitBoardWidth = 25
+            circuitBoardHeight = 25
+            FDTDzHeight = 10
+            ' Substrate: FR4 (Er 4.4, loss tangent 0.02 at 1 GHz), 1.6 mm thick, 35 um copper, 50 ohm.
+            Permittivity = 4.4
+            boardThickness = 1.6
+            copperThickness = 0.035
+            CharacteristicImpedance = 50
+            lossTangent = 0.02
+            lossTangentFrequency = 1000000000
+            componentSweepfreq = 1000000000
+            impedance = 50
+            angle = 60
+            coupling = -15
+            ' FDTD: 0.5 mm cells, PML 8 and margins and borders of 10 cells, ports 10 cells long.
+            fdtdXpoints = 50
+            fdtdYpoints = 50
+            fdtdZpoints = 20
+            steps = 1000
+            FDTDPMLNo = 8
+            PML_Depth = 8
+            borderX = 10
+            borderY = 10
+            borderZ = 10
+            FDTDmarginX = 10
+            FDTDmarginY = 10
+            FDTDmarginZ = 10
+            courantFactor = 0.9
+            portLength = 10
+            wireHeight = 1
+            displayTimeSteps = 10
+            noOfAngles = 360
+
+            setUpPath = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Selrorio") & Path.DirectorySeparatorChar
+            setUpFile = "settings.txt"
+            Directory.CreateDirectory(setUpPath)
+            If File.Exists(setUpPath & setUpFile) Then
+                GerberWriter.LoadSettings(setUpPath, setUpFile)
+            End If
+
+            LoadGerberCharacterCounts()
+            BootUp(False)
+            Redim_Farfield(FDTDNoOfPoints, noOfAngles, 2)
+        Catch ex As Exception
+            ChartUtilities.ShowErrorMessage("Frmmain Load", ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Escape stops a running FDTD simulation (FDTDClass.run) and a paste that waits for a repaint.
+    ''' </summary>
+    Private Sub Frmmain_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
+        If e.KeyCode = Keys.Escape Then
+            escapeKeyPressedFlag = True
+        End If
+    End Sub
     '---------------------------------------------------------------------------------------------------------------------------------------
 #End Region
 

@@ -98,6 +98,8 @@ Partial Public Class Frmmain
             FDTDNoOfPoints = CInt(NoOfPoints) 'This is a varible which will vary with changes in the time-step.
             loadedFlag = True
             NoOfPointsTextBox.Text = CStr(NoOfPoints)
+            StartFrequencyTextBox.Text = CStr(startFrequency)
+            StopFrequencyTextBox.Text = CStr(stopFrequency)
             FDTDModeFlag = False
             FDTDToolStripMenuItem2.Checked = FDTDModeFlag
 
