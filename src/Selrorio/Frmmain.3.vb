@@ -305,6 +305,9 @@ Partial Public Class Frmmain
             Directory.CreateDirectory(setUpPath)
             If File.Exists(setUpPath & setUpFile) Then
                 GerberWriter.LoadSettings(setUpPath, setUpFile)
+                ' Windows keeps a form at least its MinimumSize; Mono does not, and a smaller size read
+                ' from the file leaves a window it cannot paint.
+                Size = New Size(Math.Max(Width, MinimumSize.Width), Math.Max(Height, MinimumSize.Height))
             End If
 
             LoadGerberCharacterCounts()
