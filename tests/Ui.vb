@@ -17,6 +17,9 @@ Friend Module Ui
 
     Private Sub EnsureStarted()
         If marshal IsNot Nothing Then Return
+        ' The program keeps its settings file under the user's application-data folder; the tests
+        ' use a folder of their own.
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", IO.Path.Combine(IO.Path.GetTempPath(), "selrorio-tests-" & Guid.NewGuid().ToString("N")))
         Dim t As New Thread(Sub()
                                 marshal = New Control()
                                 marshal.CreateControl()
