@@ -582,7 +582,7 @@ Partial Public Class Frmmain
                         ' "m" also ends the scan. partTypeNo is re-read from the leading
                         ' characters on every step, so it ends up as the number in front of the
                         ' part name.
-                        While Mid(listBoxString, x, 1) <> "M" Or x > listBoxString.Length
+                        While Mid(listBoxString, x, 1) <> "M" And x <= listBoxString.Length
                             x = x + 1
                             partTypeNo = CInt(Strings.Left(listBoxString, x))
                         End While
@@ -596,7 +596,7 @@ Partial Public Class Frmmain
                         x = 1
                         ' This is the same scan as above on the same string, so partTypeNo gets
                         ' the same value.
-                        While Mid(listBoxString, x, 1) <> "M" Or x > listBoxString.Length
+                        While Mid(listBoxString, x, 1) <> "M" And x <= listBoxString.Length
                             x = x + 1
                             partTypeNo = CInt(Strings.Left(listBoxString, x))
                         End While
