@@ -1,0 +1,55 @@
+Imports System.Reflection
+Imports PartLayout
+Imports Selrorio
+
+''' <summary>Builds a board the way a user does: Parts window, library list, clicks on the board. Call inside Ui.Run.</summary>
+Friend Module BoardSteps
+    ''' <summary>Opens the Parts window (toolbar), selects part type <paramref name="partType"/> (JOBS.md §J order), lets <paramref name="fill"/> fill its boxes, presses Add; returns the new line's index in the main partsListBox.</summary>
+    Friend Function AddPart(ByVal partType As Integer, Optional ByVal fill As Action(Of partsForm) = Nothing) As Integer
+        Dim main = AppAccessors.Forms.MainForm
+        main.NewpartToolStripButton.PerformClick()
+        Dim parts = main.partsFrm
+        parts.partsSelectListBox.SelectedIndex = partType
+        If fill IsNot Nothing Then fill(parts)
+        parts.AddButton.PerformClick()
+        Return main.partsListBox.Items.Count - 1
+    End Function
+
+    ''' <summary>Adds a microstrip line synthesized for <paramref name="ohms"/> at <paramref name="designFrequency"/> (in the main window's unit, GHz at start).</summary>
+    Friend Function AddMicrostrip(Optional ByVal ohms As Single = 50, Optional ByVal designFrequency As Single = 1) As Integer
+        Return AddPart(1, Sub(p)
+                              p.ImpedanceTextBox.Text = CStr(ohms)
+                              p.DesignFrequencyTextBox.Text = CStr(designFrequency)
+                              p.SynthesizeButton.PerformClick()
+                          End Sub)
+    End Function
+
+    ''' <summary>Adds a port with number <paramref name="portNumber"/>.</summary>
+    Friend Function AddPort(ByVal portNumber As Integer) As Integer
+        Return AddPart(5, Sub(p) p.PortNumberTextBox.Text = CStr(portNumber))
+    End Function
+
+    ''' <summary>Selects library line <paramref name="line"/> in the main window (part on the cursor) and left-clicks the board at (<paramref name="xMm"/>, <paramref name="yMm"/>) mm from its top-left corner.</summary>
+    Friend Sub Place(ByVal line As Integer, ByVal xMm As Single, ByVal yMm As Single)
+        Dim main = AppAccessors.Forms.MainForm
+        main.partsListBox.SelectedIndex = line
+        Dim x = CInt(Frmmain.LayoutBoxMain.convertBoardToMouseX(xMm * 10))
+        Dim y = CInt(Frmmain.LayoutBoxMain.convertBoardToMouseY(yMm * 10))
+        Dim box = main.PictureBox1
+        Dim args As New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)
+        Raise(box, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, x, y, 0))
+        Raise(box, "OnMouseDown", args)
+        Raise(box, "OnMouseClick", args)
+        Raise(box, "OnMouseUp", args)
+    End Sub
+
+    ''' <summary>Starts a new board (File>New) without the save question.</summary>
+    Friend Sub NewBoard()
+        Frmmain.savedFlag = True
+        AppAccessors.Forms.MainForm.NewToolStripMenuItem.PerformClick()
+    End Sub
+
+    Private Sub Raise(ByVal c As Control, ByVal name As String, ByVal e As EventArgs)
+        c.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, New Object() {e})
+    End Sub
+End Module
