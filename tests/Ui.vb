@@ -99,6 +99,9 @@ Friend Module Ui
 
     Friend Function AllTexts(ByVal c As Control) As List(Of String)
         Dim texts As New List(Of String) From {c.Text}
+        ' Mono's MessageBox draws its message itself and keeps it in a private field.
+        Dim message = c.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        If message IsNot Nothing Then texts.Add(CStr(message.GetValue(c)))
         For Each child As Control In c.Controls
             texts.AddRange(AllTexts(child))
         Next
