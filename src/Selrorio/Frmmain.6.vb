@@ -146,6 +146,12 @@ Partial Public Class Frmmain
                                 ' clicks never change copperPour.mode.
                                 If copperPour.boxIndex <> -1 And viasMultipleFlag = False Then
 
+                                    ' The window shows and saves back the box that was hit, so its
+                                    ' first and third corners are handed on to it.
+                                    Dim hitBox As PointF() = If(copperPour.copperColourDrawFlag = CopperPourClass.copperColourDrawFlagEnum.BoardPour, copperPour.boardArrayList(copperPour.boxIndex), copperPour.copperArrayList(copperPour.boxIndex))
+                                    copperPour.firstMousePos = hitBox(0)
+                                    copperPour.secondMousePos = hitBox(2)
+
                                     'Open Rectangle Position Window for precision placement of Copper Pour.
                                     If IsNothing(RectanglePositionForm) OrElse RectanglePositionForm.IsDisposed Then 'open the form if it hasnt been opened before, or if the user had closed it.
                                         RectanglePositionForm = New RectanglePositionForm
