@@ -45,6 +45,7 @@ Friend Module BoardSteps
 
     ''' <summary>Starts a new board (File>New) without the save question.</summary>
     Friend Sub NewBoard()
+        AppAccessors.Forms.MainForm.Show()
         Frmmain.savedFlag = True
         AppAccessors.Forms.MainForm.NewToolStripMenuItem.PerformClick()
     End Sub

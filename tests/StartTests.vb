@@ -24,7 +24,7 @@ Public Class StartTests
     Public Sub LoadGivesTheDefaultsAndDrawsTheEmptyBoard()
         Ui.Run(Sub()
                    Dim main = AppAccessors.Forms.MainForm
-                   main.Show()
+                   BoardSteps.NewBoard()
                    main.PictureBox1.Refresh()
                End Sub)
         Assert.Empty(Ui.Boxes)

@@ -33,14 +33,6 @@ Friend Module WindowsSteps
         ClickBoard(board.Right + 20, board.Bottom + 20)
     End Sub
 
-    ''' <summary>A fresh empty board (File>New with nothing to save).</summary>
-    Friend Sub NewBoard()
-        Dim main = AppAccessors.Forms.MainForm
-        main.Show()
-        Frmmain.savedFlag = True
-        main.NewToolStripMenuItem.PerformClick()
-    End Sub
-
     ''' <summary>The message of a Mono message box, which draws it rather than showing it in a control.</summary>
     Friend Function MessageText(ByVal box As Form) As String
         Dim field = box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
