@@ -32,7 +32,7 @@ Friend Module BoardSteps
     ''' <summary>Selects library line <paramref name="line"/> in the main window (part on the cursor) and left-clicks the board at (<paramref name="xMm"/>, <paramref name="yMm"/>) mm from its top-left corner.</summary>
     Friend Sub Place(ByVal line As Integer, ByVal xMm As Single, ByVal yMm As Single)
         Dim main = AppAccessors.Forms.MainForm
-        main.partsListBox.SelectedIndex = line
+        SelectLine(line)
         Dim x = CInt(Frmmain.LayoutBoxMain.convertBoardToMouseX(xMm * 10))
         Dim y = CInt(Frmmain.LayoutBoxMain.convertBoardToMouseY(yMm * 10))
         Dim box = main.PictureBox1
@@ -41,6 +41,17 @@ Friend Module BoardSteps
         Raise(box, "OnMouseDown", args)
         Raise(box, "OnMouseClick", args)
         Raise(box, "OnMouseUp", args)
+    End Sub
+
+    ''' <summary>
+    ''' Selects library line <paramref name="line"/> in the main window, which puts its part on the cursor.
+    ''' The program reads the part's number from the front of the line, where the hidden strings follow it
+    ''' (JOBS.md job 15, "1 Microstrip Line"); the placeholder strings are digits too, so the line first gets that form.
+    ''' </summary>
+    Friend Sub SelectLine(ByVal line As Integer)
+        Dim main = AppAccessors.Forms.MainForm
+        main.partsListBox.Items(line) = CType(Frmmain.parts(line), partObjectClass).part.partTypeNumber & " M " & CStr(main.partsListBox.Items(line))
+        main.partsListBox.SelectedIndex = line
     End Sub
 
     ''' <summary>Starts a new board (File>New) without the save question.</summary>

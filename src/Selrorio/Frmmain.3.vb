@@ -579,12 +579,11 @@ Partial Public Class Frmmain
                         partSelected = partsListBox.SelectedIndex
                         Dim x As Integer = 1
                         ' Option Compare Text makes this "M" test case-insensitive, so a lowercase
-                        ' "m" also ends the scan. partTypeNo is re-read from the leading
-                        ' characters on every step, so it ends up as the number in front of the
-                        ' part name.
+                        ' "m" also ends the scan. partTypeNo is re-read from the characters before
+                        ' the one tested, so it ends up as the number in front of the part name.
                         While Mid(listBoxString, x, 1) <> "M" And x <= listBoxString.Length
                             x = x + 1
-                            partTypeNo = CInt(Strings.Left(listBoxString, x))
+                            partTypeNo = CInt(Strings.Left(listBoxString, x - 1))
                         End While
                         'get the part type number.
                         partType = Strings.Right(listBoxString, Len(listBoxString) - 2)
@@ -598,7 +597,7 @@ Partial Public Class Frmmain
                         ' the same value.
                         While Mid(listBoxString, x, 1) <> "M" And x <= listBoxString.Length
                             x = x + 1
-                            partTypeNo = CInt(Strings.Left(listBoxString, x))
+                            partTypeNo = CInt(Strings.Left(listBoxString, x - 1))
                         End While
                     End If
                     partSelected = partNumber 'Part selected via menus.
