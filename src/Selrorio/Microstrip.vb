@@ -432,7 +432,7 @@ Public Class Microstrip
                     Else
                         tadd = 1.25 / Math.PI * t / d * (1 + Math.Log(2 * d / t))
                     End If
-                    w = w - tadd * d / 1000
+                    w = w - tadd * d
                 End If
 
                 WdNormalisedTemp = w / d
