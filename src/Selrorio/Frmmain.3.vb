@@ -280,7 +280,7 @@ Partial Public Class Frmmain
             componentSweepfreq = 1000000000
             impedance = 50
             angle = 60
-            coupling = -15
+            coupling = 15
             ' FDTD: 0.5 mm cells, PML 8 and margins and borders of 10 cells, ports 10 cells long.
             fdtdXpoints = 50
             fdtdYpoints = 50

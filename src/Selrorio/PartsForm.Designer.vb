@@ -391,7 +391,7 @@ Partial Class partsForm
         Me.CouplingTextBox.Name = "CouplingTextBox"
         Me.CouplingTextBox.Size = New System.Drawing.Size(132, 22)
         Me.CouplingTextBox.TabIndex = 8
-        Me.CouplingTextBox.Text = "-15"
+        Me.CouplingTextBox.Text = "15"
         Me.CouplingTextBox.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'FrequencyLabel
