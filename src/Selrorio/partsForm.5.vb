@@ -514,7 +514,8 @@ Partial Public Class partsForm
                 Case 10
 
 
-                    If Not doLumped(LumpedTextBox.Text, True) Then
+                    result2 = doLumped(LumpedTextBox.Text, True)
+                    If Not result2 Then
                         FillInBlanksOfCurrentpart(partTempForm)
                         BoardOperations.SetLumpedDimensions(CStr(LumpedComboBox.SelectedItem), BoardOperations.ParseFloatOrZero(WidthTextBox.Text), BoardOperations.ParseFloatOrZero(LengthTextBox.Text), BoardOperations.ParseFloatOrZero(Width2TextBox.Text))
                         partTempForm.part.footPrint = Frmmain.lumped.footPrint
