@@ -298,7 +298,7 @@ Partial Public Class partsForm
                         ' position, or 0 when none exists. Example: a 20-character path with the
                         ' separator at 12 gives the last 8 characters as the file name and the
                         ' first 12 as the location.
-                        While ii > 0 And Mid(AppAccessors.Forms.MainForm.fileLocation, ii, 1) <> ResourceStrings.GetString(30409)
+                        While ii > 0 AndAlso Mid(AppAccessors.Forms.MainForm.fileLocation, ii, 1) <> ResourceStrings.GetString(30409)
                             ii = ii - 1
 
                         End While
