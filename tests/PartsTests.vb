@@ -44,6 +44,7 @@ Public Class PartsTests
                        Frmmain.boardThickness = 0.8
                        opener.PerformClick()
                    End Sub)
+            Assert.Empty(Ui.Boxes)
             Ui.Run(Sub()
                        Assert.True(Parts.Visible)
                        Assert.Equal({"4.4", "0.8", "50", "0.035", "1"}, {Parts.ErTextBox.Text, Parts.hTextBox.Text, Parts.CharacteristicImpedanceTextBox.Text, Parts.ThicknessTextBox.Text, Parts.SimulationFrequencyTextBox.Text})
@@ -247,6 +248,31 @@ Public Class PartsTests
                        Parts.SimulationFrequencyTextBox.Text = "1"
                    End Sub)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Job 117: closing the window writes the global boxes back; the loss tangent reads "value,
+    ''' separator, frequency, unit", and a frequency with no unit (the placeholder units never match)
+    ''' is taken in hertz instead of ending in an error.
+    ''' </summary>
+    <Fact>
+    Public Sub ClosingWritesTheGlobalBoxesAndTheLossTangent()
+        Ui.Run(Sub()
+                   Parts.CouplingTextBox.Text = "12"
+                   Parts.AngleTextBox.Text = "45"
+                   Parts.LossTangentTextBox.Text = "0.01" & ResourceStrings.GetString(55979) & "3"
+                   Parts.Close()
+               End Sub)
+        Assert.Empty(Ui.Boxes)
+        ' One character of the separator is skipped, so the placeholder's other four digits lead the number.
+        Ui.Run(Sub() Assert.Equal({12.0F, 45.0F, 0.01F, 59793.0F, 1.0F}, {Frmmain.coupling, Frmmain.angle, Frmmain.lossTangent, Frmmain.lossTangentFrequency, Frmmain.lossTangentMultiplier}))
+        Ui.Run(Sub()
+                   Frmmain.coupling = 15
+                   Frmmain.angle = 60
+                   Frmmain.lossTangent = 0.02
+                   Frmmain.lossTangentFrequency = 1000000000
+                   Frmmain.lossTangentMultiplier = 1000000000
+               End Sub)
     End Sub
 
     ''' <summary>Job 52: toolbar, Run and Window menu each show the Properties window; Cancel closes it.</summary>

@@ -34,8 +34,9 @@ Namespace PartLayout
                 ' The unit search runs on an upper-case copy, so a unit matches in any case
                 ' provided the resource text is upper case.
                 dstring = compString.ToUpper
-                ' This multiplier stays when no unit matches.
+                ' This multiplier stays when no unit matches, and the number then runs to the end.
                 frequencyRange = 1
+                index2 = dstring.Length
                 ' The first match wins, checked in the order 1e3, 1e6, 1e9, 1e12.
                 If dstring.Contains(ResourceStrings.GetString(53802)) Then
                     frequencyRange = 1000
@@ -54,7 +55,6 @@ Namespace PartLayout
                     textFrequencyUnits = ResourceStrings.GetString(55989)
                     index2 = dstring.IndexOf(ResourceStrings.GetString(55982))
                 End If
-                ' With no unit match, index2 stays 0 and dstring becomes empty.
                 dstring = Strings.Left(dstring, index2)
                 ' This takes the characters after the separator up to the unit. Example: a
                 ' separator at index 3 and a unit at index 8 (both 0-based) leave indexes 4 to 7,

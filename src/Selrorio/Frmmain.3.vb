@@ -280,6 +280,7 @@ Partial Public Class Frmmain
             componentSweepfreq = 1000000000
             impedance = 50
             angle = 60
+            lumpedFootPrint = "50ohm"
             coupling = 15
             ' FDTD: 0.5 mm cells, PML 8 and margins and borders of 10 cells, ports 10 cells long.
             fdtdXpoints = 50
