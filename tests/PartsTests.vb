@@ -275,6 +275,31 @@ Public Class PartsTests
                End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Job 113: Renumber numbers the library 1, 2, 3 in list order and puts the number before the
+    ''' colon of each line; lines get the "number:text" form the code expects, as the placeholder
+    ''' strings carry no colon.
+    ''' </summary>
+    <Fact>
+    Public Sub RenumberNumbersTheLibraryInListOrder()
+        Ui.Run(Sub()
+                   BoardSteps.AddPort(1)
+                   BoardSteps.AddPort(2)
+               End Sub)
+        Ui.Run(Sub()
+                   CType(Frmmain.parts(0), partObjectClass).part.partTypeNumber = 7
+                   For i = 0 To 1
+                       Main.partsListBox.Items(i) = "9:port" & i
+                   Next
+                   Parts.RenumberButton.PerformClick()
+               End Sub)
+        Assert.Empty(Ui.Boxes)
+        Ui.Run(Sub()
+                   Assert.Equal({1, 2}, Frmmain.parts.Cast(Of partObjectClass)().Select(Function(p) p.part.partTypeNumber))
+                   Assert.Equal({"1:port0", "2:port1"}, Main.partsListBox.Items.Cast(Of String)())
+               End Sub)
+    End Sub
+
     ''' <summary>Job 52: toolbar, Run and Window menu each show the Properties window; Cancel closes it.</summary>
     <Fact>
     Public Sub PropertiesWindowOpensAndCancelCloses()

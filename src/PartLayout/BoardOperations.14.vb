@@ -295,7 +295,7 @@ Partial Module BoardOperations
             boardComponents1(partNumberCount) = partObject
             partTypeLine = AppAccessors.Forms.MainForm.partsListBox.Items(partNumberCount)
             CheckPartTypeNumber = InStr(partTypeLine, ":", CompareMethod.Text)
-            Dim listPartTypeNumber As Integer = CInt(Strings.Left(partTypeLine, CheckPartTypeNumber))
+            Dim listPartTypeNumber As Integer = CInt(Strings.Left(partTypeLine, CheckPartTypeNumber - 1))
             ' Keeps the text after the first colon and puts the new number in front, so
             ' "3:Resistor" at index 0 becomes "1:Resistor".
             partTypeLine = Strings.Right(partTypeLine, Len(partTypeLine) - CheckPartTypeNumber)
