@@ -402,7 +402,7 @@ Module FootprintTools
                 writer.WriteLine(tempTreeView.Item(index).Level)
                 writer.WriteLine(tempTreeView.Item(index).Index)
 
-                writer.WriteLine(tempTreeView.Item(index).Name)
+                writer.WriteLine(tempTreeView.Item(index).Text)
                 SaveTreeDetailed(writer, tempTree)
             Else
                 writer.WriteLine("File") 'Type of noder file
