@@ -73,6 +73,7 @@ Partial Public Class FootPrintForm
             zoom = 1
             _lastNodeNumber = 0
             _historyIndex = -1
+            _historyList.Clear()
 
             ' This must follow the footScale assignment. With footScale = 100, both coordinates
             ' are 300 / 100 = 3.
