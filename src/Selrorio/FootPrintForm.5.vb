@@ -79,13 +79,14 @@ Partial Public Class FootPrintForm
                 ' _previousY holds the list index set by the last left-click selection. It must
                 ' still name that pad; a removal at a lower index since then makes it name a
                 ' different one.
-                _clipBoardPad = CType(partObj.multipleDevice.padArray.padArrayList.Item(_previousY), PadClass)
-                _clipBoardPad.portNamePos.X = _clipBoardPad.portNamePos.X / footScale / zoom - Frmmain.origin.X
-                _clipBoardPad.portNamePos.Y = (PictureBox1.Height - _clipBoardPad.portNamePos.Y) / footScale / zoom - Frmmain.origin.Y
-                _clipBoardPad.portName = _clipBoardPad.portName
+                pad = CType(partObj.multipleDevice.padArray.padArrayList.Item(_previousY), PadClass)
+                ' The label position painted at the cursor is in pixels on the clipboard copy.
+                pad.portNamePos.X = _clipBoardPad.portNamePos.X / footScale / zoom - Frmmain.origin.X
+                pad.portNamePos.Y = (PictureBox1.Height - _clipBoardPad.portNamePos.Y) / footScale / zoom - Frmmain.origin.Y
+                pad.portName = _clipBoardPad.portName
                 partObj.multipleDevice.padArray.origin.X = Frmmain.origin.X
                 partObj.multipleDevice.padArray.origin.Y = Frmmain.origin.Y
-                partObj.multipleDevice.padArray.padArrayList.Item(_previousY) = CType(_clipBoardPad, PadClass)
+                partObj.multipleDevice.padArray.padArrayList.Item(_previousY) = CType(pad, PadClass)
             Else
                 gotoSub = False '6.left mouse button clicked but not on a onnection point
                 If e.Button = Windows.Forms.MouseButtons.Left And _cursorMode = Frmmain.cursorEnum.[On] Then
