@@ -146,7 +146,9 @@ Partial Public Class FootPrintForm
             If IsNothing(mPadArrayList) Then
                 mPadArrayList.Dispose()
             End If
-            TreeView1.Nodes.Remove(TreeView1.SelectedNode)
+            ' The node removes itself from whichever level holds it; under Mono the top-level
+            ' collection removes only its own nodes.
+            TreeView1.SelectedNode.Remove()
         Catch ex As Exception
             ChartUtilities.ShowErrorMessage("RemoveButton_Click", ex)
         End Try
