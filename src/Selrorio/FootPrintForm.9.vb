@@ -332,9 +332,9 @@ Namespace Selrorio
                     Dim i1 As Integer = Frmmain.footPrintName.Length
                     ' Scans back to the last backslash; i1 ends at its 1-based position. Example:
                     ' "C:\dev\a.s2p" is 12 long with its last backslash at 7, giving "a.s2p" and
-                    ' "C:\dev\" with the trailing backslash. And evaluates both sides, so a name
-                    ' without a backslash calls Mid with start 0, which throws into the Catch.
-                    Do While i1 > 0 And Mid(Frmmain.footPrintName, i1, 1) <> "\"
+                    ' "C:\dev\" with the trailing backslash. A name without a backslash is kept whole
+                    ' with an empty location.
+                    Do While i1 > 0 AndAlso Mid(Frmmain.footPrintName, i1, 1) <> "\"
                         i1 = i1 - 1
                     Loop
                     DeviceParametersTextBox.Text = Strings.Right(Frmmain.footPrintName, Frmmain.footPrintName.Length - i1)
@@ -370,18 +370,18 @@ Namespace Selrorio
 
         Private Sub NextDeviceClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeviceUpButton.Click
             Try
-                Dim tmpDevice As partObjectClass = Nothing
+                Dim tmpDevice As DeviceClass = Nothing
 
                 currentDeviceNumber = currentDeviceNumber + 1
-                ' The limit is partArray.Count, not deviceArray.Count. With an empty partArray the
-                ' number becomes 0 and no lookup is made.
-                If (currentDeviceNumber > partObj.multipleDevice.partArray.Count) Then
-                    currentDeviceNumber = partObj.multipleDevice.partArray.Count
+                ' Stops at the last device. With no devices the number becomes 0 and no lookup is
+                ' made.
+                If (currentDeviceNumber > partObj.multipleDevice.deviceArray.Count) Then
+                    currentDeviceNumber = partObj.multipleDevice.deviceArray.Count
                 End If
                 DeviceNumberTextBox.Text = CStr(currentDeviceNumber)
-                If (partObj.multipleDevice.partArray.Count <> 0) Then
-                    tmpDevice = partObj.multipleDevice.partArray(currentDeviceNumber - 1)
-                    DeviceParametersTextBox.Text = tmpDevice.part.fileName
+                If (partObj.multipleDevice.deviceArray.Count <> 0) Then
+                    tmpDevice = partObj.multipleDevice.deviceArray(currentDeviceNumber - 1)
+                    DeviceParametersTextBox.Text = tmpDevice.name
                 End If
             Catch ex As Exception
                 ChartUtilities.ShowErrorMessage("DeviceUpButtonclick_Error", ex)
@@ -391,19 +391,18 @@ Namespace Selrorio
         Private Sub PreviousDeviceClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeviceDownButton.Click
             Try
 
-                Dim tmpDevice As partObjectClass
+                Dim tmpDevice As DeviceClass
 
                 If (currentDeviceNumber <> 0) Then
                     currentDeviceNumber = currentDeviceNumber - 1
-                    ' Stops at 1, so pressing at device 1 keeps it shown. partArray is read
-                    ' without a count check; an exception lands in the Catch.
+                    ' Stops at 1, so pressing at device 1 keeps it shown.
                     If (currentDeviceNumber < 1) Then
                         currentDeviceNumber = 1
                     End If
                     DeviceNumberTextBox.Text = CStr(currentDeviceNumber)
 
-                    tmpDevice = partObj.multipleDevice.partArray(currentDeviceNumber - 1)
-                    DeviceParametersTextBox.Text = tmpDevice.part.fileName
+                    tmpDevice = partObj.multipleDevice.deviceArray(currentDeviceNumber - 1)
+                    DeviceParametersTextBox.Text = tmpDevice.name
                 End If
             Catch ex As Exception
                 ChartUtilities.ShowErrorMessage("DeviceDownButtonclick_Error", ex)
