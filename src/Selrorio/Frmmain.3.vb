@@ -256,9 +256,10 @@ Partial Public Class Frmmain
     ''' </summary>
     Private Sub Frmmain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
-            ' Drawing: board, copper, selection and node crosses; outlines on the other layer are black.
-            boardBrush = New SolidBrush(Color.DarkGreen)
-            copperPen = New Pen(Color.BlanchedAlmond)
+            ' Drawing: the board in the footprint editor's canvas colour (BlanchedAlmond, which also
+            ' hides crosses), copper, selection and node crosses; outlines on the other layer are black.
+            boardBrush = New SolidBrush(Color.BlanchedAlmond)
+            copperPen = New Pen(Color.Goldenrod)
             selectedPen = New Pen(Color.Red)
             partOutLineColour = New Pen(Color.Black)
             connectingCrossesInactive = New Pen(Color.Gray)
