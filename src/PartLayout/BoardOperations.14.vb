@@ -92,7 +92,9 @@ Partial Module BoardOperations
                 If (partObject.part.portNumber(portCount) = portNoDeleted) And (portNoDeleted <> 0) And (partObject.part.partType = Frmmain.Portt) Then
                     ChartUtilities.ShowMessage(undoRedoText)
                     delete_port = True
-                    Exit Do
+                    ' The board is repainted while the message shows, and painting writes the parts
+                    ' back into the list, so the scan ends here rather than step on.
+                    Exit For
                 End If
                 portCount += 1
             Loop While portCount <= 4
