@@ -339,8 +339,10 @@ Partial Module BoardOperations
         vias_separation_string = InputBox("Enter separation between two vias", Frmmain.Viass, Frmmain.viasSeparation.X & "," & Frmmain.viasSeparation.Y, location1.X, location1.Y)
         ' A cancelled or empty entry leaves the separation unchanged.
         If Not vias_separation_string = "" Then
-            complexNumber = AppAccessors.Forms.MainForm.AmpFrm.GetMagAngFromString(vias_separation_string)
-            ' The real part of the parsed value becomes X and the imaginary part becomes Y.
+            complexNumber = AppAccessors.Forms.MainForm.AmpFrm.GetMagAngFromString(Replace(vias_separation_string, ",", Chr(176)))
+            ' The answer comes in the "X,Y" form the question shows and the parser splits at a
+            ' degree sign, so the comma is read as one. The real part of the parsed value becomes
+            ' X and the imaginary part becomes Y.
             Frmmain.viasSeparation.X = complexNumber.re
             Frmmain.viasSeparation.Y = complexNumber.im
         End If
