@@ -272,18 +272,12 @@ Partial Public Class PlotWindow
 
         Next
 
-        ' Vias are mirrored in both the top and bottom pour lists on every call, whichever pour is
-        ' passed in.
-        For I = 0 To copperPourTop.viasArraylist.Count - 1
-            boardComponent = DirectCast(copperPourTop.viasArraylist(I), partObjectClass)
+        ' The vias of the pour passed in are mirrored with it. A layer switch passes each pour
+        ' once, so every via is mirrored once.
+        For I = 0 To copperPour.viasArraylist.Count - 1
+            boardComponent = DirectCast(copperPour.viasArraylist(I), partObjectClass)
             boardComponent.part.positionX = (circuitBoardWidth - boardComponent.part.positionX / 10) * 10
-            copperPourTop.viasArraylist(I) = boardComponent
-        Next
-
-        For I = 0 To copperPourBottom.viasArraylist.Count - 1
-            boardComponent = DirectCast(copperPourBottom.viasArraylist(I), partObjectClass)
-            boardComponent.part.positionX = (circuitBoardWidth - boardComponent.part.positionX / 10) * 10
-            copperPourBottom.viasArraylist(I) = boardComponent
+            copperPour.viasArraylist(I) = boardComponent
         Next
 
     End Sub
