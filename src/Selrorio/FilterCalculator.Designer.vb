@@ -286,7 +286,7 @@ Partial Class FilterCalculator
         'TransmissionLineComboBox
         '
         Me.TransmissionLineComboBox.FormattingEnabled = True
-        Me.TransmissionLineComboBox.Items.AddRange(New Object() {"Microstrip line", "Lumped", "Co-planar Waveguide"})
+        Me.TransmissionLineComboBox.Items.AddRange(New Object() {"Microstrip line", "Lumped  ", "Co-planar Waveguide"})
         Me.TransmissionLineComboBox.Location = New System.Drawing.Point(13, 70)
         Me.TransmissionLineComboBox.Margin = New System.Windows.Forms.Padding(4)
         Me.TransmissionLineComboBox.Name = "TransmissionLineComboBox"
