@@ -634,7 +634,7 @@ Public Class CartesianPlot
     ''' call, so PlotAxis must run first on the same size and data. Rows 0 To noOfPoints are read,
     ''' so sParameters needs noOfPoints + 1 rows.
     ''' </summary>
-    Public Sub PlotTheSParameters(ByRef e As System.Windows.Forms.PaintEventArgs, ByRef SParametersData As SParameterDataClass, ByVal whichPoint1 As Integer, ByVal whichPoint2 As Integer, ByRef b As Brush)
+    Public Sub PlotTheSParameters(ByRef e As System.Windows.Forms.PaintEventArgs, ByRef SParametersData As SParameterDataClass, ByVal whichPoint1 As Integer, ByVal whichPoint2 As Integer, ByVal b As Brush)
         Dim x1 As Single
         Dim y1 As Single
         Dim x_Graph1 As Single
