@@ -200,7 +200,8 @@ Partial Module BoardOperations
 
     ''' <summary>
     ''' Takes the last "j", or the last "i" if there is none, as the end of the number, then splits
-    ''' at the last "-". Example: "50-25j" gives re 50, im -25; "-25j" gives re 0, im -25. Text with
+    ''' at the last "+", or the last "-" if there is none. Example: "50-25j" gives re 50, im -25;
+    ''' "50 + 25i" gives re 50, im 25; "-25j" gives re 0, im -25. Text with
     ''' neither letter gives 0 + 0j.
     ''' </summary>
     Public Function ParseComplexNumber(ByVal text As String) As ComplexNumbersModule.ComplexNumber
@@ -219,12 +220,12 @@ Partial Module BoardOperations
             End If
             ' The found letter and everything after it are cut off before the sign is searched.
             value = Strings.Left(value, location - 1)
-            If InStrRev(value, "+-") = 0 And InStrRev(value, "-") = 0 Then
+            If InStrRev(value, "+") = 0 And InStrRev(value, "-") = 0 Then
                 complexImpedance.re = 0.0
                 complexImpedance.im = 0.0
 
             Else
-                location = InStrRev(value, "+-")
+                location = InStrRev(value, "+")
                 If location = 0 Then
                     location = InStrRev(value, "-")
                 End If
