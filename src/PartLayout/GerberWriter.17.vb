@@ -22,7 +22,7 @@ Module GerberWriter
         ' Reused for both conversions; re and im are both set before each call, so nothing carries
         ' over from the previous term.
         Dim c As ComplexNumbersModule.ComplexNumber
-        For nSparamsIndex = 0 To s
+        For nSparamsIndex = 0 To sParameterData.noOfPoints
             ' Column order is (0,0), (0,1), (0,2), (1,0), (2,0), (2,1), (2,2), (2,3), then (3,0)
             ' to (3,3); anything reading the file depends on this order.
             s1 = CStr(sParameterData.sParameters(nSparamsIndex, 0, 0).frequency)
