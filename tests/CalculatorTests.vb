@@ -42,6 +42,11 @@ Public Class CalculatorTests
         Assert.True(Ui.Boxes.Count = 0 OrElse info.StartsWith("5623474862"), info)
     End Sub
 
+    ''' <summary>No modal box opened in the last step; the main window's info box tells the last error.</summary>
+    Private Shared Sub NoBoxes()
+        Assert.True(Ui.Boxes.Count = 0, String.Join(" // ", Ui.Boxes) & " " & Ui.Read(Function() Main.InfoTextBox.Text))
+    End Sub
+
     Private Shared Sub Start()
         Main.Show()
         Main.InfoTextBox.Text = ""
@@ -74,7 +79,7 @@ Public Class CalculatorTests
                    f.CCancelButton.PerformClick()
                    Assert.True(f.IsDisposed OrElse Not f.Visible)
                End Sub)
-        Assert.Empty(Ui.Boxes)
+        NoBoxes()
     End Sub
 #End Region
 
@@ -107,7 +112,7 @@ Public Class CalculatorTests
                    Near(dl * 1000, CDbl(p.dLTextBox.Text), 0.01)
                    Near(y0, CDbl(p.y0TextBox.Text))
                End Sub)
-        Assert.Empty(Ui.Boxes)
+        NoBoxes()
         ' An inset feed is four pads: two halves of the body beyond y0 and the two side strips.
         Ui.Run(Sub() Main.PatchAntennaForm.SendButton.PerformClick())
         OnlyPartsWindowLoadBox()
@@ -153,7 +158,7 @@ Public Class CalculatorTests
                    Near(radiusMm, CDbl(p.WidthTextBox.Text))
                    Assert.Equal("", p.EreffTextBox.Text)
                End Sub)
-        Assert.Empty(Ui.Boxes)
+        NoBoxes()
         Ui.Run(Sub() Main.PatchAntennaForm.SendButton.PerformClick())
         OnlyPartsWindowLoadBox()
         Ui.Run(Sub()
@@ -207,7 +212,7 @@ Public Class CalculatorTests
                    Next
                    b.Close()
                End Sub)
-        Assert.Empty(Ui.Boxes)
+        NoBoxes()
     End Sub
 
     <Fact>
@@ -338,7 +343,7 @@ Public Class CalculatorTests
                    Near(second, shown(1))
                    f.Close()
                End Sub)
-        Assert.Empty(Ui.Boxes)
+        NoBoxes()
     End Sub
 
     ''' <summary>
@@ -382,7 +387,7 @@ Public Class CalculatorTests
                    Assert.Equal(3, f.RichTextBox1.Text.Split({vbLf, vbCr}, StringSplitOptions.RemoveEmptyEntries).Length)
                    f.Close()
                End Sub)
-        Assert.Empty(Ui.Boxes)
+        NoBoxes()
     End Sub
 
     ''' <summary>
@@ -432,6 +437,249 @@ Public Class CalculatorTests
                    f.TransmissionLineComboBox.SelectedIndex = 0
                    f.Close()
                End Sub)
+    End Sub
+#End Region
+#Region "Amplifier calculator"
+    ''' <summary>
+    ''' Makes a two-port device with points at 1 and 2 GHz the amplifier's current part. The
+    ''' program's own parser reads the file the test writes (frequencies, ports, points); the
+    ''' S-parameter columns it cannot take from the file while their names are hidden strings
+    ''' (ChartUtilities.ParseSParameterLine compares with ResourceStrings.GetString(2992) etc.),
+    ''' and the Parts window cannot hand the file on while the path separator is one
+    ''' (partsForm.7:300), so the values chosen here are put where ConvertSParameters puts RI data.
+    ''' 1 GHz: S11 0.5, S21 2, S12 0.05, S22 0.4; 2 GHz: S11 0.3 + 0.4j, S21 2j, S12 0.05, S22 0.4.
+    ''' </summary>
+    Private Shared Sub MakeDeviceCurrent()
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "calc-tests")
+        IO.Directory.CreateDirectory(dir)
+        IO.File.WriteAllText(IO.Path.Combine(dir, "amp.tdp"), "! GHZ S RI R 50" & vbCrLf & "# FREQ S(1,1) S(2,1) S(1,2) S(2,2)" & vbCrLf &
+                             "1.0 0.5 0 2.0 0 0.05 0 0.4 0" & vbCrLf & "2.0 0.3 0.4 0 2 0.05 0 0.4 0" & vbCrLf)
+        Dim device As New DeviceClass(10, 10)
+        BoardOperations.ParseDeviceFile("amp.tdp", dir & IO.Path.DirectorySeparatorChar, device, 1)
+        Assert.Equal(1, device.noOfPoints)
+        Assert.Equal(2000000000.0F, device.sParameters(1, 0).frequency)
+        Dim s = {{0.5, 0, 0.05, 0, 2.0, 0, 0.4, 0}, {0.3, 0.4, 0.05, 0, 0, 2, 0.4, 0}}
+        For i = 0 To 1
+            For column = 1 To 4
+                device.sParameters(i, column).real = s(i, 2 * column - 2)
+                device.sParameters(i, column).imaginary = s(i, 2 * column - 1)
+            Next
+        Next
+        Dim part As New partObjectClass
+        part.part.partType = Frmmain.Devicee
+        part.part.fileName = "amp.tdp"
+        part.multipleDevice.deviceArray.Add(device)
+        Frmmain.currentpartObject = part
+    End Sub
+
+    Private Shared Sub Mouse(ByVal c As Control, ByVal name As String, ByVal x As Integer, ByVal y As Integer, ByVal button As MouseButtons, Optional ByVal clicks As Integer = 1)
+        GetType(Control).GetMethod(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {New MouseEventArgs(button, clicks, x, y, 0)})
+    End Sub
+
+    ''' <summary>Opens the amplifier window on the device, calculates the range and puts the plot cursor on.</summary>
+    Private Shared Function OpenAmplifierOnDevice() As AmplifierForm
+        Start()
+        MakeDeviceCurrent()
+        Main.AmplifierCalaculatorToolStripMenuItem.PerformClick()
+        Dim a = Main.AmpFrm
+        a.DeviceNumberTextBox.Text = "1"
+        a.CalculateRangeButton.PerformClick()
+        a.CalculatePointButton.PerformClick()
+        Mouse(a.PictureBox1, "OnMouseClick", 5, 5, MouseButtons.Left)
+        Mouse(a.PictureBox1, "OnMouseMove", 0, 5, MouseButtons.None)
+        Return a
+    End Function
+
+    Private Shared Sub CloseAmplifier()
+        Main.AmpFrm.Close()
+        Frmmain.currentpartObject = New partObjectClass
+    End Sub
+
+    ''' <summary>
+    ''' Hand calculation at 1 GHz: Delta = S11 S22 - S12 S21 = 0.2 - 0.1 = 0.1;
+    ''' K = (1 - |S11|^2 - |S22|^2 + |Delta|^2) / (2 |S12 S21|) = 0.6 / 0.2 = 3;
+    ''' B1 = 1 + |S11|^2 - |S22|^2 - |Delta|^2 = 1.08, B2 = 0.9, C1 = S11 - Delta S22* = 0.46,
+    ''' C2 = 0.35; MAG = |S21/S12| (K - sqrt(K^2 - 1)) = 6.863 = 8.365 dB;
+    ''' gammaS = (B1 - sqrt(B1^2 - 4|C1|^2)) / 2C1 = 0.559038, gammaL = 0.477592,
+    ''' Zin = 50 (1 + gammaS) / (1 - gammaS) = 176.78 ohm. At 2 GHz: Delta = 0.12 + 0.06j
+    ''' (|Delta| = 0.134), K = 0.608 / 0.2 = 3.04.
+    ''' </summary>
+    <Fact>
+    Public Sub AmplifierCursorAndCalculateShowRollettKAndTheConjugateMatch()
+        Ui.Run(Sub()
+                   Dim a = OpenAmplifierOnDevice()
+                   Assert.Equal("1", a.FrequencyTextBox.Text)
+                   Assert.Equal("0.500000 + 0.000000i", a.S11TextBox.Text)
+                   Assert.Equal("0.100000 + 0.000000i", a.DsTextBox.Text)
+                   Assert.Equal("3", a.KRolletStabilityTextBox.Text)
+                   Assert.Equal("1.08", a.B1TextBox.Text)
+                   Assert.Equal("0.9", a.B2TextBox.Text)
+                   Assert.Equal("0.460000 + 0.000000i", a.C1TextBox.Text)
+                   Assert.Equal("0.350000 + 0.000000i", a.C2TextBox.Text)
+                   Near(10 * Math.Log10(40 * (3 - Math.Sqrt(8))), CDbl(a.MAGTextBox.Text), 0.001)
+                   Assert.Equal("0.559038 + 0.000000i", a.GammaSTextBox.Text)
+                   Assert.Equal("0.477592 + 0.000000i", a.GammaLTextBox.Text)
+                   Near(50 * 1.559038 / 0.440962, CDbl(a.InputImpedanceTextBox.Text.Split(" "c)(0)), 0.0001)
+                   ' The cursor at the right end reads the 2 GHz point.
+                   Mouse(a.PictureBox1, "OnMouseMove", a.PictureBox1.Width - 1, 5, MouseButtons.None)
+                   Assert.Equal("2", a.FrequencyTextBox.Text)
+                   Assert.Equal("0.120000 + 0.060000i", a.DsTextBox.Text)
+                   Assert.Equal("3.04", a.KRolletStabilityTextBox.Text)
+                   Dim gammaS = a.GammaSTextBox.Text
+                   ' Calculate point works from the S-parameters in the boxes, as the cursor left them.
+                   a.DsTextBox.Text = "" : a.KRolletStabilityTextBox.Text = ""
+                   a.CalculatePointButton.PerformClick()
+                   Assert.Equal("0.120000 + 0.060000i", a.DsTextBox.Text)
+                   Assert.Equal("3.04", a.KRolletStabilityTextBox.Text)
+                   Assert.Equal(gammaS, a.GammaSTextBox.Text)
+                   ' Input impedance from the load impedance box: the same load gives the same source.
+                   ' (Lumped matching; with microstrip lines the box shows the conjugate load.)
+                   a.LumpedToolStripMenuItem.PerformClick()
+                   a.CalculatePointButton.PerformClick()
+                   a.GammaSTextBox.Text = ""
+                   a.CalculateInputImpButton.PerformClick()
+                   Assert.Equal(gammaS, a.GammaSTextBox.Text)
+                   a.MicrostripLinesToolStripMenuItem.PerformClick()
+                   ' Conjugate gamma S from gamma L: conj(S11 + S12 S21 gammaL / (1 - S22 gammaL)).
+                   a.GammaSTextBox.Text = ""
+                   a.CalaculateConjGammaSToolStripMenuItem.PerformClick()
+                   Assert.Equal(gammaS, a.GammaSTextBox.Text)
+                   Dim gammaL = a.GammaLTextBox.Text
+                   a.GammaLTextBox.Text = ""
+                   a.CalculateConjGammaLToolStripMenuItem.PerformClick()
+                   Assert.Equal(gammaL, a.GammaLTextBox.Text)
+                   CloseAmplifier()
+               End Sub)
+        NoBoxes()
+    End Sub
+
+    ''' <summary>The View quantities, chart kinds, matching kind, number format and circles.</summary>
+    <Fact>
+    Public Sub AmplifierViewAndSmithOptionsSwitch()
+        Ui.Run(Sub()
+                   Dim a = OpenAmplifierOnDevice()
+                   Dim views = {a.KToolStripMenuItem, a.B1ToolStripMenuItem, a.MAGToolStripMenuItem, a.GammaLToolStripMenuItem, a.GammaSToolStripMenuItem, a.C1ToolStripMenuItem, a.C2ToolStripMenuItem, a.B2ToolStripMenuItem, a.S11ToolStripMenuItem, a.S12ToolStripMenuItem, a.S21ToolStripMenuItem, a.S22ToolStripMenuItem, a.DsToolStripMenuItem}
+                   Dim shown = {AmplifierForm.Display.RollettFactor, AmplifierForm.Display.StabilityB1, AmplifierForm.Display.MAG, AmplifierForm.Display.GammaL, AmplifierForm.Display.GammaS, AmplifierForm.Display.InputStabilityC1, AmplifierForm.Display.OutputStabilityC2, AmplifierForm.Display.StabilityB2, AmplifierForm.Display.S11, AmplifierForm.Display.S12, AmplifierForm.Display.S21, AmplifierForm.Display.S22, AmplifierForm.Display.Determinant}
+                   For i = 0 To views.Length - 1
+                       views(i).PerformClick()
+                       a.PictureBox1.Refresh()
+                       Assert.Equal(shown(i), a.displayData)
+                       Assert.True(views(i).Checked)
+                   Next
+                   ' The Smith and admittance charts are switched on and off independently.
+                   a.AdmittanceChartToolStripMenuItem.PerformClick()
+                   Assert.True(a.admittanceFlag And a.smithFlag)
+                   a.SmithChartToolStripMenuItem1.PerformClick()
+                   Assert.False(a.smithFlag)
+                   a.SmithChartToolStripMenuItem1.PerformClick()
+                   a.AdmittanceChartToolStripMenuItem.PerformClick()
+                   Assert.True(a.smithFlag And Not a.admittanceFlag)
+                   ' Lumped matching shows the impedances as computed; microstrip lines, their conjugates.
+                   a.LumpedToolStripMenuItem.PerformClick()
+                   Assert.True(Frmmain.TRLineFlag)
+                   Mouse(a.PictureBox1, "OnMouseMove", a.PictureBox1.Width - 1, 5, MouseButtons.None)
+                   a.CalculatePointButton.PerformClick()
+                   Dim lumpedZin = a.InputImpedanceTextBox.Text
+                   a.MicrostripLinesToolStripMenuItem.PerformClick()
+                   Assert.False(Frmmain.TRLineFlag)
+                   a.CalculatePointButton.PerformClick()
+                   Assert.Equal(lumpedZin.Replace(" + ", " ? ").Replace(" - ", " + ").Replace(" ? ", " - "), a.InputImpedanceTextBox.Text)
+                   ' Polar shows magnitude and angle: |Delta| = 0.134164 at 26.565 degrees.
+                   a.ViewPolarAngleToolStripMenuItem.PerformClick()
+                   Mouse(a.PictureBox1, "OnMouseMove", a.PictureBox1.Width - 1, 5, MouseButtons.None)
+                   Dim polar = a.DsTextBox.Text.Split(" "c)
+                   Assert.Equal(2, polar.Length)
+                   Near(Math.Sqrt(0.12 ^ 2 + 0.06 ^ 2), CDbl(polar(0)), 0.00001)
+                   Near(Math.Atan2(0.06, 0.12) * 180 / Math.PI, CDbl(polar(1)), 0.00001)
+                   a.ViewRealImaginaryToolStripMenuItem.PerformClick()
+                   Mouse(a.PictureBox1, "OnMouseMove", a.PictureBox1.Width - 1, 5, MouseButtons.None)
+                   Assert.Equal("0.120000 + 0.060000i", a.DsTextBox.Text)
+                   a.SpecificGainButton.PerformClick()
+                   Assert.True(a.specificGainFlag)
+                   a.SpecificGainToolStripMenuItem.PerformClick()
+                   Assert.False(a.specificGainFlag)
+                   a.InputStabilityCircleButton.PerformClick()
+                   a.OutputStabilityCircleButton.PerformClick()
+                   Assert.True(a.inputStabilityCircleFlag And a.outputStabilityCircleFlag)
+                   a.InputStabilityCircleToolStripMenuItem.PerformClick()
+                   a.OutputStabilityCircleToolStripMenuItem.PerformClick()
+                   Assert.False(a.inputStabilityCircleFlag Or a.outputStabilityCircleFlag)
+                   a.CalculateNoiseCircleButton.PerformClick()
+                   Assert.True(Frmmain.NoiseCircleFlag)
+                   a.NoiseCircleToolStripMenuItem.PerformClick()
+                   Assert.False(Frmmain.NoiseCircleFlag)
+                   ' The Smith chart cursor: a click turns it on, a move reads the chart.
+                   Mouse(a.SmithPictureBox, "OnMouseClick", a.SmithPictureBox.Width \ 2, a.SmithPictureBox.Height \ 2, MouseButtons.Left)
+                   Mouse(a.SmithPictureBox, "OnMouseMove", a.SmithPictureBox.Width \ 2 + 10, a.SmithPictureBox.Height \ 2, MouseButtons.None)
+                   a.SmithPictureBox.Refresh()
+                   CloseAmplifier()
+               End Sub)
+        NoBoxes()
+    End Sub
+
+    ''' <summary>
+    ''' Double-clicking Zin, Zout or the specific-gain box adds a matching lumped part to the
+    ''' library; File>Save data as CSV writes every frequency point (frequency, Delta, K, ...).
+    ''' </summary>
+    <Fact>
+    Public Sub AmplifierAddsMatchingPartsAndSavesTheDataAsCsv()
+        Dim csv = IO.Path.Combine(IO.Path.GetTempPath(), "calc-tests", "amp")
+        IO.File.Delete(csv & ".csv")
+        Dim first As Integer
+        Ui.Run(Sub()
+                   Dim a = OpenAmplifierOnDevice()
+                   first = Main.partsListBox.Items.Count
+                   Mouse(a.InputImpedanceTextBox, "OnMouseDoubleClick", 2, 2, MouseButtons.Left, 2)
+                   Mouse(a.OutputImpedanceTextBox, "OnMouseDoubleClick", 2, 2, MouseButtons.Left, 2)
+                   ' The noise circle puts Z NFmin (from S22, 50 (1 + 0.4) / (1 - 0.4) = 116.67 ohm) in the box.
+                   a.CalculateNoiseCircleButton.PerformClick()
+                   Near(50 * 1.4 / 0.6, CDbl(a.SpecificGainTextBox.Text.Split(" "c)(0)), 0.0001)
+                   Mouse(a.SpecificGainTextBox, "OnMouseDoubleClick", 2, 2, MouseButtons.Left, 2)
+                   Dim sent = NewParts(first)
+                   Assert.Equal(3, sent.Count)
+                   Assert.All(sent, Sub(p) Assert.Equal(Frmmain.Lumpedd, p.part.partType))
+                   Assert.All(sent, Sub(p) Near(0.002, p.part.width))
+               End Sub)
+        NoBoxes()
+        Ui.Run(Sub() Main.AmpFrm.SaveDataAsCSVToolStripMenuItem.PerformClick(), answerWith:=SaveAs(csv))
+        Dim rows = IO.File.ReadAllLines(csv & ".csv").Skip(3).Select(Function(r) r.Split(ControlChars.Tab)).ToList()
+        Assert.Equal(2, rows.Count)
+        Assert.Equal({"1E+09", "0.1", "0", "3", "0"}, rows(0).Take(5).ToArray())
+        Assert.Equal("2E+09", rows(1)(0))
+        Near(3.04, CDbl(rows(1)(3)))
+        Ui.Run(Sub() CloseAmplifier())
+    End Sub
+
+    ''' <summary>Answers Mono's save dialog with <paramref name="path"/> once it has settled; other boxes get their first button.</summary>
+    Private Shared Function SaveAs(ByVal path As String) As Action(Of Form)
+        Return Sub(box)
+                   Dim name = Ui.FindAll(Of ComboBox)(box).FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+                   If name Is Nothing Then Ui.PressFirstButton(box) : Return
+                   ' Pressing Save at once can deadlock Mono's file view thumbnail thread.
+                   If box.Tag Is Nothing Then box.Tag = Now : Return
+                   If Now - CDate(box.Tag) < TimeSpan.FromSeconds(1) Then Return
+                   name.Text = path
+                   Ui.FindAll(Of Button)(box).First(Function(b) b.Text = "Save").PerformClick()
+               End Sub
+    End Function
+
+    <Fact>
+    Public Sub AmplifierCalculateRangeNeedsADeviceNumber()
+        Ui.Run(Sub()
+                   Start()
+                   MakeDeviceCurrent()
+                   Main.AmplifierCalaculatorToolStripMenuItem.PerformClick()
+                   Main.AmpFrm.DeviceNumberTextBox.Text = "0"
+                   Main.AmpFrm.CalculateRangeButton.PerformClick()
+                   Assert.Equal("7389", Main.MessageRichTextBox.Text)
+                   ' A current part without a device.
+                   Frmmain.currentpartObject = New partObjectClass
+                   Main.AmpFrm.DeviceNumberTextBox.Text = "1"
+                   Main.AmpFrm.CalculateRangeButton.PerformClick()
+                   Assert.Equal("7326", Main.MessageRichTextBox.Text)
+                   CloseAmplifier()
+               End Sub)
+        Assert.Equal(2, Ui.Boxes.Count)
     End Sub
 #End Region
 End Class
