@@ -355,7 +355,7 @@ Partial Public Class FDTDClass
         For Each part In boardComponents
             ' A subcircuit places one port per connection of its symbol. Any other part is passed
             ' as it is, and AddIndividualPorts skips it unless it is a port.
-            If part.part.type = Frmmain.Subcircuitt Then
+            If part.part.partType = Frmmain.Subcircuitt Then
                 For portNumberCounter = 0 To part.symbol.connections.Count - 1
 
                     AddIndividualPorts(CType(part.symbol.connections.Item(portNumberCounter), partObjectClass), placePartsFlags, portNumbers, layerNumber, oppositeLayer)

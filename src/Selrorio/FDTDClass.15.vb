@@ -126,16 +126,16 @@ Partial Public Class FDTDClass
                     For k = 0 To portArray.Count - 1
                         ' If no port matches, i1 and i2 keep their values from the previous text
                         ' entry.
-                        If ports(k).number = cgdForm.portNumber1 Then         'identifies which port group (1 or 3 is being measured)
+                        If ports(k).number = cgdForm.Port1Number Then         'identifies which port group (1 or 3 is being measured)
                             i1 = ports(k).arrayPosition                       'collects the components array position
                         End If
-                        If ports(k).number = cgdForm.portNumber2 Then
+                        If ports(k).number = cgdForm.Port2Number Then
                             i2 = ports(k).arrayPosition
                         End If
                     Next k
                     ' Colours are indexed by array position, the same indices used for
                     ' sParameters.
-                    FDTDSParameterData.colourMag(i1, i2) = cgdForm.frameColor     'frame color stands for line colour, not the component colour
+                    FDTDSParameterData.colourMag(i1, i2) = cgdForm.brush     'the line colour, not the component colour
                 Next cgdForm
             Next num2
         Next num1
