@@ -270,10 +270,12 @@ Partial Public Class Frmmain
             circuitBoardWidth = 25
             circuitBoardHeight = 25
             FDTDzHeight = 10
-            ' Substrate: FR4 (Er 4.4, loss tangent 0.02 at 1 GHz), 1.6 mm thick, 35 um copper, 50 ohm.
+            ' Substrate: FR4 (Er 4.4, loss tangent 0.02 at 1 GHz), 1.6 mm thick, 35 um copper
+            ' (resistivity 1.72e-8 ohm m), 50 ohm.
             Permittivity = 4.4
             boardThickness = 1.6
             copperThickness = 0.035
+            copperResistance = 0.0000000172
             CharacteristicImpedance = 50
             lossTangent = 0.02
             lossTangentFrequency = 1000000000
