@@ -6,7 +6,7 @@ Public Class NumberOfAnglesFrm
     End Sub
 
     Private Sub CancellButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CancellButton.Click
-        Frmmain.NumberOfAnglesFrm.Close()
+        My.Forms.NumberOfAnglesFrm.Close()
     End Sub
 
     Private Sub OKButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OKButton.Click
@@ -14,7 +14,7 @@ Public Class NumberOfAnglesFrm
         Frmmain.noOfAngles = CInt(NoOfAnglesTextBox.Text)
         ' The far-field storage is resized before redisplay so it matches the new count.
         Frmmain.Redim_Farfield(Frmmain.FDTDNoOfPoints, Frmmain.noOfAngles, 2)
-        Frmmain.NumberOfAnglesFrm.Close()
+        My.Forms.NumberOfAnglesFrm.Close()
         Frmmain.DisplayFDTDData()
     End Sub
 End Class
