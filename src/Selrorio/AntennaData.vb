@@ -1013,7 +1013,7 @@ Public Class AntennaData
                 MainForm.SaveFileDialog1.FileName = BoardOperations.AppendIfMissing(MainForm.SaveFileDialog1.FileName, ".csv")
 
                 ' FileMode.Create overwrites an existing file of that name.
-                fileStream = New System.IO.FileStream(MainForm.SaveFileDialog1.FileName & ".csv", System.IO.FileMode.Create, System.IO.FileAccess.Write)
+                fileStream = New System.IO.FileStream(MainForm.SaveFileDialog1.FileName, System.IO.FileMode.Create, System.IO.FileAccess.Write)
                 streamWriter = New System.IO.StreamWriter(fileStream)
 
                 streamWriter.WriteLine("Theta")
@@ -1048,7 +1048,7 @@ Public Class AntennaData
 
                 MainForm.SaveFileDialog1.FileName = BoardOperations.AppendIfMissing(MainForm.SaveFileDialog1.FileName, ".csv")
 
-                fileStream = New System.IO.FileStream(MainForm.SaveFileDialog1.FileName & ".csv", System.IO.FileMode.Create, System.IO.FileAccess.Write)
+                fileStream = New System.IO.FileStream(MainForm.SaveFileDialog1.FileName, System.IO.FileMode.Create, System.IO.FileAccess.Write)
                 streamWriter = New System.IO.StreamWriter(fileStream)
 
                 exportSeparator = ","
@@ -1078,7 +1078,7 @@ Public Class AntennaData
 
                 MainForm.SaveFileDialog1.FileName = BoardOperations.AppendIfMissing(MainForm.SaveFileDialog1.FileName, ".csv")
 
-                fileStream = New System.IO.FileStream(MainForm.SaveFileDialog1.FileName & ".csv", System.IO.FileMode.Create, System.IO.FileAccess.Write)
+                fileStream = New System.IO.FileStream(MainForm.SaveFileDialog1.FileName, System.IO.FileMode.Create, System.IO.FileAccess.Write)
                 streamWriter = New System.IO.StreamWriter(fileStream)
 
                 exportSeparator = ","
