@@ -188,10 +188,10 @@ Partial Public Class FDTDClass
                         e.Graphics.FillRectangle(MeshBrush, pRectangle)
                     Next
                     ' Draws eleven labels, one every eight bands. Label y reads min + exScale *
-                    ' (10 - y) / 10, so label 3 sits at band 24 and shows min plus 70 percent of
-                    ' the range.
+                    ' y / 10, the value drawn in its band's colour, so label 3 sits at band 24 and
+                    ' shows min plus 30 percent of the range.
                     For y = 0 To 10
-                        hdispPos = exScale * (10 - y) / 10 + minDisplayViewGrid
+                        hdispPos = exScale * y / 10 + minDisplayViewGrid
                         meshString = hdispPos.ToString("00.00") & zUnit
                         meshPoint.X = CInt(xOffset + pRectangle.Width)
                         meshPoint.Y = CInt(yOffset + pRectangle.Height * y * 8)
