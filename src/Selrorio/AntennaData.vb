@@ -832,10 +832,10 @@ Public Class AntennaData
 
     Private Sub UpToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UpToolStripButton.Click
         antennaFrequencyNumber += 1
-        ' The index may go up to FDTDNoOfPoints inclusive. Reading the frequency list at that
-        ' index needs a list longer than FDTDNoOfPoints.
-        If antennaFrequencyNumber > FDTDNoOfPoints Then
-            antennaFrequencyNumber = FDTDNoOfPoints
+        ' The index stops at the last antenna frequency: the label reads that list, and a run
+        ' sizes the far-field arrays to it.
+        If antennaFrequencyNumber > NoOfAntennaFrequenciesArrayList.Count - 1 Then
+            antennaFrequencyNumber = NoOfAntennaFrequenciesArrayList.Count - 1
         End If
         ChangeFrequency()
     End Sub
