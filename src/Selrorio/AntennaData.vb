@@ -832,10 +832,10 @@ Public Class AntennaData
 
     Private Sub UpToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UpToolStripButton.Click
         antennaFrequencyNumber += 1
-        ' The index may go up to FDTDNoOfPoints inclusive. Reading the frequency list at that
-        ' index needs a list longer than FDTDNoOfPoints.
-        If antennaFrequencyNumber > FDTDNoOfPoints Then
-            antennaFrequencyNumber = FDTDNoOfPoints
+        ' The index stops at the last antenna frequency: the label reads that list, and a run
+        ' sizes the far-field arrays to it.
+        If antennaFrequencyNumber > NoOfAntennaFrequenciesArrayList.Count - 1 Then
+            antennaFrequencyNumber = NoOfAntennaFrequenciesArrayList.Count - 1
         End If
         ChangeFrequency()
     End Sub
@@ -1013,7 +1013,7 @@ Public Class AntennaData
                 MainForm.SaveFileDialog1.FileName = BoardOperations.AppendIfMissing(MainForm.SaveFileDialog1.FileName, ".csv")
 
                 ' FileMode.Create overwrites an existing file of that name.
-                fileStream = New System.IO.FileStream(MainForm.SaveFileDialog1.FileName & ".csv", System.IO.FileMode.Create, System.IO.FileAccess.Write)
+                fileStream = New System.IO.FileStream(MainForm.SaveFileDialog1.FileName, System.IO.FileMode.Create, System.IO.FileAccess.Write)
                 streamWriter = New System.IO.StreamWriter(fileStream)
 
                 streamWriter.WriteLine("Theta")
@@ -1048,7 +1048,7 @@ Public Class AntennaData
 
                 MainForm.SaveFileDialog1.FileName = BoardOperations.AppendIfMissing(MainForm.SaveFileDialog1.FileName, ".csv")
 
-                fileStream = New System.IO.FileStream(MainForm.SaveFileDialog1.FileName & ".csv", System.IO.FileMode.Create, System.IO.FileAccess.Write)
+                fileStream = New System.IO.FileStream(MainForm.SaveFileDialog1.FileName, System.IO.FileMode.Create, System.IO.FileAccess.Write)
                 streamWriter = New System.IO.StreamWriter(fileStream)
 
                 exportSeparator = ","
@@ -1078,7 +1078,7 @@ Public Class AntennaData
 
                 MainForm.SaveFileDialog1.FileName = BoardOperations.AppendIfMissing(MainForm.SaveFileDialog1.FileName, ".csv")
 
-                fileStream = New System.IO.FileStream(MainForm.SaveFileDialog1.FileName & ".csv", System.IO.FileMode.Create, System.IO.FileAccess.Write)
+                fileStream = New System.IO.FileStream(MainForm.SaveFileDialog1.FileName, System.IO.FileMode.Create, System.IO.FileAccess.Write)
                 streamWriter = New System.IO.StreamWriter(fileStream)
 
                 exportSeparator = ","
