@@ -10,12 +10,6 @@ Imports Selrorio
 Public Class CalculatorTests
     Private Const C0 As Double = 299792458.0
 
-    Private Shared ReadOnly Property Main As Frmmain
-        Get
-            Return AppAccessors.Forms.MainForm
-        End Get
-    End Property
-
     ''' <summary>Value, SI prefix and unit letter of each "N - 1.59pF;" entry in a result list.</summary>
     Private Shared Function Values(ByVal text As String) As List(Of Double)
         Dim scale As New Dictionary(Of String, Double) From {{"", 1}, {"f", 0.000000000000001}, {"p", 0.000000000001}, {"n", 0.000000001}, {"k", 1000.0}, {"M", 1000000.0}}

@@ -11,12 +11,6 @@ Friend Module EditingSteps
         Dim Port1, Port2, Line, Lumped As Integer
     End Structure
 
-    Friend ReadOnly Property Main As Frmmain
-        Get
-            Return AppAccessors.Forms.MainForm
-        End Get
-    End Property
-
     ''' <summary>Puts port 1, port 2, a 50 ohm line (60 degrees at 5 GHz, 5.37 mm) and a 50 ohm lumped part into the library; the Parts window is hidden again.</summary>
     Friend Function AddLibrary() As LibraryLines
         Dim lines As New LibraryLines With {.Port1 = BoardSteps.AddPort(1), .Port2 = BoardSteps.AddPort(2), .Line = BoardSteps.AddMicrostrip(50, 5),

@@ -7,10 +7,6 @@ Imports Selrorio
 ''' step runs its own Ui.Run calls.
 ''' </summary>
 Friend Module FdtdSteps
-    Friend Function Main() As Frmmain
-        Return AppAccessors.Forms.MainForm
-    End Function
-
     ''' <summary>
     ''' A 25 mm board with a vertical 50 ohm line (5 GHz design, 5.37 mm) from (10.9, 9.6) to
     ''' (10.9, 15.0) mm, port 1 above it (rotation 1) and port 2 below it (rotation 5), both joined

@@ -23,12 +23,6 @@ Public Class PartsTests
                End Sub)
     End Sub
 
-    Private Shared ReadOnly Property Main As Frmmain
-        Get
-            Return AppAccessors.Forms.MainForm
-        End Get
-    End Property
-
     Private Shared ReadOnly Property Parts As partsForm
         Get
             Return Main.partsFrm

@@ -9,6 +9,12 @@ Imports System.Runtime.ExceptionServices
 ''' </summary>
 Friend Module Ui
     Private marshal As Control
+    ''' <summary>The program's main window, Frmmain's default instance.</summary>
+    Friend ReadOnly Property Main As Selrorio.Frmmain
+        Get
+            Return PartLayout.AppAccessors.Forms.MainForm
+        End Get
+    End Property
     Private ReadOnly ready As New ManualResetEventSlim(False)
     ''' <summary>Texts of the modal boxes that opened during the last Run, in order.</summary>
     Friend Boxes As New List(Of String)
