@@ -132,6 +132,22 @@ Public Class EditingTests
         Assert.Empty(Ui.Boxes)
     End Sub
 
+    ''' <summary>Job 16: a line placed lengthwise (horizontal) gets its two end nodes, a line's length apart, as a vertical one does.</summary>
+    <Fact>
+    Public Sub PlacedHorizontalLineGetsItsEndNodes()
+        Ui.Run(Sub()
+                   BoardSteps.SelectLine(lines.Line)
+                   Frmmain.currentpartObject.part.orientationVertical = False
+                   BoardSteps.Place(lines.Line, 12, 12)
+               End Sub)
+        Ui.Run(Sub()
+                   Dim line = Board().Single()
+                   Assert.False(line.orientationVertical)
+                   Assert.Equal(line.nodePosition1.Y, line.nodePosition2.Y)
+                   Assert.InRange(Math.Abs(line.nodePosition2.X - line.nodePosition1.X), line.length * 10000 - 1, line.length * 10000 + 1)
+               End Sub)
+    End Sub
+
     ''' <summary>Job 19: a right click turns the part on the cursor: a lumped part flips orientation, a port steps its rotation by a quarter turn.</summary>
     <Fact>
     Public Sub RightClickTurnsThePartOnTheCursor()

@@ -121,9 +121,9 @@ Partial Public Class PlotWindow
         secondnodepoint.X = _partRect.X + deltapinsize1
         secondnodepoint.Y = y_Channel1 + deltapinsize1
 
-        ' "Even" uses flags 3 and 4, for the second line of a coupled pair. Any other value uses
-        ' flags 1 and 2.
-        If coupledLine = "Even" Then
+        ' coupledSym3 uses flags 3 and 4, for the second line of a coupled pair. Any other value
+        ' uses flags 1 and 2, as in DrawVerticalComponent.
+        If coupledLine = Frmmain.coupledSym3 Then
             stringFlagPart = part.offsetNodePositionFlag3
         Else
             stringFlagPart = part.offsetNodePositionFlag1
@@ -156,7 +156,7 @@ Partial Public Class PlotWindow
         firstnodepoint.X = x_Channel1 - deltapinsize1
         secondnodepoint.X = x_Channel1 + deltapinsize1
 
-        If coupledLine = "Even" Then
+        If coupledLine = Frmmain.coupledSym3 Then
             stringFlagPart = part.offsetNodePositionFlag4
         Else
             stringFlagPart = part.offsetNodePositionFlag2
@@ -214,12 +214,12 @@ Partial Public Class PlotWindow
         MainForm.drawImage.fillFlag = fillFlag
         MainForm.drawImage.colour = partColour
         MainForm.drawImage.brush = PartBrush
-        If coupledLine = "Odd" Then
+        If coupledLine = Frmmain.coupledSym1 Then
             MainForm.drawImage.nodePosition1 = functionRectangle.pointA
             MainForm.drawImage.nodePosition2 = functionRectangle.pointB
             MainForm.drawImage.nodeColour1 = x1Colour
             MainForm.drawImage.nodeColour2 = x2Colour
-        ElseIf coupledLine = "Even" Then
+        ElseIf coupledLine = Frmmain.coupledSym3 Then
             MainForm.drawImage.nodePosition3 = functionRectangle.pointA
             MainForm.drawImage.nodePosition4 = functionRectangle.pointB
             MainForm.drawImage.nodeColour3 = x1Colour
@@ -251,10 +251,10 @@ Partial Public Class PlotWindow
             e.Graphics.DrawString(part.drawDescriptionString, _labelFont, Brushes.Black, firstnodepoint)
         End If
 
-        If coupledLine = "Odd" Then
+        If coupledLine = Frmmain.coupledSym1 Then
             part.nodePosition1 = MainForm.drawImage.nodePosition1
             part.nodePosition2 = MainForm.drawImage.nodePosition2
-        ElseIf coupledLine = "Even" Then
+        ElseIf coupledLine = Frmmain.coupledSym3 Then
             part.nodePosition3 = MainForm.drawImage.nodePosition3
             part.nodePosition4 = MainForm.drawImage.nodePosition4
         End If
