@@ -570,6 +570,8 @@ Partial Module BoardOperations
                 sparameterDevice.name = ""
                 sparameterDevice.location = ""
                 sparameterDevice.noOfNodes = thisSubpartObject.part.subNumberOfPorts
+                ' The device exports and the Z and Y conversions read the port count from noOfPorts.
+                sparameterDevice.noOfPorts = CType(sparameterDevice.noOfNodes, DeviceClass.NumberOfPorts)
 
                 Dim p, s1, s2, index As Integer
                 For p = 0 To noOfP
@@ -578,6 +580,8 @@ Partial Module BoardOperations
                     Else
                         sparameterDevice.sParameters(p, 0) = Frmmain.FDTDSParameterData.sParameters(p, 0, 0)
                     End If
+                    ' Column 0 of a device row carries the frequency in its mag field, as a device file gives it.
+                    sparameterDevice.sParameters(p, 0).mag = sparameterDevice.sParameters(p, 0).frequency
 
                     For s1 = 0 To noOfS - 1
                         For s2 = 0 To noOfS - 1
