@@ -86,6 +86,24 @@ Partial Module GerberWriter
                 dumSingle = reader.ReadInt32()
                 dumSingle = reader.ReadInt32()
                 dumSingle = reader.ReadInt32()
+                ' SaveDesign writes ten strings, a marker and the FDTD settings between the ten integers
+                ' and connectingCrosses, in the order LoadProjectFile reads them.
+                For i = 1 To 11
+                    reader.ReadString()
+                Next
+                dumSingle = reader.ReadInt32()
+                reader.ReadBoolean()
+                dumSingle = reader.ReadSingle()
+                dumSingle = reader.ReadSingle()
+                dumSingle = reader.ReadSingle()
+                dumSingle = reader.ReadInt32()
+                dumSingle = reader.ReadSingle()
+                reader.ReadString()
+                reader.ReadString()
+                dumSingle = reader.ReadInt32()
+                dumSingle = reader.ReadInt32()
+                reader.ReadBoolean()
+                dumSingle = reader.ReadInt32()
                 dumSingle = reader.ReadInt32()
 
                 'SB
@@ -164,6 +182,9 @@ Partial Module GerberWriter
                 dumSingle = reader.ReadSingle()
                 dumSingle = reader.ReadSingle()
                 reader.ReadBoolean()
+                ' frequencyRange and its unit text
+                dumSingle = reader.ReadSingle()
+                reader.ReadString()
 
                 'do not load the layout if changes were made - user must close and reopen the design
                 If tempResult = False Then
@@ -226,6 +247,7 @@ Partial Module GerberWriter
                     ' This drops the parts read earlier and keeps only the renumbered clones.
                     Frmmain.currentpartObject.multipleDevice.partArray.Clear()
                     Frmmain.currentpartObject.multipleDevice.partArray = PE1
+                    reader.ReadString() ' the list box marker
                     Dim l = reader.ReadInt32()
                     partNamelistLength = 0
                     For t = 0 To l - 1
