@@ -45,10 +45,10 @@ Partial Public Class Frmmain
 
             ' draws cursor
             If cartesianPictureBox3.cursorOnFlag = True Then
-                ' Elements are late-bound. Each must expose cursorOnFlag, or the call fails and
-                ' the catch below reports it.
+                ' Elements are late-bound. Each checked trace, whose read-out the cursor moves,
+                ' gets a marker.
                 For Each d In textArray
-                    If d.cursorOnFlag = True Then
+                    If d.checked = True Then
                         ChartUtilities.DrawMarker(e, d, radius, radius)
                     End If
                 Next

@@ -306,9 +306,9 @@ Partial Public Class Frmmain
                 ' The flag decides the direction, so the reduction cannot be subtracted twice in a
                 ' row.
                 If currentpartObject.part.OpenCircuitEndReductionFlag = False Then
-                    ' Dividing by 1000 brings the result into the units of length and width, which
-                    ' the list text multiplies by 1000 for display.
-                    openEndLengthReduction = MicrostripMath.ComputeFringingCorrection(currentpartObject.part.Ereff, boardThickness, currentpartObject.part.width) / 1000
+                    ' The board thickness in mm is divided by 1000 so that it is in the units of
+                    ' length and width, which the list text multiplies by 1000 for display.
+                    openEndLengthReduction = MicrostripMath.ComputeFringingCorrection(currentpartObject.part.Ereff, boardThickness / 1000, currentpartObject.part.width)
                     currentpartObject.part.openEndLengthReduction = openEndLengthReduction
                     currentpartObject.part.length = currentpartObject.part.length - openEndLengthReduction
                     ' CInt(100 * x) / 100 keeps two decimals with banker's rounding. For example,
@@ -376,8 +376,8 @@ Partial Public Class Frmmain
                     ' any field is changed.
                     stepChangeReduction = InputBox("Width of narrower line in mm", "", "")
                     stepChangeReduction /= 1000  'convert from mm to m
-                    ' The computed value is scaled by 1/1000, matching the open-end case.
-                    openEndLengthReduction = MicrostripMath.ComputeAdjustedFringingTerm(currentpartObject.part.Ereff, boardThickness, currentpartObject.part.width, stepChangeReduction) / 1000
+                    ' The board thickness is scaled by 1/1000, matching the open-end case.
+                    openEndLengthReduction = MicrostripMath.ComputeAdjustedFringingTerm(currentpartObject.part.Ereff, boardThickness / 1000, currentpartObject.part.width, stepChangeReduction)
                     currentpartObject.part.stepChangeReduction = openEndLengthReduction
                     currentpartObject.part.length = currentpartObject.part.length - openEndLengthReduction
                     temporaryString = currentpartObject.part.partTypeNumber & ": " & CInt(100 * currentpartObject.part.Value) / 100 & ", " & CInt(100 * currentpartObject.part.theta) / 100 & ", " & CInt(100 * currentpartObject.part.width * 1000) / 100 & ", " & CInt(100 * currentpartObject.part.length * 1000) / 100 & " open end reduced"

@@ -214,7 +214,7 @@ Partial Public Class Frmmain
                                     freq_index = freq_index + 1
                                 End While
 
-                                component_sweep_component_number = CInt(Strings.Left(CStr(component_sweep_component_number), freq_index))
+                                component_sweep_component_number = CInt(Strings.Left(CStr(component_sweep_component_number), freq_index - 1))
 
                                 For x = 0 To circuit_parts_temp.Count - 1
                                     part_temp = circuit_parts_temp(x)
