@@ -3,12 +3,6 @@ Imports Selrorio
 
 ''' <summary>Steps for the analysis and view tests: a circuit built on the board, mouse on the plots. Call inside Ui.Run.</summary>
 Friend Module AnalysisSteps
-    Friend ReadOnly Property Main As Frmmain
-        Get
-            Return AppAccessors.Forms.MainForm
-        End Get
-    End Property
-
     ''' <summary>
     ''' New board with port 1, a 50 ohm line (60 degrees at 5 GHz, 5.37 mm) and port 2, placed upright
     ''' end to end and joined with the Join nodes tool (library lines 0, 1, 2; board parts 0, 1, 2).

@@ -13,7 +13,7 @@ Public Class EditingTests
 
     Public Sub New()
         Ui.Run(Sub() BoardSteps.NewBoard())
-        Ui.Run(Sub() lines = AddLibrary())
+        Ui.Run(Sub() lines = EditingSteps.AddLibrary())
         Ui.Run(Sub() EnterBoard())
     End Sub
 

@@ -32,7 +32,7 @@ Public Class FilesTests
 
     ''' <summary>Port-line-port, plus with <paramref name="more"/> a via, a label and a copper pour.</summary>
     Private Sub Build(Optional ByVal more As Boolean = False)
-        Ui.Run(Sub() AddLibrary(more))
+        Ui.Run(Sub() FilesSteps.AddLibrary(more))
         Ui.Run(Sub() PlaceBoard(more))
         Assert.Empty(Ui.Boxes)
     End Sub
@@ -287,6 +287,7 @@ Public Class FilesTests
     Public Sub FarFieldCutExportsWriteEveryFrequencySlice()
         Ui.Run(Sub()
                    BoardSteps.NewBoard()
+                   Frmmain.AntennaLogFlag = False
                    FillSParameters(Frmmain.FDTDSParameterData, 40)
                    MainWindow().Redim_Farfield(40, 360, 2)
                    For c = 0 To 2

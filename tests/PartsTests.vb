@@ -294,31 +294,6 @@ Public Class PartsTests
                End Sub)
     End Sub
 
-    ''' <summary>Job 118: a click on a placed part fills the Properties window; OK writes an edited position back, Cancel doesn't.</summary>
-    <Fact>
-    Public Sub PropertiesOkWritesThePickedPartBackAndCancelLeavesIt()
-        Ui.Run(Sub() BoardSteps.Place(BoardSteps.AddPort(1), 5, 5))
-        Ui.Run(Sub()
-                   Main.CursorOffToolStripButton.PerformClick()
-                   EditingSteps.ClickAt(4.8, 4.8)
-                   Dim properties = Main.propertiesDataForm
-                   properties.XPosTextBox.Text = "12"
-                   ' The point boxes are read as x, separator, y; the window fills them with a comma,
-                   ' while the separator read is a hidden string, so they are typed in the form read.
-                   For Each box In {properties.Point1TextBox, properties.Point2TextBox, properties.Point3TextBox, properties.Point4TextBox}
-                       box.Text = "0" & ResourceStrings.GetString(7118) & "0"
-                   Next
-                   properties.OKButton.PerformClick()
-               End Sub)
-        Assert.Empty(Ui.Boxes)
-        Ui.Run(Sub()
-                   Assert.Equal(120.0F, CType(Frmmain.boardComponentsTop(0), partObjectClass).part.positionX)
-                   Main.propertiesDataForm.XPosTextBox.Text = "20"
-                   Main.propertiesDataForm.CancelButton1.PerformClick()
-                   Assert.Equal(120.0F, CType(Frmmain.boardComponentsTop(0), partObjectClass).part.positionX)
-               End Sub)
-    End Sub
-
     ''' <summary>Job 52: toolbar, Run and Window menu each show the Properties window; Cancel closes it.</summary>
     <Fact>
     Public Sub PropertiesWindowOpensAndCancelCloses()

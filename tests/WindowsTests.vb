@@ -140,7 +140,7 @@ Public Class WindowsTests
                        Assert.Equal(Color.FromArgb(10, 20, 30), DirectCast(Frmmain.boardBrush, SolidBrush).Color)
                        Assert.Equal(Color.FromArgb(200, 100, 0), Frmmain.copperPen.Color)
                        Dim board = Frmmain.LayoutBoxMain.boardRectangle
-                       Assert.Equal(Color.FromArgb(10, 20, 30).ToArgb(), PaintedPixel(Main.PictureBox1, board.X + 5, board.Y + 5).ToArgb())
+                       Assert.Equal(Color.FromArgb(10, 20, 30).ToArgb(), PaintedPixel(Main.PictureBox1, board.X + board.Width \ 2, board.Y + board.Height \ 2).ToArgb())
                        form.CopperPourTextBox.Text = "0.5"
                        form.ConnectingCrossesTextBox.Text = "20"
                        form.PrintOffsetTopXTextBox.Text = "15"
