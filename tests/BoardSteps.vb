@@ -37,10 +37,10 @@ Friend Module BoardSteps
         Dim y = CInt(Frmmain.LayoutBoxMain.convertBoardToMouseY(yMm * 10))
         Dim box = main.PictureBox1
         Dim args As New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)
-        Raise(box, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, x, y, 0))
-        Raise(box, "OnMouseDown", args)
-        Raise(box, "OnMouseClick", args)
-        Raise(box, "OnMouseUp", args)
+        WindowsSteps.Raise(box, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, x, y, 0))
+        WindowsSteps.Raise(box, "OnMouseDown", args)
+        WindowsSteps.Raise(box, "OnMouseClick", args)
+        WindowsSteps.Raise(box, "OnMouseUp", args)
     End Sub
 
     ''' <summary>
@@ -61,7 +61,4 @@ Friend Module BoardSteps
         AppAccessors.Forms.MainForm.NewToolStripMenuItem.PerformClick()
     End Sub
 
-    Private Sub Raise(ByVal c As Control, ByVal name As String, ByVal e As EventArgs)
-        c.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, New Object() {e})
-    End Sub
 End Module

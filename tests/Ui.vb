@@ -105,13 +105,17 @@ Friend Module Ui
 
     Friend Function AllTexts(ByVal c As Control) As List(Of String)
         Dim texts As New List(Of String) From {c.Text}
-        ' Mono's MessageBox draws its message itself and keeps it in a private field.
-        Dim message = c.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
-        If message IsNot Nothing Then texts.Add(CStr(message.GetValue(c)))
+        If TypeOf c Is Form AndAlso MessageText(DirectCast(c, Form)) <> "" Then texts.Add(MessageText(DirectCast(c, Form)))
         For Each child As Control In c.Controls
             texts.AddRange(AllTexts(child))
         Next
         Return texts
+    End Function
+
+    ''' <summary>The message of a Mono message box, which draws it itself and keeps it in a private field.</summary>
+    Friend Function MessageText(ByVal box As Form) As String
+        Dim field = box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Return If(field Is Nothing, "", CStr(field.GetValue(box)))
     End Function
 
     Friend Sub PressFirstButton(ByVal box As Form)

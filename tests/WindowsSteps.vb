@@ -33,12 +33,6 @@ Friend Module WindowsSteps
         ClickBoard(board.Right + 20, board.Bottom + 20)
     End Sub
 
-    ''' <summary>The message of a Mono message box, which draws it rather than showing it in a control.</summary>
-    Friend Function MessageText(ByVal box As Form) As String
-        Dim field = box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-        Return If(field Is Nothing, "", CStr(field.GetValue(box)))
-    End Function
-
     Friend Sub PressButton(ByVal box As Form, ByVal text As String)
         Ui.FindAll(Of Button)(box).First(Function(b) b.Text = text).PerformClick()
     End Sub
