@@ -311,7 +311,9 @@ Public Class AnalysisTests
     ''' <summary>
     ''' Jobs 48, 49: the step-change and shunt-arm corrections ask for a width or distance in mm and
     ''' change the selected line's length; a second click gives it back. An answer that is no number
-    ''' ends in the error box and leaves the length.
+    ''' ends in the error box and leaves the length. A step from the 3.136 mm line (Ereff 3.34 on
+    ''' 1.6 mm) to 0.5 mm shortens it by its open-end term times (1 - 0.5 / 3.136):
+    ''' 0.412 * 1.6 * 3.64 / 3.08 * 2.222 / 2.773 = 0.624 mm, times 0.841 = 0.525 mm.
     ''' </summary>
     <Fact>
     Public Sub StepAndShuntArmCorrectionsAskAndGiveBack()
@@ -324,10 +326,11 @@ Public Class AnalysisTests
             Ui.Run(Sub() item.PerformClick(), answerWith:=AnalysisSteps.Answer("x"))
             Assert.Equal(2, Ui.Boxes.Count)
             Ui.Run(Sub() Assert.Equal(before, Frmmain.currentpartObject.part.length))
-            Ui.Run(Sub() item.PerformClick(), answerWith:=AnalysisSteps.Answer("1"))
+            Ui.Run(Sub() item.PerformClick(), answerWith:=AnalysisSteps.Answer("0.5"))
             Assert.Single(Ui.Boxes)
             Ui.Run(Sub()
                        Assert.True(item.Checked)
+                       If item Is Main.StepChangeReductionToolStripMenuItem Then Assert.InRange(before - CType(Frmmain.parts(0), partObjectClass).part.length, 0.00051F, 0.00054F)
                        Assert.NotEqual(before, CType(Frmmain.parts(0), partObjectClass).part.length)
                        item.PerformClick()
                        Assert.False(item.Checked)

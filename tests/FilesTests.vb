@@ -63,8 +63,9 @@ Public Class FilesTests
     End Sub
 
     ''' <summary>
-    ''' Jobs 2 and 3: File>Save writes name + "_Far_Fields"; File>New, then File>Open of that file
-    ''' gives back every part (ports, line, via, label), the library, the pour and both data sets.
+    ''' Jobs 2 and 3: File>Save with "board_Far_Fields" typed writes that file, the suffix not added
+    ''' twice; File>New, then File>Open of that file gives back every part (ports, line, via, label),
+    ''' the library, the pour and both data sets.
     ''' </summary>
     <Fact>
     Public Sub SaveThenOpenGivesBackTheSameBoard()
@@ -76,9 +77,9 @@ Public Class FilesTests
         Dim before = Ui.Read(Function() Describe())
         Dim nodal = Ui.Read(Function() Rows(Frmmain.SParameterData, " "))
         Dim fdtd = Ui.Read(Function() Rows(Frmmain.FDTDSParameterData, " "))
-        Click(Function() MainWindow().SaveToolStripMenuItem, Named("board"))
+        Click(Function() MainWindow().SaveToolStripMenuItem, Named("board_Far_Fields"))
         Assert.Single(Ui.Boxes)
-        Assert.True(File.Exists(Named("board_Far_Fields")))
+        Assert.Equal({Named("board_Far_Fields")}, Directory.GetFiles(folder))
         Assert.True(Frmmain.savedFlag)
         Ui.Run(Sub() BoardSteps.NewBoard())
         Assert.Empty(Ui.Read(Function() Describe()))

@@ -182,6 +182,8 @@ Public Class FootprintTests
                    f.LoadButton.PerformClick()
                    Assert.Equal("101", f.FootPrintNameTextBox.Text)
                    Assert.Equal({"input", "output"}, Pads(f).Select(Function(p) p.portName).ToArray())
+                   ' The circle pad read back is painted in its ring (a circle on layer 0 is not).
+                   Assert.NotEqual(f.PictureBox1.BackColor.ToArgb(), WindowsSteps.PaintedPixel(f.PictureBox1, 365, 300).ToArgb())
                    f.SaveToolStripMenuItem1.PerformClick()
                End Sub, Answers(file2))
         Assert.Equal(IO.File.ReadAllText(file1), IO.File.ReadAllText(file2))

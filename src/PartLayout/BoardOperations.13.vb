@@ -248,15 +248,14 @@ Partial Module BoardOperations
     End Function
 
     ''' <summary>
-    ''' The check lowercases only myString, so myPath has to be lowercase to match. Example: "Board"
-    ''' with ".pcb" gives "Board.pcb", and "Board.PCB" comes back unchanged. A match anywhere in the
-    ''' name counts, not only at the end.
+    ''' The check ignores case. Example: "Board" with ".pcb" gives "Board.pcb", and "Board.PCB"
+    ''' comes back unchanged. A match anywhere in the name counts, not only at the end.
     ''' </summary>
     Public Function AppendIfMissing(ByVal myString As String, ByVal myPath As String) As String
         Dim extractedFileName As String
         extractedFileName = myString.ToLower
 
-        If extractedFileName.Contains(myPath) = False Then
+        If extractedFileName.Contains(myPath.ToLower) = False Then
             extractedFileName = myString & myPath
         Else
             extractedFileName = myString

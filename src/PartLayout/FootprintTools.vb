@@ -480,6 +480,8 @@ Module FootprintTools
     End Sub
     Function ReadPad(ByRef reader As StreamReader) As PadClass
         Dim tempPad As New PadClass
+        ' The file keeps no layer: pads come back on layer 1, as placing gives them.
+        tempPad.layerNumber = 1
         Dim readline As String
         ' CSng parses with the current culture, as WriteLine formatted it, so a file reads back
         ' under the culture it was written in.
@@ -515,6 +517,7 @@ Module FootprintTools
     Function ReadPadBinary(ByRef reader As BinaryReader) As PadClass
 
         Dim tempPad As New PadClass
+        tempPad.layerNumber = 1
         tempPad.rectangle.X = reader.ReadSingle()
         tempPad.rectangle.Y = reader.ReadSingle()
         tempPad.rectangle.Width = reader.ReadSingle()

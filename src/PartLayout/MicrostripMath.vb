@@ -37,7 +37,7 @@ Module MicrostripMath
     ' Function to calculate the adjusted fringing term
     Public Function ComputeAdjustedFringingTerm(ByRef effectivePermittivity As Single, ByRef substrateHeight As Single, ByRef lineWidth As Single, ByRef referenceLength As Single) As Single
         ' This is zero when lineWidth equals referenceLength.
-        Return ComputeFringingCorrection(effectivePermittivity, substrateHeight, lineWidth) * (1 - lineWidth / referenceLength)
+        Return ComputeFringingCorrection(effectivePermittivity, substrateHeight, lineWidth) * (1 - referenceLength / lineWidth)
     End Function
 
 
