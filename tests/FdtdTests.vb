@@ -113,26 +113,38 @@ Public Class FdtdTests
         Assert.Empty(Ui.Boxes)
     End Sub
     ''' <summary>
-    ''' Job 66: Join horizontal and Join vertical each toggle their flag and tick, and rebuild the grid
-    ''' (the summary is written again) with FDTD mode left as it was.
+    ''' Job 66: two more copies of the line stand one 1 mm cell right of the port-line-port line and one
+    ''' cell below each other, leaving empty metal-layer cells between copper: column 15 (rows 12-16)
+    ''' and row 17 (columns 16-18). Join horizontal rebuilds the grid with FDTD mode left on and fills
+    ''' the column with metal, the strip's own update coefficient; (15, 11), with copper on one side
+    ''' only, stays empty. Join vertical fills the row; both off give the gaps back.
     ''' </summary>
     <Fact>
-    Public Sub JoinHorizontalAndVerticalToggleAndRebuild()
+    Public Sub JoinHorizontalAndVerticalCloseOneCellGaps()
+        BuildPortLinePort()
         Ui.Run(Sub()
-                   BoardSteps.NewBoard()
+                   BoardSteps.SelectLine(1)
+                   WindowsSteps.ClickBoard(5, 5, MouseButtons.Right)
+                   BoardSteps.Place(1, 17.1, 15)
+                   BoardSteps.Place(1, 17.1, 21.3)
+                   Main.CursorOffToolStripButton.PerformClick()
                    ApplySettings("1", "1", "50", "4", "2", "4")
                    Main.FDTDToolStripMenuItem2.PerformClick()
-                   For Each item In {Main.JoinHorizontalToolStripMenuItem, Main.JoinVerticalToolStripMenuItem}
-                       Main.MessageRichTextBox.Text = ""
-                       item.PerformClick()
-                       Assert.True(item.Checked)
-                       Assert.True(Frmmain.FDTDModeFlag)
-                       Assert.Contains("Number of Cells: 21866", Main.MessageRichTextBox.Text)
-                   Next
-                   Assert.True(Frmmain.JoinHorizontalFlag And Frmmain.JoinVerticalFlag)
+                   Dim fd = Main.fdtd
+                   Dim z = fd.metalLayer
+                   Dim gaps = Function() Enumerable.Range(12, 5).Select(Function(y) fd.partsGrid(15, y, z)).Concat(Enumerable.Range(16, 3).Select(Function(x) fd.partsGrid(x, 17, z))).ToArray()
+                   Assert.Equal({0, 0, 0, 0, 0, 0, 0, 0}, gaps())
+                   Main.JoinHorizontalToolStripMenuItem.PerformClick()
+                   Assert.True(Main.JoinHorizontalToolStripMenuItem.Checked And Frmmain.FDTDModeFlag)
+                   Assert.Equal({1, 1, 1, 1, 1, 0, 0, 0}, gaps())
+                   Assert.Equal(fd.Ceye(14, 14, z), fd.Ceye(15, 14, z))
+                   Assert.Equal(0, fd.partsGrid(15, 11, z))
+                   Main.JoinVerticalToolStripMenuItem.PerformClick()
+                   Assert.Equal({1, 1, 1, 1, 1, 1, 1, 1}, gaps())
                    Main.JoinHorizontalToolStripMenuItem.PerformClick()
                    Main.JoinVerticalToolStripMenuItem.PerformClick()
                    Assert.False(Frmmain.JoinHorizontalFlag Or Frmmain.JoinVerticalFlag)
+                   Assert.Equal({0, 0, 0, 0, 0, 0, 0, 0}, gaps())
                End Sub)
         Assert.Empty(Ui.Boxes)
     End Sub
@@ -472,6 +484,50 @@ Public Class FdtdTests
                    Main.WaveToolStripMenuItem.PerformClick()
                    Assert.True(Main.WaveToolStripMenuItem.Checked And Not Main.SParametersToolStripMenuItem.Checked)
                    Assert.Equal(Frmmain.SPar_Wave.wave, Frmmain.FDTDModeDisplay)
+                   Main.SParametersToolStripMenuItem.PerformClick()
+               End Sub)
+        Assert.Empty(Ui.Boxes)
+    End Sub
+
+    ''' <summary>
+    ''' Job 70, Wave: after a 60-step run the lower plot draws Ez along the line through the cell the
+    ''' pointer reads at the typed place (X from the board's left, Y up from its bottom, Z the layer
+    ''' height, in mm; 1 mm cells, margin 2): X sweep at Y 18, Z 14 is row 9; Y sweep at X 10, Z 14
+    ''' column 12; Z sweep at X = Y = 11 (it reads both from its first box) cell (13, 16). The plot's
+    ''' range is that line's extremes and the curve's highest point lies over its largest sample.
+    ''' </summary>
+    <Fact>
+    Public Sub WavePlotsTheLineThroughTheTypedCell()
+        BuildPortLinePort()
+        Ui.Run(Sub()
+                   ApplySettings("1", "1", "60", "4", "2", "4")
+                   Main.StopFrequencyTextBox.Text = "20"
+                   Main.FDTDToolStripMenuItem2.PerformClick()
+                   Main.StartToolStripButton.PerformClick()
+                   Main.EzToolStripMenuItem.PerformClick()
+                   Main.WaveToolStripMenuItem.PerformClick()
+                   Dim fd = Main.fdtd
+                   Dim ez = fd.ElectricFieldZ
+                   Dim sweeps = {(Main.XSweepToolStripMenuItem, "18", Frmmain._sizeOfX, Function(n As Integer) ez(n, 9, 14)),
+                                 (Main.YSweepToolStripMenuItem, "10", Frmmain._sizeOfY, Function(n As Integer) ez(12, n, 14)),
+                                 (Main.ZSweepToolStripMenuItem, "11", Frmmain._sizeOfZ, Function(n As Integer) ez(13, 16, n))}
+                   For Each sweep In sweeps
+                       sweep.Item1.PerformClick()
+                       Main.Sweep1ToolStripTextBox.Text = sweep.Item2
+                       Main.Sweep2ToolStripTextBox.Text = "14"
+                       fd.maxDisplayPlotGrid = 0
+                       fd.minDisplayPlotGrid = 0
+                       Dim values = Enumerable.Range(0, sweep.Item3 + 1).Select(sweep.Item4).ToList()
+                       Dim peak = values.IndexOf(values.Max())
+                       Using picture As New Bitmap(Main.PictureBox3.Width, Main.PictureBox3.Height)
+                           Main.PictureBox3.DrawToBitmap(picture, New Rectangle(0, 0, picture.Width, picture.Height))
+                           Assert.Equal(Math.Max(0, values.Max()), fd.maxDisplayPlotGrid)
+                           Assert.Equal(Math.Min(0, values.Min()), fd.minDisplayPlotGrid)
+                           Dim top = Enumerable.Range(0, picture.Height).SelectMany(Function(y) Enumerable.Range(0, picture.Width).Where(Function(x) picture.GetPixel(x, y).ToArgb() = Color.Red.ToArgb())).First()
+                           Dim origin = Main.cartesianPictureBox3.XOrigin, spacing = (picture.Width - 2 * origin) / sweep.Item3
+                           Assert.InRange(top, origin + (peak - 1) * spacing, origin + (peak + 1) * spacing)
+                       End Using
+                   Next
                    Main.SParametersToolStripMenuItem.PerformClick()
                End Sub)
         Assert.Empty(Ui.Boxes)

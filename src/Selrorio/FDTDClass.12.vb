@@ -188,17 +188,17 @@ Partial Public Class FDTDClass
         Dim zM As Integer
 
         If Frmmain.JoinHorizontalFlag Then
-            For zM = 0 To 1
+            For Each zM In {metalLayerBottom, metalLayer}
                 ' Bounds stay one cell inside the absorbing border, so the xM ± 1 and yM ± 1 reads
                 ' stay inside the grid.
                 For yM = _CFS_PML_Depth + 1 To Frmmain._sizeOfY - _CFS_PML_Depth - 1
                     For xM = _CFS_PML_Depth + 1 To Frmmain._sizeOfX - _CFS_PML_Depth - 1
                         ' Only single-cell gaps close. In M _ _ M neither empty cell has metal on
                         ' both sides. Any part code of 1 or more counts as metal, and the filled
-                        ' cell always gets 1.
+                        ' cell always becomes plain metal (1).
                         If partsGrid(xM, yM, zM) = 0 Then
                             If (partsGrid(xM - 1, yM, zM) >= 1) And (partsGrid(xM + 1, yM, zM) >= 1) Then
-                                partsGrid(xM, yM, zM) = 1
+                                AddMetalCoefficients2(xM, yM, zM, _metalConductivity, Frmmain.ElementType.metal)
                             End If
 
                         End If
@@ -209,14 +209,14 @@ Partial Public Class FDTDClass
         End If
 
         ' Runs after the horizontal pass, so cells filled there count as neighbours here. Both
-        ' passes touch only layers 0 and 1.
+        ' passes touch only the bottom and top metal layers.
         If Frmmain.JoinVerticalFlag Then
-            For zM = 0 To 1
+            For Each zM In {metalLayerBottom, metalLayer}
                 For yM = _CFS_PML_Depth + 1 To Frmmain._sizeOfY - _CFS_PML_Depth - 1
                     For xM = _CFS_PML_Depth + 1 To Frmmain._sizeOfX - _CFS_PML_Depth - 1
                         If partsGrid(xM, yM, zM) = 0 Then
                             If (partsGrid(xM, yM - 1, zM) >= 1) And (partsGrid(xM, yM + 1, zM) >= 1) Then
-                                partsGrid(xM, yM, zM) = 1
+                                AddMetalCoefficients2(xM, yM, zM, _metalConductivity, Frmmain.ElementType.metal)
                             End If
 
                         End If

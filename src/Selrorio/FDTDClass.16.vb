@@ -87,6 +87,7 @@ Partial Public Class FDTDClass
                 AddParts(boardComponentsTop, True, fdtdAntennaFlag, 1, 0)
 
                 AddPorts(boardComponentsTop, True, fdtdAntennaFlag, 1, 0)
+                FillInTheGaps()
                 If FDTDPMLFlag Then
                     FillCoefficients_CPML2()
 

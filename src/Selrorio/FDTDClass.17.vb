@@ -32,7 +32,7 @@ Partial Public Class FDTDClass
             ''''''''''''''
 
             Select Case FrmMain.sweepVariableString
-                Case "x"
+                Case Phi
                     index = FrmMain._sizeOfX
                     ' The frequency field of the axis labels carries the line length instead. For
                     ' example, 200 cells * 0.0005 * 1000 = 100, in the same units as the typed
@@ -45,10 +45,10 @@ Partial Public Class FDTDClass
                     ' The cursor uses the cell count from the board edge, before it becomes an
                     ' array row, so it follows the typed position and not the clamped row.
                     plotCursorY = GetYPlotCursor(j)
-                    ' The array row is counted from the top, past the PML and the top port
-                    ' padding. For example, _sizeOfY 100, PML 10, portdyTop 5 and j 10 give row
-                    ' 75.
-                    j = CInt(FrmMain._sizeOfY - _CFS_PML_Depth - FrmMain.portdyTop - j)
+                    ' The array row is counted from the top, past the PML, the top port padding
+                    ' and the margin. For example, _sizeOfY 100, PML 10, portdyTop 5, margin 2
+                    ' and j 10 give row 73.
+                    j = CInt(FrmMain._sizeOfY - _CFS_PML_Depth - FrmMain.portdyTop - FrmMain.FDTDmarginY - j)
                     ' Keep the row inside the region between the PML and the port padding, so the
                     ' line never samples the absorbing layer.
                     If j < _CFS_PML_Depth + FrmMain.portdyTop Then j = _CFS_PML_Depth + FrmMain.portdyTop
@@ -57,37 +57,38 @@ Partial Public Class FDTDClass
                     ' Z has no PML offset here, so it is only limited to 0 to _sizeOfZ.
                     If k < 0 Then k = 0
                     If k > FrmMain._sizeOfZ Then k = FrmMain._sizeOfZ
-                Case "y"
+                Case Radius
                     index = FrmMain._sizeOfY
                     magnitudes.maxFrequency = index * FrmMain.CellSizeY * 1000
-                    j = CSng(FrmMain.Sweep2ToolStripTextBox.Text) / FrmMain.CellSizeZ / 1000
-                    If j < 0 Then j = 0
-                    If j > FrmMain._sizeOfZ Then j = FrmMain._sizeOfZ
-                    k = (CSng(FrmMain.Sweep1ToolStripTextBox.Text) / FrmMain.CellSizeX / 1000)
-                    plotCursorX = GetXPlotCursor(k)
-                    ' Columns are counted from the left, past the PML and the left port padding.
-                    ' For example, PML 10, portdxLeft 5 and k 20 give column 35.
-                    k = CInt(_CFS_PML_Depth + FrmMain.portdxLeft + k)
-                    If k < _CFS_PML_Depth + FrmMain.portdxLeft Then k = _CFS_PML_Depth + FrmMain.portdxLeft
-                    If k > FrmMain._sizeOfX - _CFS_PML_Depth - FrmMain.portdxRight Then k = FrmMain._sizeOfX - _CFS_PML_Depth - FrmMain.portdxRight
+                    k = CSng(FrmMain.Sweep2ToolStripTextBox.Text) / FrmMain.CellSizeZ / 1000
+                    If k < 0 Then k = 0
+                    If k > FrmMain._sizeOfZ Then k = FrmMain._sizeOfZ
+                    i = (CSng(FrmMain.Sweep1ToolStripTextBox.Text) / FrmMain.CellSizeX / 1000)
+                    plotCursorX = GetXPlotCursor(i)
+                    ' Columns are counted from the left, past the PML, the margin and the left
+                    ' port padding. For example, PML 10, margin 2, portdxLeft 5 and i 20 give
+                    ' column 37.
+                    i = CInt(_CFS_PML_Depth + FrmMain.FDTDmarginX + FrmMain.portdxLeft + i)
+                    If i < _CFS_PML_Depth + FrmMain.portdxLeft Then i = _CFS_PML_Depth + FrmMain.portdxLeft
+                    If i > FrmMain._sizeOfX - _CFS_PML_Depth - FrmMain.portdxRight Then i = FrmMain._sizeOfX - _CFS_PML_Depth - FrmMain.portdxRight
 
-                Case "z"
+                Case Theta
                     index = FrmMain._sizeOfZ
                     magnitudes.maxFrequency = index * FrmMain.CellSizeZ * 1000
-                    j = (CSng(FrmMain.Sweep1ToolStripTextBox.Text) / FrmMain.CellSizeX / 1000)
-                    plotCursorX = GetXPlotCursor(j)
-                    j = CInt(_CFS_PML_Depth + FrmMain.portdxLeft - j)
-                    If j < _CFS_PML_Depth + FrmMain.portdxLeft Then j = _CFS_PML_Depth + FrmMain.portdxLeft
-                    If j > FrmMain._sizeOfX - _CFS_PML_Depth - FrmMain.portdxRight Then j = FrmMain._sizeOfX - _CFS_PML_Depth - FrmMain.portdxRight
-                    k = (CSng(FrmMain.Sweep1ToolStripTextBox.Text) / FrmMain.CellSizeY / 1000)
-                    plotCursorY = GetYPlotCursor(k)
-                    k = CInt(FrmMain._sizeOfY - _CFS_PML_Depth - FrmMain.portdyTop - k)
-                    If k < _CFS_PML_Depth + FrmMain.portdyTop Then k = _CFS_PML_Depth + FrmMain.portdyTop
-                    If k > FrmMain._sizeOfY - _CFS_PML_Depth - FrmMain.portdyBottom Then k = FrmMain._sizeOfY - _CFS_PML_Depth - FrmMain.portdyBottom
+                    i = (CSng(FrmMain.Sweep1ToolStripTextBox.Text) / FrmMain.CellSizeX / 1000)
+                    plotCursorX = GetXPlotCursor(i)
+                    i = CInt(_CFS_PML_Depth + FrmMain.FDTDmarginX + FrmMain.portdxLeft + i)
+                    If i < _CFS_PML_Depth + FrmMain.portdxLeft Then i = _CFS_PML_Depth + FrmMain.portdxLeft
+                    If i > FrmMain._sizeOfX - _CFS_PML_Depth - FrmMain.portdxRight Then i = FrmMain._sizeOfX - _CFS_PML_Depth - FrmMain.portdxRight
+                    j = (CSng(FrmMain.Sweep1ToolStripTextBox.Text) / FrmMain.CellSizeY / 1000)
+                    plotCursorY = GetYPlotCursor(j)
+                    j = CInt(FrmMain._sizeOfY - _CFS_PML_Depth - FrmMain.portdyTop - FrmMain.FDTDmarginY - j)
+                    If j < _CFS_PML_Depth + FrmMain.portdyTop Then j = _CFS_PML_Depth + FrmMain.portdyTop
+                    If j > FrmMain._sizeOfY - _CFS_PML_Depth - FrmMain.portdyBottom Then j = FrmMain._sizeOfY - _CFS_PML_Depth - FrmMain.portdyBottom
             End Select
 
             Select Case FrmMain.sweepVariableString
-                Case "x"
+                Case Phi
                     ' The loop runs over the full line, PML cells included, giving index + 1
                     ' samples.
                     For i = 0 To index
@@ -119,62 +120,62 @@ Partial Public Class FDTDClass
                         End Select
                     Next
 
-                Case "y"
+                Case Radius
                     For j = 0 To index
                         Select Case FrmMain.viewField
                             Case FrmMain.viewFieldEnum.Ex
                                 If ElectricFieldX(i, j, k) > maxDisplayPlotGrid Then maxDisplayPlotGrid = ElectricFieldX(i, j, k)
                                 If ElectricFieldX(i, j, k) < minDisplayPlotGrid Then minDisplayPlotGrid = ElectricFieldX(i, j, k)
-                                temp(i) = ElectricFieldX(i, j, k)
+                                temp(j) = ElectricFieldX(i, j, k)
                             Case FrmMain.viewFieldEnum.Ey
                                 If ElectricFieldY(i, j, k) > maxDisplayPlotGrid Then maxDisplayPlotGrid = ElectricFieldY(i, j, k)
                                 If ElectricFieldY(i, j, k) < minDisplayPlotGrid Then minDisplayPlotGrid = ElectricFieldY(i, j, k)
-                                temp(i) = ElectricFieldY(i, j, k)
+                                temp(j) = ElectricFieldY(i, j, k)
                             Case FrmMain.viewFieldEnum.Ez
                                 If ElectricFieldZ(i, j, k) > maxDisplayPlotGrid Then maxDisplayPlotGrid = ElectricFieldZ(i, j, k)
                                 If ElectricFieldZ(i, j, k) < minDisplayPlotGrid Then minDisplayPlotGrid = ElectricFieldZ(i, j, k)
-                                temp(i) = ElectricFieldZ(i, j, k)
+                                temp(j) = ElectricFieldZ(i, j, k)
                             Case FrmMain.viewFieldEnum.Hx
                                 If MagneticFieldX(i, j, k) > maxDisplayPlotGrid Then maxDisplayPlotGrid = MagneticFieldX(i, j, k)
                                 If MagneticFieldX(i, j, k) < minDisplayPlotGrid Then minDisplayPlotGrid = MagneticFieldX(i, j, k)
-                                temp(i) = MagneticFieldX(i, j, k)
+                                temp(j) = MagneticFieldX(i, j, k)
                             Case FrmMain.viewFieldEnum.Hy
                                 If MagneticFieldY(i, j, k) > maxDisplayPlotGrid Then maxDisplayPlotGrid = MagneticFieldY(i, j, k)
                                 If MagneticFieldY(i, j, k) < minDisplayPlotGrid Then minDisplayPlotGrid = MagneticFieldY(i, j, k)
-                                temp(i) = MagneticFieldY(i, j, k)
+                                temp(j) = MagneticFieldY(i, j, k)
                             Case FrmMain.viewFieldEnum.Hz
                                 If MagneticFieldZ(i, j, k) > maxDisplayPlotGrid Then maxDisplayPlotGrid = MagneticFieldZ(i, j, k)
                                 If MagneticFieldZ(i, j, k) < minDisplayPlotGrid Then minDisplayPlotGrid = MagneticFieldZ(i, j, k)
-                                temp(i) = MagneticFieldZ(i, j, k)
+                                temp(j) = MagneticFieldZ(i, j, k)
                         End Select
                     Next
-                Case "z"
+                Case Theta
                     For k = 0 To index
                         Select Case FrmMain.viewField
                             Case FrmMain.viewFieldEnum.Ex
                                 If ElectricFieldX(i, j, k) > maxDisplayPlotGrid Then maxDisplayPlotGrid = ElectricFieldX(i, j, k)
                                 If ElectricFieldX(i, j, k) < minDisplayPlotGrid Then minDisplayPlotGrid = ElectricFieldX(i, j, k)
-                                temp(i) = ElectricFieldX(i, j, k)
+                                temp(k) = ElectricFieldX(i, j, k)
                             Case FrmMain.viewFieldEnum.Ey
                                 If ElectricFieldY(i, j, k) > maxDisplayPlotGrid Then maxDisplayPlotGrid = ElectricFieldY(i, j, k)
                                 If ElectricFieldY(i, j, k) < minDisplayPlotGrid Then minDisplayPlotGrid = ElectricFieldY(i, j, k)
-                                temp(i) = ElectricFieldY(i, j, k)
+                                temp(k) = ElectricFieldY(i, j, k)
                             Case FrmMain.viewFieldEnum.Ez
                                 If ElectricFieldZ(i, j, k) > maxDisplayPlotGrid Then maxDisplayPlotGrid = ElectricFieldZ(i, j, k)
                                 If ElectricFieldZ(i, j, k) < minDisplayPlotGrid Then minDisplayPlotGrid = ElectricFieldZ(i, j, k)
-                                temp(i) = ElectricFieldZ(i, j, k)
+                                temp(k) = ElectricFieldZ(i, j, k)
                             Case FrmMain.viewFieldEnum.Hx
                                 If MagneticFieldX(i, j, k) > maxDisplayPlotGrid Then maxDisplayPlotGrid = MagneticFieldX(i, j, k)
                                 If MagneticFieldX(i, j, k) < minDisplayPlotGrid Then minDisplayPlotGrid = MagneticFieldX(i, j, k)
-                                temp(i) = MagneticFieldX(i, j, k)
+                                temp(k) = MagneticFieldX(i, j, k)
                             Case FrmMain.viewFieldEnum.Hy
                                 If MagneticFieldY(i, j, k) > maxDisplayPlotGrid Then maxDisplayPlotGrid = MagneticFieldY(i, j, k)
                                 If MagneticFieldY(i, j, k) < minDisplayPlotGrid Then minDisplayPlotGrid = MagneticFieldY(i, j, k)
-                                temp(i) = MagneticFieldY(i, j, k)
+                                temp(k) = MagneticFieldY(i, j, k)
                             Case FrmMain.viewFieldEnum.Hz
                                 If MagneticFieldZ(i, j, k) > maxDisplayPlotGrid Then maxDisplayPlotGrid = MagneticFieldZ(i, j, k)
                                 If MagneticFieldZ(i, j, k) < minDisplayPlotGrid Then minDisplayPlotGrid = MagneticFieldZ(i, j, k)
-                                temp(i) = MagneticFieldZ(i, j, k)
+                                temp(k) = MagneticFieldZ(i, j, k)
                         End Select
                     Next
             End Select

@@ -291,7 +291,7 @@ Partial Public Class Frmmain
 
             ' The rest of the setup runs only when Initialise returns False. The order is:
             ' optional CPML, port count, bottom pour (layer 0), top pour (layer 1), parts, ports,
-            ' and finally node positions.
+            ' the joined gaps, and finally node positions.
             If deviceFlag = False Then
                 If FDTDPMLFlag = True Then
                     fdtd.Initialise_CPML2() ' cpml - uses PML_depth
@@ -309,6 +309,7 @@ Partial Public Class Frmmain
                 End If
                 fdtd.AddParts(boardComponentsTop, True, fdtdAntennaFlag, 1, 0)
                 fdtd.AddPorts(boardComponentsTop, True, fdtdAntennaFlag, 1, 0)
+                fdtd.FillInTheGaps()
                 fdtd.NodePositions()
 
                 showMetalFlag = True
