@@ -443,7 +443,11 @@ Public Class FdtdTests
     ''' Job 70: after a 60-step run each of View>Ex..Hz ticks itself alone, and the field view reads
     ''' that component under the pointer: at 10.2, 7.2 mm, by port 1, cell (10 + 2, 7 + 2) of the
     ''' margin-2 grid on Z level 14. S-parameters draws the ticked S11 in its colour on the lower plot (with the
-    ''' user's 0 to -40 dB limits); Wave switches it to the grid line plot.
+    ''' user's 0 to -40 dB limits); Wave switches it to the grid line plot, which draws Ez along the
+    ''' line through the cell the pointer reads at the typed place (X from the board's left, Y up from
+    ''' its bottom, Z the layer height, in mm): X sweep at Y 18, Z 14 is row 9; Y sweep at X 10, Z 14
+    ''' column 12; Z sweep at X = Y = 11 (it reads both from its first box) cell (13, 16). The plot's
+    ''' range is that line's extremes and the curve's highest point lies over its largest sample.
     ''' </summary>
     <Fact>
     Public Sub FieldViewsAndLowerPlot()
@@ -484,29 +488,7 @@ Public Class FdtdTests
                    Main.WaveToolStripMenuItem.PerformClick()
                    Assert.True(Main.WaveToolStripMenuItem.Checked And Not Main.SParametersToolStripMenuItem.Checked)
                    Assert.Equal(Frmmain.SPar_Wave.wave, Frmmain.FDTDModeDisplay)
-                   Main.SParametersToolStripMenuItem.PerformClick()
-               End Sub)
-        Assert.Empty(Ui.Boxes)
-    End Sub
-
-    ''' <summary>
-    ''' Job 70, Wave: after a 60-step run the lower plot draws Ez along the line through the cell the
-    ''' pointer reads at the typed place (X from the board's left, Y up from its bottom, Z the layer
-    ''' height, in mm; 1 mm cells, margin 2): X sweep at Y 18, Z 14 is row 9; Y sweep at X 10, Z 14
-    ''' column 12; Z sweep at X = Y = 11 (it reads both from its first box) cell (13, 16). The plot's
-    ''' range is that line's extremes and the curve's highest point lies over its largest sample.
-    ''' </summary>
-    <Fact>
-    Public Sub WavePlotsTheLineThroughTheTypedCell()
-        BuildPortLinePort()
-        Ui.Run(Sub()
-                   ApplySettings("1", "1", "60", "4", "2", "4")
-                   Main.StopFrequencyTextBox.Text = "20"
-                   Main.FDTDToolStripMenuItem2.PerformClick()
-                   Main.StartToolStripButton.PerformClick()
                    Main.EzToolStripMenuItem.PerformClick()
-                   Main.WaveToolStripMenuItem.PerformClick()
-                   Dim fd = Main.fdtd
                    Dim ez = fd.ElectricFieldZ
                    Dim sweeps = {(Main.XSweepToolStripMenuItem, "18", Frmmain._sizeOfX, Function(n As Integer) ez(n, 9, 14)),
                                  (Main.YSweepToolStripMenuItem, "10", Frmmain._sizeOfY, Function(n As Integer) ez(12, n, 14)),
