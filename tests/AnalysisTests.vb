@@ -311,9 +311,9 @@ Public Class AnalysisTests
     ''' <summary>
     ''' Jobs 48, 49: the step-change and shunt-arm corrections ask for a width or distance in mm and
     ''' change the selected line's length; a second click gives it back. An answer that is no number
-    ''' ends in the error box and leaves the length. A step from the 3.136 mm line (Ereff 3.34 on
+    ''' ends in the error box and leaves the length. A step from the 3.136 mm line (Ereff 3.46 on
     ''' 1.6 mm) to 0.5 mm shortens it by its open-end term times (1 - 0.5 / 3.136):
-    ''' 0.412 * 1.6 * 3.64 / 3.08 * 2.222 / 2.773 = 0.624 mm, times 0.841 = 0.525 mm.
+    ''' 0.412 * 1.6 * 3.76 / 3.20 * 2.222 / 2.773 = 0.620 mm, times 0.841 = 0.521 mm.
     ''' </summary>
     <Fact>
     Public Sub StepAndShuntArmCorrectionsAskAndGiveBack()
