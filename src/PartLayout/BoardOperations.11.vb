@@ -194,10 +194,12 @@ Partial Module BoardOperations
                             ' below, so the union compares like sizes.
                             padItem = currentPartObject.multipleDevice.padArray.padArrayList(0)
                             'NW dims
-                            currentBoardRect.X = padItem.rectangle.X
-                            currentBoardRect.Y = padItem.rectangle.Y
-                            currentBoardRect.Width = padItem.rectangle.Width / 1000!
-                            currentBoardRect.Height = padItem.rectangle.Height / 1000!
+                            If i = 0 AndAlso k = 0 Then
+                                currentBoardRect.X = offsetPoint.X + padItem.rectangleOffset.X * 10
+                                currentBoardRect.Y = offsetPoint.Y - padItem.rectangleOffset.Y * 10
+                                currentBoardRect.Width = padItem.rectangle.Width / 1000!
+                                currentBoardRect.Height = padItem.rectangle.Height / 1000!
+                            End If
                             For padIndex As Integer = 0 To currentPartObject.multipleDevice.padArray.padArrayList.Count - 1
                                 padItem = currentPartObject.multipleDevice.padArray.padArrayList(padIndex)
                                 ' Pad offsets are scaled by 10, and Y is subtracted, so offset Y
@@ -246,7 +248,7 @@ Partial Module BoardOperations
                             ' currentBoardRect starts as a zero rectangle at 0,0. Seeding it from
                             ' the first item's rectangle keeps that zero rectangle out of the
                             ' combined bounds.
-                            If i = 0 Then
+                            If i = 0 AndAlso k = 0 Then
                                 currentBoardRect = newRect
                             End If
                             currentBoardRect = UnionBounds(currentBoardRect, newRect)
