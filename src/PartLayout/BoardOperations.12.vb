@@ -108,6 +108,7 @@ Partial Module BoardOperations
             parts.Item(index) = partObj
         Next
 
+        paintArgs.Graphics.Dispose()
         Call ClearPartSelection(parts)
 
         ' The same list that came in, changed in place.
@@ -264,9 +265,8 @@ Partial Module BoardOperations
     End Sub
 
     ''' <summary>
-    ''' Same renumbering as RemapNodesPartFirst, with two differences. The board maximum counts only
-    ''' node1 to node4, and footprint pads are matched by node value alone without checking
-    ''' partNumber.
+    ''' Same renumbering as RemapNodesPartFirst, with one difference. Footprint pads are matched by
+    ''' node value alone without checking partNumber.
     ''' </summary>
     Public Sub RemapNodesPadFirst(ByRef parts As System.Collections.ArrayList, ByRef pastedObject As partObjectClass, ByRef nodeList As System.Collections.ArrayList)
 
@@ -274,10 +274,16 @@ Partial Module BoardOperations
         Dim partObj As partObjectClass
 
         For Each partObj In parts
-            maxNode = Max(partObj.part.node1, maxNode)
-            maxNode = Max(partObj.part.node2, maxNode)
-            maxNode = Max(partObj.part.node3, maxNode)
-            maxNode = Max(partObj.part.node4, maxNode)
+            If partObj.part.partType = Devicee And partObj.part.footPrintFlag = True Then
+                For Each pad As PadClass In partObj.multipleDevice.padArray.padArrayList
+                    maxNode = Max(pad.node, maxNode)
+                Next
+            Else
+                maxNode = Max(partObj.part.node1, maxNode)
+                maxNode = Max(partObj.part.node2, maxNode)
+                maxNode = Max(partObj.part.node3, maxNode)
+                maxNode = Max(partObj.part.node4, maxNode)
+            End If
         Next
 
         For Each partObj In pastedObject.multipleDevice.partArray
@@ -515,9 +521,9 @@ Partial Module BoardOperations
         Dim separatorIndex As Integer = text.IndexOf(ResourceStrings.GetString(7118))
         Dim textLength As Integer = text.Length
 
-        ' The zero result is used only when the separator index and the text length are both 0.
+        ' The zero result is used for empty text; text without the separator throws to the caller.
         ' Conversion failures in this function are not caught and reach the caller.
-        If textLength <> separatorIndex Or separatorIndex <> 0 Then
+        If textLength <> 0 Then
             Dim valueText As String
 
             valueText = text.Substring(0, separatorIndex)
