@@ -23,7 +23,7 @@ Partial Module BoardOperations
         ' Scans back to the last "."; with no dot IFileNo reaches 0 and the whole name becomes the
         ' suffix. For example, "amp.tdp" has length 7 and its dot at 4, so Right(…, 3) gives
         ' "tdp".
-        While IFileNo > 0 And Mid(pFilename, IFileNo, 1) <> "."
+        While IFileNo > 0 AndAlso Mid(pFilename, IFileNo, 1) <> "."
             IFileNo = IFileNo - 1
         End While
         Dim PartSuffix As String = Microsoft.VisualBasic.Right(pFilename, pFilename.Length - IFileNo)
@@ -49,6 +49,7 @@ Partial Module BoardOperations
             End Select
             Dim xFileStream As New FileStream(pLocation & pFilename, FileMode.Open, FileAccess.Read)
             Dim xStreamreader As New StreamReader(xFileStream)
+            Try
             Dim ISortFreq As Integer
             Dim paraData As Frmmain.optionLineParam
             Dim paraFlag As Boolean = False
@@ -118,7 +119,7 @@ Partial Module BoardOperations
                 Select Case IOption
                     Case 0, 3
                         ichip = xStreamreader.ReadLine
-                        ichip.Trim(" ")
+                        ichip = ichip.Trim(" ")
                     Case 8
                         ichip = xStreamreader.ReadLine
                         Dim s As String = ichip.Trim(" ")
@@ -240,7 +241,7 @@ Partial Module BoardOperations
 
                     Case "MA"
                         ChartUtilities.ConvertDataFormat("MA", frequencyresponseArray, frequencyResponseArrayTemp)
-                        ConvertSParameters(frequencyresponseArray, pDevice, paraData.frequencyUnit)
+                        ConvertSParameters(frequencyResponseArrayTemp, pDevice, paraData.frequencyUnit)
 
                     Case "RI"
                         ConvertSParameters(frequencyresponseArray, pDevice, paraData.frequencyUnit)
@@ -249,8 +250,10 @@ Partial Module BoardOperations
             End If
 
 
+            Finally
             xStreamreader.Close()
             xFileStream.Close()
+            End Try
         End If
     End Sub
 
