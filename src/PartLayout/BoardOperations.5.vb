@@ -182,6 +182,7 @@ Partial Module BoardOperations
                         End Select
 
                     Case Frmmain.Openn
+                        partBoundary.Width = partBoundary.Width * 1.25
                         partBoundary.Height = partBoundary.Height * 0.75
                         Select Case partObject.part.rotation
                             Case 3
@@ -305,7 +306,7 @@ Partial Module BoardOperations
 
                     ' We save the offset of the cursor, from the center of the component, in cursorOffset.X and cursorOffset.Y
                     Frmmain.cursorOffset.X = i.part.positionX - mousePosition.X
-                    Frmmain.cursorOffset.Y = mousePosition.Y - i.part.positionY
+                    Frmmain.cursorOffset.Y = i.part.positionY - mousePosition.Y
                     pastelocation = i.part.positionX
                     pastelocationy = i.part.positionY
                     ' Picking up a saved device switches the editor to paste mode.
