@@ -161,6 +161,7 @@ Module BoardOperations
                     isAdded = isAdded + 1
                 Next
             Else
+                ReDim nodes1(4)
                 nodes1(1) = pp1.part.node1
                 nodes1(2) = pp1.part.node2
                 nodes1(3) = pp1.part.node3
@@ -175,8 +176,8 @@ Module BoardOperations
                     nPorts1 = pp1.part.numberOfPorts
                 End If
             End If
-            For k = 1 To voltsNodes
-                For l = 1 To nPorts1
+            For k = 0 To voltsNodes
+                For l = 0 To nPorts1
                     ' The device may itself appear in parts; comparing part numbers keeps it from
                     ' matching against itself.
                     If pp1.part.partNumber <> device.part.partNumber Then
@@ -187,8 +188,8 @@ Module BoardOperations
                                     If PartPlacement.IsFootprintPart(pp2.part) Then
                                         For j = 0 To pp2.multipleDevice.padArray.padArrayList.Count - 1
                                             pad = pp2.multipleDevice.padArray.padArrayList(j)
-                                            If nodes1(k) = pad.node Then
-                                                nodes1(k) = 0
+                                            If nodes2(k) = pad.node Then
+                                                pad.node = 0
                                             End If
                                             pp2.multipleDevice.padArray.padArrayList(j) = pad
                                         Next j
@@ -211,10 +212,11 @@ Module BoardOperations
                                     If PartPlacement.IsFootprintPart(pp2.part) Then
                                         For j = 0 To pp2.multipleDevice.padArray.padArrayList.Count - 1
                                             pad = pp2.multipleDevice.padArray.padArrayList(j)
-                                            nodes2OR(j) = pad.node
-                                            If nodes2(k) = nodes2OR(m) And nodes2OR(m) > 0 Then
-                                                nodes2OR(m) = 0
+                                            nodes2OR(0) = pad.node
+                                            If nodes2(k) = nodes2OR(0) And nodes2OR(0) > 0 Then
+                                                nodes2OR(0) = 0
                                             End If
+                                            pad.node = nodes2OR(0)
                                             pp2.multipleDevice.padArray.padArrayList(j) = pad
                                         Next
                                     Else
@@ -332,7 +334,7 @@ Module BoardOperations
             nodes2(3) = pp1.part.node3
             nodes2(4) = pp1.part.node4
             For i = 1 To 4
-                If nodes1(k) = 0 Or nodes1(i) = nodes2(k) And (pp1.part.partType = Frmmain.Portt Or pp1.part.partType = Frmmain.Openn Or pp1.part.partType = Frmmain.Closedd) Then
+                If nodes1(i) = 0 Or nodes1(i) = nodes2(1) And (pp1.part.partType = Frmmain.Portt Or pp1.part.partType = Frmmain.Openn Or pp1.part.partType = Frmmain.Closedd) Then
                     getit = True
                     Exit For
                 End If
