@@ -92,6 +92,7 @@ Namespace PartLayout
             destinationPart.node2 = sourcePart.node2
             destinationPart.node3 = sourcePart.node3
             destinationPart.node4 = sourcePart.node4
+            destinationPart.node5 = sourcePart.node5
             destinationPart.saveNode1 = sourcePart.saveNode1
             destinationPart.saveNode2 = sourcePart.saveNode2
             destinationPart.saveNode3 = sourcePart.saveNode3
