@@ -72,8 +72,8 @@ Partial Module BoardOperations
                                     End If
                                     e.Graphics.FillEllipse(backgroundBrush, fillRectangle)
                                 Else
-                                    fillRectangle.X = PadInstance.rectangle.X / 10 - Selrorio.Frmmain.copperPourGap + origin.X
-                                    fillRectangle.Y = PadInstance.rectangle.Y / 10 - Selrorio.Frmmain.copperPourGap + origin.Y
+                                    fillRectangle.X = PadInstance.rectangle.X / 10 + origin.X
+                                    fillRectangle.Y = PadInstance.rectangle.Y / 10 + origin.Y
                                     fillRectangle.Width = PadInstance.rectangle.Width
                                     fillRectangle.Height = fillRectangle.Width
                                     If mirror = True Then
@@ -744,6 +744,9 @@ Partial Module BoardOperations
                         End If
                 End Select
         End Select
+        outlinePen.Dispose()
+        foregroundBrush.Dispose()
+        backgroundBrush.Dispose()
     End Sub
 
 End Module
