@@ -346,6 +346,7 @@ Partial Module BoardOperations
                     For searchIndex As Integer = 0 To portObject.multipleDevice.partArray.Count - 1
                         subThisPartObject = portObject.multipleDevice.partArray.Item(searchIndex)
                         containerPartObject = subThisPartObject
+                        subPartCount = If(containerPartObject.part.partType = Frmmain.Subcircuitt, containerPartObject.multipleDevice.partArray.Count - 1, 0)
 
                         connectorSelected = False
                         For subPartIndex As Integer = 0 To subPartCount
@@ -468,7 +469,7 @@ Partial Module BoardOperations
 
                         '*** Now devices with ports connected to the subcircuit, have been amended to have their ports deleted
                         '*** Store away the changes
-                        portObject.multipleDevice.partArray.Item(searchIndex) = subThisPartObject
+                        portObject.multipleDevice.partArray.Item(searchIndex) = If(containerPartObject.part.partType = Frmmain.Subcircuitt, containerPartObject, subThisPartObject)
 
                         If portFound = True Then
                             Exit For
@@ -643,7 +644,7 @@ Partial Module BoardOperations
             saveDialog.FileName = Frmmain.openSaveName
 
 
-            If saveDialog.ShowDialog = DialogResult.OK Then
+            If errorFlag = False AndAlso saveDialog.ShowDialog = DialogResult.OK Then
                 '*** Save the file path and open file variables
 
                 saveDialog.FileName = AppendIfMissing(saveDialog.FileName, ".CKT")
@@ -652,6 +653,7 @@ Partial Module BoardOperations
                 System.IO.FileAccess.Write)
 
                 Dim oWrite As New System.IO.BinaryWriter(SaveFileStream)
+                Try
 
                 Dim tempSParameterData As New SParameterDataClass(0, 0)
                 thisPartObject.part.fileName = GetLastSegment(saveDialog.FileName)
@@ -660,8 +662,10 @@ Partial Module BoardOperations
                 GerberWriter.SaveDeviceData(oWrite, thisPartObject, Frmmain.parts, tempSParameterData)
 
 
-                oWrite.Close()
-                SaveFileStream.Close()
+                Finally
+                    oWrite.Close()
+                    SaveFileStream.Close()
+                End Try
 
 
             End If
