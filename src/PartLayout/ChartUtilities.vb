@@ -325,7 +325,7 @@ Namespace PartLayout
                 DrawArc(e, Pn, x10, y10, x2, y2, r2, xCenter)
 
                 Dim yContour1ImaginaryValues As New PointF
-                yContour1ImaginaryValues.X = Math.Sqrt(Math.Pow(r2, 2) - Math.Pow((x10 - y2), 2))
+                yContour1ImaginaryValues.X = x2 - Math.Sqrt(Math.Pow(r2, 2) - Math.Pow((y10 - y2), 2))
                 yContour1ImaginaryValues.Y = y10
                 arc1WindowValues.Add(0.2)
                 arc1WindowValues.Add(yContour1ImaginaryValues)
@@ -451,6 +451,8 @@ Namespace PartLayout
 
             Catch ex As Exception
                 ShowErrorMessage(ResourceStrings.GetString(56023), ex)
+            Finally
+                Yellow.Dispose()
             End Try
         End Sub
 
@@ -700,6 +702,8 @@ Namespace PartLayout
 
             Catch ex As Exception
                 ShowErrorMessage(ResourceStrings.GetString(56032), ex)
+            Finally
+                Yellow.Dispose()
             End Try
 
         End Sub
@@ -994,7 +998,7 @@ Namespace PartLayout
                     ' At the last character the loop exits with center1 one past it. A token that
                     ' ends the line is therefore returned whole, and cIndex ends at Length + 1.
                     ' ParseSParameterLine relies on that value to see that the line is used up.
-                    If (cIndex >= compString.Length()) Then
+                    If (cIndex > compString.Length()) Then
                         Exit While
                     End If
                     If (cIndex > compString.Length()) Then
@@ -1614,6 +1618,8 @@ Namespace PartLayout
                 Next
             Catch ex As Exception
                 ShowErrorMessage(ResourceStrings.GetString(56317), ex)
+            Finally
+                emittedpen.Dispose()
             End Try
         End Sub
 
@@ -1653,10 +1659,9 @@ Namespace PartLayout
                 x1 = real1
                 y1 = imaginary1
             End If
-            ' This is cleared on every call, including right after a skipped point. The next
-            ' accepted point is therefore joined to the last accepted one across the gap; no new
-            ' segment starts.
-            firstPointRadiusFlag = False
+            ' This is cleared only after an accepted point. After a skipped point it stays set,
+            ' so the next accepted point starts a new segment.
+            firstPointRadiusFlag = insideSmithChartFlag
             insideSmithChartFlag = False
         End Sub
 
@@ -1680,6 +1685,7 @@ Namespace PartLayout
                     ' DrawClippedLine.
                     e.Graphics.DrawRectangle(markerPen, centerX + markerData.real * centerX - 4, centerY - markerData.imaginary * centerY - 4, 8, 8)
                 End If
+                markerPen.Dispose()
             Catch ex As Exception
                 ShowErrorMessage(ResourceStrings.GetString(56326), ex)
             End Try
@@ -1727,7 +1733,7 @@ Namespace PartLayout
             'Inputs: dataFormat As String, polarList As ArrayList, rectangularList As ArrayList
             'Returns: void
             'Side effects: fills one of the two lists from the other
-            'Calls: ToRealPart, ToImaginaryPart, DecibelToLinear, ComplexMagnitude, ComplexPhase
+            'Calls: ToRealPart, ToImaginaryPart, DecibelToLinear, ComplexMagnitude, ComplexPhaseDegrees
             'Description: Converts magnitude/angle or decibel/angle data into real/imaginary
             '             data, or real/imaginary data into magnitude/phase data.
 
@@ -1854,25 +1860,24 @@ Namespace PartLayout
                             polarData.s42Mag = ComplexMagnitude(rectangularData.s42Mag, rectangularData.s42Ang)
                             polarData.s43Mag = ComplexMagnitude(rectangularData.s43Mag, rectangularData.s43Ang)
                             polarData.s44Mag = ComplexMagnitude(rectangularData.s44Mag, rectangularData.s44Ang)
-                            ' ComplexPhase returns radians limited to -π/2..π/2, while the other
-                            ' two cases take angles in degrees. ComplexPhaseDegrees is the degree
-                            ' form that accounts for the quadrant.
-                            polarData.s11Ang = ComplexPhase(rectangularData.s11Mag, rectangularData.s11Ang)
-                            polarData.s12Ang = ComplexPhase(rectangularData.s12Mag, rectangularData.s12Ang)
-                            polarData.s13Ang = ComplexPhase(rectangularData.s13Mag, rectangularData.s13Ang)
-                            polarData.s14Ang = ComplexPhase(rectangularData.s14Mag, rectangularData.s14Ang)
-                            polarData.s21Ang = ComplexPhase(rectangularData.s21Mag, rectangularData.s21Ang)
-                            polarData.s22Ang = ComplexPhase(rectangularData.s22Mag, rectangularData.s22Ang)
-                            polarData.s23Ang = ComplexPhase(rectangularData.s23Mag, rectangularData.s23Ang)
-                            polarData.s24Ang = ComplexPhase(rectangularData.s24Mag, rectangularData.s24Ang)
-                            polarData.s31Ang = ComplexPhase(rectangularData.s31Mag, rectangularData.s31Ang)
-                            polarData.s32Ang = ComplexPhase(rectangularData.s32Mag, rectangularData.s32Ang)
-                            polarData.s33Ang = ComplexPhase(rectangularData.s33Mag, rectangularData.s33Ang)
-                            polarData.s34Ang = ComplexPhase(rectangularData.s34Mag, rectangularData.s34Ang)
-                            polarData.s41Ang = ComplexPhase(rectangularData.s41Mag, rectangularData.s41Ang)
-                            polarData.s42Ang = ComplexPhase(rectangularData.s42Mag, rectangularData.s42Ang)
-                            polarData.s43Ang = ComplexPhase(rectangularData.s43Mag, rectangularData.s43Ang)
-                            polarData.s44Ang = ComplexPhase(rectangularData.s44Mag, rectangularData.s44Ang)
+                            ' ComplexPhaseDegrees gives the angle in degrees in the correct
+                            ' quadrant, matching the degrees taken by the other two cases.
+                            polarData.s11Ang = ComplexPhaseDegrees(rectangularData.s11Mag, rectangularData.s11Ang)
+                            polarData.s12Ang = ComplexPhaseDegrees(rectangularData.s12Mag, rectangularData.s12Ang)
+                            polarData.s13Ang = ComplexPhaseDegrees(rectangularData.s13Mag, rectangularData.s13Ang)
+                            polarData.s14Ang = ComplexPhaseDegrees(rectangularData.s14Mag, rectangularData.s14Ang)
+                            polarData.s21Ang = ComplexPhaseDegrees(rectangularData.s21Mag, rectangularData.s21Ang)
+                            polarData.s22Ang = ComplexPhaseDegrees(rectangularData.s22Mag, rectangularData.s22Ang)
+                            polarData.s23Ang = ComplexPhaseDegrees(rectangularData.s23Mag, rectangularData.s23Ang)
+                            polarData.s24Ang = ComplexPhaseDegrees(rectangularData.s24Mag, rectangularData.s24Ang)
+                            polarData.s31Ang = ComplexPhaseDegrees(rectangularData.s31Mag, rectangularData.s31Ang)
+                            polarData.s32Ang = ComplexPhaseDegrees(rectangularData.s32Mag, rectangularData.s32Ang)
+                            polarData.s33Ang = ComplexPhaseDegrees(rectangularData.s33Mag, rectangularData.s33Ang)
+                            polarData.s34Ang = ComplexPhaseDegrees(rectangularData.s34Mag, rectangularData.s34Ang)
+                            polarData.s41Ang = ComplexPhaseDegrees(rectangularData.s41Mag, rectangularData.s41Ang)
+                            polarData.s42Ang = ComplexPhaseDegrees(rectangularData.s42Mag, rectangularData.s42Ang)
+                            polarData.s43Ang = ComplexPhaseDegrees(rectangularData.s43Mag, rectangularData.s43Ang)
+                            polarData.s44Ang = ComplexPhaseDegrees(rectangularData.s44Mag, rectangularData.s44Ang)
                             polarList.Add(polarData)
                         Next
                 End Select
