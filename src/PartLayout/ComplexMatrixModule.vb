@@ -216,7 +216,7 @@ Module ComplexMatrixModule
         For i = 0 To lastRow
             If ((augmented(i, i).re = 0) And (augmented(i, i).im = 0)) Then
                 For j = i + 1 To lastRow
-                    candidate = augmented(i, j)
+                    candidate = augmented(j, i)
                     If ((candidate.re <> 0) Or (candidate.im <> 0)) Then
                         SwapRows(i, j, augmented)
                         Exit For
@@ -238,8 +238,8 @@ Module ComplexMatrixModule
 
         For i = 0 To lastRow
             If (augmented(i, i).re = 0 And augmented(i, i).im = 0) Then
-                For j = lastRow To i
-                    candidate = augmented(i, j)
+                For j = lastRow To i Step -1
+                    candidate = augmented(j, i)
                     If ((candidate.re <> 0) Or (candidate.im <> 0)) Then
                         SwapRows(i, j, augmented)
                         Exit For
@@ -351,7 +351,7 @@ Module ComplexMatrixModule
         For i = 0 To lastRow
             If ((augmented(i, i).re = 0) And (augmented(i, i).im = 0)) Then
                 For j = i + 1 To lastRow
-                    candidate = augmented(i, j)
+                    candidate = augmented(j, i)
                     If ((candidate.re <> 0) Or (candidate.im <> 0)) Then
                         SwapRows(i, j, augmented)
                         Exit For
