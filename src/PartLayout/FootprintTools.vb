@@ -81,7 +81,7 @@ Module FootprintTools
 
             Next
             ' The next column's span starts where this one ended.
-            y = Yint
+            y = a * x + b
 
         Next
     End Sub
@@ -788,6 +788,8 @@ Module FootprintTools
             Frmmain.footPrintForm.ConnectionPointYTextBox.Text = CStr(PartPlacement.RoundToThousandth((Frmmain.footPrintForm.PictureBox1.Height - varPad.connectionPoint.Y) / scale - Frmmain.origin.Y))
 
         End If
+        sbrush.Dispose()
+        sbrushDrill.Dispose()
 
     End Sub
 
@@ -917,12 +919,14 @@ Module FootprintTools
 
 
         'find left
+        flagPadNameFound = False
         For ipads = 0 To tempPadArrayList.padArrayList.Count - 1
             varPad = CType(tempPadArrayList.padArrayList.Item(ipads), PadClass)
 
             If varPad.portName.ToLower = "left" Then
                 Dim addedIndex As Integer = padarraylist2.padArrayList.Add(varPad)
                 tempPadArrayList.padArrayList.RemoveAt(ipads)
+                flagPadNameFound = True
 
                 Exit For
             End If
