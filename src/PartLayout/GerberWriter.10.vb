@@ -26,6 +26,7 @@ Partial Module GerberWriter
             Dim excep1 As Boolean
             Dim oldData As Frmmain.ListItemData
             Dim pen_blue As New System.Drawing.Pen(Brushes.Aqua)
+            pen_blue.Dispose()
             excep1 = False
             ' Any other header skips every read below. The method still synthesizes and redraws
             ' with the existing globals, and returns True.
