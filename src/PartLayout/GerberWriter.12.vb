@@ -67,11 +67,12 @@ Partial Module GerberWriter
             For k = 0 To reading - 1
                 Dim pointarraytopb(7) As PointF
                 Dim pointarrayBottomb(7) As PointF
-                ' The top points are read only to advance the stream past this record. Just the
+                ' The points are read into the top array and copied to the bottom array. Just the
                 ' bottom array is stored.
                 For ki = 0 To 7
                     pointarraytopb(ki).X = readerc.ReadSingle
                     pointarraytopb(ki).Y = readerc.ReadSingle
+                    pointarrayBottomb(ki) = pointarraytopb(ki)
                 Next
 
                 Dim cb As Integer = bottomCopperPourClassc.copperArrayList.Add(pointarrayBottomb)
@@ -87,6 +88,7 @@ Partial Module GerberWriter
                 For ki = 0 To 7
                     pointarraytopb(ki).X = readerc.ReadSingle
                     pointarraytopb(ki).Y = readerc.ReadSingle
+                    pointarrayBottomb(ki) = pointarraytopb(ki)
                 Next
 
                 Dim cb As Integer = bottomCopperPourClassc.boardArrayList.Add(pointarrayBottomb)
