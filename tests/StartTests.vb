@@ -61,10 +61,11 @@ Public Class StartTests
 
     <Fact>
     Public Sub ClosingWritesTheSettingsFileAndTheNextStartReadsIt()
-        Dim file As String = Nothing
+        Dim file As String = Nothing, opened As Size
         Ui.Run(Sub()
                    Dim main = AppAccessors.Forms.MainForm
                    main.Show()
+                   opened = main.Size
                    file = main.setUpPath & main.setUpFile
                    Frmmain.savedFlag = True
                    main.Close()
@@ -75,12 +76,12 @@ Public Class StartTests
         Assert.Equal("60707", lines(0))
         Assert.Equal(33, lines.Length)
         ' The next start reads it. With the placeholder strings no key matches the ids read, so
-        ' no size comes back and the window falls to its minimum size.
+        ' no size comes back and the window keeps the size it opens with.
         Ui.Run(Sub() AppAccessors.Forms.MainForm.Show())
         Assert.Empty(Ui.Boxes)
         Ui.Run(Sub()
                    Dim main = AppAccessors.Forms.MainForm
-                   Assert.Equal(main.MinimumSize, main.Size)
+                   Assert.Equal(opened, main.Size)
                    main.ClientSize = New Size(1768, 703)
                End Sub)
     End Sub

@@ -102,8 +102,7 @@ Module GerberWriter
     End Sub
     ''' <summary>
     ''' Reads key/value lines into the main form and Frmmain. If the first line does not match the
-    ''' signature, no keys are read, but the form size is still set below, from width and height
-    ''' left at 0.
+    ''' signature, no keys are read and the form keeps its current size.
     ''' </summary>
     Public Sub LoadSettings(ByVal path As String, ByVal fileName As String)
         Dim s1 As String
@@ -116,6 +115,7 @@ Module GerberWriter
 
         Dim fs As New FileStream(path + fileName, FileMode.Open, FileAccess.Read)
         Dim sr As New StreamReader(fs)
+        Try
         i = 0
         s1 = sr.ReadLine
         s1 = s1.Trim
@@ -219,12 +219,14 @@ Module GerberWriter
             End While
         End If
         ' Size is set once, after all lines are read, so width and height can appear in either
-        ' order. A missing key leaves that dimension at 0.
-        AppAccessors.Forms.MainForm.Size = New Size(width, height)
+        ' order. A missing key keeps the form's current value for that dimension.
+        AppAccessors.Forms.MainForm.Size = New Size(If(width > 0, width, AppAccessors.Forms.MainForm.Width), If(height > 0, height, AppAccessors.Forms.MainForm.Height))
         ' Reached only if the file opened and every line converted without throwing.
         Frmmain.loadedFlag = True
+        Finally
         sr.Close()
         fs.Close()
+        End Try
     End Sub
     ''' <summary>
     ''' Writes the signature line, then 32 prefix-plus-value lines, well within the 100 lines
