@@ -35,22 +35,27 @@ Partial Friend Module GerberWriter
                     AppAccessors.Forms.MainForm.NewToolStripButton_Click(sender, args)
                     inputStream = New FileStream(filePath, FileMode.Open, FileAccess.Read)
                     reader = New BinaryReader(inputStream)
-                    AppAccessors.Forms.ConversionForm.InputLabel.Text = filePath
-                    AppAccessors.Forms.MainForm.ClearAllArrays1(False)
-                    ' Read order must match the saved layout: a header string, then the major and
-                    ' minor versions as Int32.
-                    header = reader.ReadString()
-                    Dim majorVersion As Integer = reader.ReadInt32()
-                    minorVersion = reader.ReadInt32()
-                    ' Only files stored as version 1.4 are loaded.
-                    If majorVersion = 1 And minorVersion = 4 Then
-                        Dim loaded As Boolean = LoadProjectFile(reader, Selrorio.Frmmain.boardComponentsTop, Selrorio.Frmmain.parts, Selrorio.Frmmain.SParameterData, header)
-                    End If
-                    ' Both the reader and the stream are closed before the same path is reopened
-                    ' with FileMode.Create. An open read handle would block opening the file for
-                    ' writing.
-                    reader.Close()
-                    inputStream.Close()
+                    Dim loadFailed As Boolean = True
+                    Try
+                        AppAccessors.Forms.ConversionForm.InputLabel.Text = filePath
+                        AppAccessors.Forms.MainForm.ClearAllArrays1(False)
+                        ' Read order must match the saved layout: a header string, then the major and
+                        ' minor versions as Int32.
+                        header = reader.ReadString()
+                        Dim majorVersion As Integer = reader.ReadInt32()
+                        minorVersion = reader.ReadInt32()
+                        ' Only files stored as version 1.4 are loaded.
+                        If majorVersion = 1 And minorVersion = 4 Then
+                            loadFailed = LoadProjectFile(reader, Selrorio.Frmmain.boardComponentsTop, Selrorio.Frmmain.parts, Selrorio.Frmmain.SParameterData, header)
+                        End If
+                    Finally
+                        ' Both the reader and the stream are closed before the same path is reopened
+                        ' with FileMode.Create. An open read handle would block opening the file for
+                        ' writing.
+                        reader.Close()
+                        inputStream.Close()
+                    End Try
+                    If loadFailed Then Continue For
                     Dim outputName As String = BoardOperations.GetLastSegment(filePath)
                     If outputName.Contains(ResourceStrings.GetString(37746)) Or outputName.Contains(ResourceStrings.GetString(62042)) Then
                         outputName = Strings.Left(outputName, outputName.Length - 4)
@@ -60,14 +65,17 @@ Partial Friend Module GerberWriter
                     ' replaces the file in place.
                     Dim outputStream As New FileStream(filePath, FileMode.Create, FileAccess.Write)
                     Dim writer As New BinaryWriter(outputStream)
-                    AppAccessors.Forms.ConversionForm.OutputLabel.Text = filePath
-                    SaveDesign(writer, Selrorio.Frmmain.boardComponentsTop, Selrorio.Frmmain.parts, Selrorio.Frmmain.SParameterData)
-                    writer.Close()
-                    outputStream.Close()
+                    Try
+                        AppAccessors.Forms.ConversionForm.OutputLabel.Text = filePath
+                        SaveDesign(writer, Selrorio.Frmmain.boardComponentsTop, Selrorio.Frmmain.parts, Selrorio.Frmmain.SParameterData)
+                    Finally
+                        writer.Close()
+                        outputStream.Close()
+                    End Try
                 End If
             Next
         Catch caughtException As Exception
-            ChartUtilities.ShowErrorMessage(ResourceStrings.GetString(57456), ex)
+            ChartUtilities.ShowErrorMessage(ResourceStrings.GetString(57456), caughtException)
         End Try
     End Sub
 
