@@ -25,7 +25,7 @@ Partial Module GerberWriter
                     ' written as 800.
                     sw.WriteLine(ResourceStrings.GetString(58030) & appertureHoleCount & ResourceStrings.GetString(58039) & partObject.vias.diameter * 1000 & ResourceStrings.GetString(57813))
                     partObject.part.appertureHole = appertureHoleCount
-                    partObject.vias.apperture = polygonApperturePackage.Index
+                    partObject.vias.apperture = appertureHoleCount
                     polygonApperturePackage.Index = appertureHoleCount
                     polygonApperturePackage.Weight = partObject.vias.diameter
                     i = apertureInfoArrayList.Add(polygonApperturePackage)
