@@ -114,8 +114,8 @@ Public Sub WriteGerberPart(ByRef writer As StreamWriter, ByRef partObject As Sel
             Case Selrorio.Frmmain.Radial_Stubb
 
                 writer.WriteLine("G36*")
-                ' G02 selects clockwise circular mode before the stub outline is traced.
-                writer.WriteLine("G02*")
+                ' G01 selects linear mode before the stub outline is traced.
+                writer.WriteLine("G01*")
                 ' Stub point Y values are subtracted from the part position, which is the opposite
                 ' sign to the diagonal line's corner points.
                 writer.WriteLine("X" & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + partObject.part.positionX / 10 + partObject.radialStub.pointArray(0).X / 10) & "Y" & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + partObject.part.positionY / 10 - partObject.radialStub.pointArray(0).Y / 10)) & "D02*")
@@ -145,9 +145,8 @@ Public Sub WriteGerberPart(ByRef writer As StreamWriter, ByRef partObject As Sel
                         Select Case pad.drawtype
                             Case Selrorio.Frmmain.DrawTypeEnum.circle
                                 writer.WriteLine("%ADD" & pad.apperture & "C," & FormatMicrons(7) & "*%")
-                                ' The flash is offset by half the pad width in X and by half the
-                                ' part length in Y.
-                                writer.WriteLine("X" & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pad.rectangle.X / 10 + pad.rectangle.Width * 500) & "Y" & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pad.rectangle.Y / 10 + partObject.part.length * 500)) & "D03*")
+                                ' The flash is offset by half the pad width in X and in Y.
+                                writer.WriteLine("X" & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pad.rectangle.X / 10 + pad.rectangle.Width * 500) & "Y" & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pad.rectangle.Y / 10 + pad.rectangle.Width * 500)) & "D03*")
 
                             Case Selrorio.Frmmain.DrawTypeEnum.rectangle
                                 writer.WriteLine("G36*")
