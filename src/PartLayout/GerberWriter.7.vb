@@ -130,6 +130,7 @@ Partial Module GerberWriter
             
             
          WritePen (writer, pen1)
+         pen1.Dispose()
             
             
          WritePen (writer, Selrorio.Frmmain.lumpedPen)
@@ -456,9 +457,10 @@ Partial Module GerberWriter
             
 
         Catch ex As Exception
-            ' The failure is shown to the user and not rethrown. The caller gets no signal that
-            ' the save failed, and the writer stays open with whatever was already written.
+            ' The failure is shown to the user and then rethrown, so the caller knows the save
+            ' failed. The writer stays open with whatever was already written.
             ChartUtilities.ShowErrorMessage (ResourceStrings.GetString(58674), ex)
+            Throw
         End Try
 
 
