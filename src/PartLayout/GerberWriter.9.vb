@@ -30,6 +30,7 @@ Partial Module GerberWriter
             Dim currentpartObject As New partObjectClass
             Dim dumSingle As Single
             Dim freePen As New Pen(Brushes.Aqua)
+            freePen.Dispose()
             Dim SC As SolidBrush
             Dim RC2 As String
             Dim PE As ArrayList
