@@ -173,9 +173,9 @@ Partial Module GerberWriter
 
             Select Case chr
 
-                ' A space only moves the cursor; the check further down makes sure nothing is
-                ' drawn for it.
-                Case 32             'space
+                ' A space, or any character not matched below, only moves the cursor; the check
+                ' further down makes sure nothing is drawn for it.
+                Case 32, Is < 48, 58 To 64, 91 To 96, Is > 122             'space
                     If vertical Then
                         y = y - 10 * thickness
                     Else
@@ -191,20 +191,20 @@ Partial Module GerberWriter
                     glyph = Frmmain.lowerCaseGerber(chr - 97)
             End Select
 
-            If chr = 32 Then
+            If Not (chr >= 48 And chr <= 57 Or chr >= 65 And chr <= 90 Or chr >= 97 And chr <= 122) Then
 
             Else
                 If vertical Then
 
-                    ' Lowercase i and j get an extra dot, placed at 5 and 2 cell units from the
-                    ' cursor in both orientations.
+                    ' Lowercase i and j get an extra dot. Here it sits 2 cell units across and 5
+                    ' along, the horizontal offsets swapped so the dot rotates with the glyph.
                     If chr = 105 Or chr = 106 Then
                         writer.WriteLine(
                             ResourceStrings.GetString(57928) &
                             FormatMicrons(
-                                Frmmain.printingOriginOffsetTop.X + x + 5 * thickness) & ResourceStrings.GetString(15897) &
+                                Frmmain.printingOriginOffsetTop.X + x + 2 * thickness) & ResourceStrings.GetString(15897) &
                             FormatMicrons(
-                                297 - (Frmmain.printingOriginOffsetTop.Y + y + 2 * thickness)) & ResourceStrings.GetString(57967))
+                                297 - (Frmmain.printingOriginOffsetTop.Y + y + 5 * thickness)) & ResourceStrings.GetString(57967))
 
                     End If
                     ' Vertical text rotates the glyph: the glyph's second column drives X and its
