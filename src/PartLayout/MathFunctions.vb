@@ -49,8 +49,8 @@ Module MathFunctions
         Dim current As Single
         Dim bottomLine, topLine As Single
         Dim count As Integer = 0
-        Dim comparison As Integer = 0
-        Dim lastComparison As Integer = 0
+        Dim comparison As Double = 0
+        Dim lastComparison As Double = 0
         XoverAa = Math.Pow((299792458 * newN) / (360 * atanh * startingValue), 2)
         current = guess
 
@@ -58,12 +58,12 @@ Module MathFunctions
         ' is never true and the loop always runs exactly 100 times.
         While count < 100 Or comparison > lastComparison
             topLine = MicrostripMath.ComputeEffectivePermittivity(current, L)
-            bottomLine = (MicrostripMath.ComputeEffectivePermittivity(current - eps / 2, L) + MicrostripMath.ComputeEffectivePermittivity(current + eps / 2, L)) / 2
+            bottomLine = (MicrostripMath.ComputeEffectivePermittivity(current + eps / 2, L) - MicrostripMath.ComputeEffectivePermittivity(current - eps / 2, L)) / eps
             current = current - topLine / bottomLine
             count = count + 1
-            ' CInt throws OverflowException once current * 10^significantDigits leaves the Integer
-            ' range, for example with significantDigits 9 and current above about 2.15.
-            comparison = CInt(Math.Abs(Int(current * 10 ^ (significantDigits))))
+            ' comparison is held as a Double, so large values of current * 10^significantDigits
+            ' do not overflow.
+            comparison = Math.Abs(Int(current * 10 ^ (significantDigits)))
             lastComparison = comparison
         End While
         Return current
