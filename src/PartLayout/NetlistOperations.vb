@@ -332,11 +332,11 @@ Module NetlistOperations
 
                     ' The copy taken before renumbering replaces the object in the list, so the
                     ' renumbering only applies to pasted parts.
-                    If msPasteFlag AndAlso Not destinationPartObject.part.pasteFlag Then
-                        destinationPartObject = restorePartObject
+                    If msPasteFlag AndAlso Not devicePartObject.part.pasteFlag Then
+                        devicePartObject = restorePartObject
                     End If
                     ' replace destination list with renumbered node list
-                    destinationArrayList(i) = destinationPartObject
+                    destinationArrayList(i) = devicePartObject
                 Next
 
             Next
