@@ -135,7 +135,7 @@ Partial Module PartPlacement
                                         newPart.part.positionX = MainForm.convertMouseToBoardPositionX(Frmmain.LayoutBoxMain.convertBoardToMouseX(targetPart.positionX) + newPart.part.length * Frmmain.partScale / 10 / Frmmain.xScale)
                                         newPart.part.positionY = MainForm.convertMouseToBoardPositionY(Frmmain.LayoutBoxMain.convertBoardToMouseY(targetPart.positionY) - targetPart.length * Frmmain.partScale / 10 / Frmmain.xScale)
                                         SetCopperPourNodeFlags(newPart.part, targetPart, newPartIndex, targetPartIndex)
-                                        junctionName = InitializeJunction(junctionPart, targetPart.width, newPart.part.width, targetPart.positionX - targetPart.width * Frmmain.xScale, targetPart.positionY - targetPart.length * Frmmain.partScale)
+                                        junctionName = InitializeJunction(junctionPart, targetPart.width, newPart.part.width, targetPart.positionX - targetPart.width * Frmmain.partScale, targetPart.positionY - targetPart.length * Frmmain.partScale)
                                         CreateJunction(junctionPart, junctionName, newPart, targetPart, targetPartIndex, 4, newPartIndex, 2, Frmmain.cursorNodePosition, nodeInfo)
 
                                     Else
