@@ -338,6 +338,8 @@ Partial Module PartPlacement
 
         End Select
 
+        blackPen.Dispose()
+
     End Sub
 
 End Module
