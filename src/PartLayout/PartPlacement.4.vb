@@ -344,13 +344,13 @@ Partial Module PartPlacement
                             placedObject.part.positionY = Frmmain.convertMouseToBoardPositionY(Frmmain.LayoutBoxMain.convertBoardToMouseY(targetPart.positionY) - targetPart.width * Frmmain.partScale / 10 / Frmmain.xScale)
                             SetCopperPourNodeFlags(placedObject.part, targetPart, 1, 4)
                             Dim junctionName As String = InitializeJunction(junctionObject, placedObject.radialStub.width, targetPart.width, Frmmain.convertMouseToBoardPositionX(Frmmain.LayoutBoxMain.convertBoardToMouseX(targetPart.positionX) + placedObject.radialStub.width * Frmmain.partScale / 10 / Frmmain.xScale), Frmmain.convertMouseToBoardPositionY(Frmmain.LayoutBoxMain.convertBoardToMouseY(targetPart.positionY)))
-                            CreateJunction(junctionObject, junctionName, placedObject, targetPart, 4, 1, 1, 3, Frmmain.cursorNodePosition, node)
+                            CreateJunction(junctionObject, junctionName, placedObject, targetPart, 4, 3, 1, 1, Frmmain.cursorNodePosition, node)
                         Else
                             placedObject.part.positionX = Frmmain.convertMouseToBoardPositionX(Frmmain.LayoutBoxMain.convertBoardToMouseX(targetPart.positionX) + placedObject.radialStub.width / 2 * Frmmain.partScale / 10 / Frmmain.xScale)
                             placedObject.part.positionY = Frmmain.convertMouseToBoardPositionY(Frmmain.LayoutBoxMain.convertBoardToMouseY(targetPart.positionY) - (2 * targetPart.width + targetPart.separation) * Frmmain.partScale / 10 / Frmmain.xScale)
                             SetCopperPourNodeFlags(placedObject.part, targetPart, 1, 4)
                             Dim junctionName As String = InitializeJunction(junctionObject, placedObject.radialStub.width, targetPart.width, Frmmain.convertMouseToBoardPositionX(Frmmain.LayoutBoxMain.convertBoardToMouseX(targetPart.positionX) + placedObject.radialStub.width * Frmmain.partScale / 10 / Frmmain.xScale), Frmmain.convertMouseToBoardPositionY(Frmmain.LayoutBoxMain.convertBoardToMouseY(targetPart.positionY) - (targetPart.width + targetPart.separation) * Frmmain.partScale / 10 / Frmmain.xScale))
-                            CreateJunction(junctionObject, junctionName, placedObject, targetPart, 4, 1, 1, 3, Frmmain.cursorNodePosition, node)
+                            CreateJunction(junctionObject, junctionName, placedObject, targetPart, 4, 3, 1, 1, Frmmain.cursorNodePosition, node)
                         End If
                     Case 3
                         If placedObject.part.orientationVertical = targetPart.orientationVertical Then
