@@ -39,6 +39,7 @@ Partial Module PartPlacement
             Dim partObjectReference As partObjectClass
             Dim diagonalBounds As RectangleF
             Dim spaceAvailableFlag As Boolean
+            Dim partJoined As Boolean = False
             Dim horizontal As Boolean
             Dim vertical As Boolean
             Dim padIndex As Integer
@@ -320,6 +321,7 @@ Partial Module PartPlacement
                     End If
 
                     If (spaceAvailableFlag = False) Then
+                        partJoined = True
                         If (partObjectPadReference.part.partType = ResourceStrings.GetString(1217)) Then
                             partObjectPadReference.part.orientationVertical = horizontal
                             partObjectReference.part.orientationVertical = vertical
@@ -355,10 +357,10 @@ Partial Module PartPlacement
                             Case 4
                                 partObjectReference.part.node4 = Frmmain.deviceNodeNumber
                         End Select
-                        ' The clone takes back whichever size DirtyBounds last held, undoing the
+                        ' The clone takes back the caller's part size, undoing the
                         ' pad-sized width and length set above.
-                        partObjectReference.part.width = DirtyBounds.Width
-                        partObjectReference.part.length = DirtyBounds.Height
+                        partObjectReference.part.width = partObject.part.width
+                        partObjectReference.part.length = partObject.part.length
 
                         If (IsFootprintPart(partObjectPadReference.part) = True) Then
                             partPadReference.node = Frmmain.deviceNodeNumber
@@ -418,11 +420,11 @@ Partial Module PartPlacement
 
 
             Next
-            ' Only the flag from the last node processed decides whether the part is added. If no
+            ' The part is added when any node was joined or the last node's flag allows it. If no
             ' node reached the check, the flag keeps its default False and the clone is still
             ' added. A fresh clone is added so the list entry is separate from
             ' partObjectReference.
-            If (spaceAvailableFlag = False) Then
+            If (spaceAvailableFlag = False Or partJoined = True) Then
                 Dim newpartobject2 As New partObjectClass
                 newpartobject2 = partObjectReference.Clone
                 InitPartDefaults(newpartobject2.part, partObjectReference.part.prefixLetter)
