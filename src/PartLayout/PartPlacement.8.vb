@@ -313,7 +313,8 @@ Partial Module PartPlacement
 
                                 If nodes(nodeIndex).deviceFootPrintFlag Then
                                     'Device footprint match was found
-                                    movingPart = subcircuitCopy.multipleDevice.partArray.Item(nodes(nodeIndex).currentPartSubcircuitIndex)
+                                    subcircuitIndex = nodes(nodeIndex).currentPartSubcircuitIndex
+                                    movingPart = subcircuitCopy.multipleDevice.partArray.Item(subcircuitIndex)
                                     PasteCounter = subcircuitIndex
                                     subcircuitCollided = True
                                 Else
@@ -534,8 +535,8 @@ Partial Module PartPlacement
                                     subcircuitPasteNodeNumber.nodeNumber = nodeNumber
                                     nodes(nodeIndex).nodeNumber = nodeNumber
                                     Dim alreadyConnected As Boolean = False
-                                    For Each collidedPartNumber In connectedNumbersArrayList
-                                        If collidedPartNumber.Equals(nodes) Then
+                                    For Each connectedNode As Object In connectedNumbersArrayList
+                                        If connectedNode.Equals(nodes(nodeIndex)) Then
                                             alreadyConnected = True
                                             Exit For
                                         End If
@@ -671,6 +672,7 @@ Partial Module PartPlacement
                             boardPart.part.node2 = savedNodes(2)
                             boardPart.part.node3 = savedNodes(3)
                             boardPart.part.node4 = savedNodes(4)
+                            boardPart.part.node5 = savedNodes(5)
 
                             Select Case collidedPartNode
                                 Case 1
@@ -914,7 +916,7 @@ Partial Module PartPlacement
             If movingPart.part.partType = DiagonalMicrostriplinee And collisionError = False Then
                 movingPart.part.length = diagonalBounds.Height
                 movingPart.part.width = diagonalBounds.Width
-            ElseIf movingPart.part.partType = Junctionn And collisionInfo.hasCollided = True Then
+            ElseIf movingPart.part.partType = Junctionn And boardClickWindowCollisionFlag = True And Not (junctionPoint.X = 0 And junctionPoint.Y = 0) Then
                 movingPart.part.positionX = junctionPoint.X
                 movingPart.part.positionY = junctionPoint.Y
             End If
