@@ -144,8 +144,8 @@ Partial Module PartPlacement
         ' The second strip of a coupled line is offset across the line by width plus separation.
         If targetPart.partType = Microstripcoupledd Then
 
-            targetPart.drawPosition2.Width = (targetPart.width * partScale / 10) / xScale
-            targetPart.drawPosition2.Height = (targetPart.length * partScale / 10) / xScale
+            targetPart.drawPosition2.Width = targetPart.drawPosition1.Width
+            targetPart.drawPosition2.Height = targetPart.drawPosition1.Height
 
             If targetPart.orientationVertical Then
 
