@@ -91,7 +91,7 @@ Partial Module PartPlacement
                     ' The position shift reads length before it is set to 0, so that order must
                     ' stay.
                     If nodes(n).currentpartNode = 1 Then
-                        partObj.part.positionY = partObj.part.positionY - partObj.part.length
+                        partObj.part.positionY = partObj.part.positionY - partObj.part.length * 10000
                         ' Width comes from the node points in board units. For example, point2.X -
                         ' point1.X = 50000 gives width 5.
                         partObj.part.width = (partObj.part.point2.X - partObj.part.point1.X) / 10000
@@ -106,7 +106,7 @@ Partial Module PartPlacement
                     If nodes(n).currentpartNode = 1 Then
                         partObj.part.width = (partObj.part.point2.Y - partObj.part.point1.Y) / 10000
                         ' On horizontal parts length is scaled by 10000 before the shift. On
-                        ' vertical parts it is not.
+                        ' vertical parts it is too.
                         partObj.part.positionX = partObj.part.positionX - partObj.part.length * 10000
                         partObj.part.length = 0
                     ElseIf nodes(n).currentpartNode = 2 Then
