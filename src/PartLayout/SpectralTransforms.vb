@@ -130,7 +130,7 @@ Module SpectralTransforms
         ' their values.
         For firstIndex = 0 To elements.GetUpperBound(0)
             For secondIndex = 0 To 1
-                For thirdIndex = 0 To elements.GetUpperBound(1)
+                For thirdIndex = 0 To elements.GetUpperBound(2)
                     For fourthIndex = 0 To 1
                         elements(firstIndex, secondIndex, thirdIndex, fourthIndex) = 0.0
                     Next fourthIndex
