@@ -458,7 +458,7 @@ Partial Public Class AmplifierForm
 
         Try
 
-            ss = ss
+            ss = bodeFlag
             bodeFlag = False
 
             ' The maxMin index does not follow the (a, b) slot. A display value not listed keeps a
