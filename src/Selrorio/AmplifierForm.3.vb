@@ -143,7 +143,7 @@ Partial Public Class AmplifierForm
 
         Dim CGammaS, CC1, CC2, CC3, CC4, CC5 As ComplexNumber
 
-        ' A GammaL of exactly 0+0j skips the formula and returns 0+0j.
+        ' A GammaL of exactly 0+0j skips the formula and returns the conjugate of S11.
         If GammaL.re <> 0 Or GammaL.im <> 0 Then
 
             CC2.re = 1
@@ -181,8 +181,7 @@ Partial Public Class AmplifierForm
 
         Else
 
-            CC5.re = 0
-            CC5.im = 0
+            CC5 = ComplexConjugate(S11)
 
         End If
 
