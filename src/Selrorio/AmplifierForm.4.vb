@@ -166,6 +166,8 @@ Partial Public Class AmplifierForm
             If admittanceFlag = True Then
                 ChartUtilities.DrawAdmittanceChartGrid(e, purplePen, rad, rad, rad)
             End If
+            circleGrayPen.Dispose()
+            purplePen.Dispose()
             Dim i As Integer
             Dim j As Integer
             Dim drawData As Boolean
