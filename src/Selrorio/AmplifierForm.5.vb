@@ -253,6 +253,7 @@ Partial Public Class AmplifierForm
 
         'Calculate the interception and assing it to pointA
         Z0Complex.im = 1 - Z0Complex.im
+        Z0Complex.re = 1 + Z0Complex.re
 
         ' The slope of the line through the gain circle center and the clicked point; a vertical
         ' line gives +/-Infinity, which is clamped so c stays finite.
@@ -326,6 +327,7 @@ Partial Public Class AmplifierForm
         Try
             CalculateParameters(True)
         Catch ex As Exception
+            ChartUtilities.ShowErrorMessage(ex.Message, ex)
         End Try
     End Sub
 
@@ -499,7 +501,7 @@ Partial Public Class AmplifierForm
             BoardOperations.SetMicrostripPart(tempPart, MainForm.microStripLine)
             ' doLumped fills the shared lumped values from the impedance text. Its size is then
             ' overwritten with a fixed 2 mm by 3 mm.
-            MainForm.partsFrm.doLumped(InputImpedanceTextBox.Text, realImaginaryFlag)
+            If MainForm.partsFrm.doLumped(InputImpedanceTextBox.Text, realImaginaryFlag) Then Exit Sub
             Frmmain.lumped.width = 2 'mm
             Frmmain.lumped.length = 3
             ' The part stores meters and the list text shows millimeters, e.g. 2 mm is stored as
@@ -532,7 +534,7 @@ Partial Public Class AmplifierForm
         Try
             Dim tempPart As New partObjectClass
             BoardOperations.SetMicrostripPart(tempPart, MainForm.microStripLine)
-            MainForm.partsFrm.doLumped(OutputImpedanceTextBox.Text, realImaginaryFlag)
+            If MainForm.partsFrm.doLumped(OutputImpedanceTextBox.Text, realImaginaryFlag) Then Exit Sub
             ' Fixed footprint in mm, converted to meters below, the same as for the input part.
             Frmmain.lumped.width = 2 'mm
             Frmmain.lumped.length = 3
