@@ -88,7 +88,8 @@ Partial Public Class AmplifierForm
 
             Dim partOBJ As New partObjectClass
             BoardOperations.SetMicrostripPart(partOBJ, Frmmain.microStripLine)
-            Dim lumpedOk As Boolean = Frmmain.partsFrm.doLumped(SpecificGainTextBox.Text, True)
+            Dim lumpedError As Boolean = Frmmain.partsFrm.doLumped(SpecificGainTextBox.Text, True)
+            If lumpedError Then Exit Sub
             ' The sizes are stored here as 2 and 3. The part gets 0.002 and 0.003, and the list
             ' text multiplies by 1000 again, so it shows "Wid:2 Len:3".
             Frmmain.lumped.width = 2000 / 1000.0
