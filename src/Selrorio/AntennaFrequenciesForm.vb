@@ -27,8 +27,13 @@ Public Class AntennaFrequenciesForm
     Private Sub AddButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddButton.Click
         Dim SingleFrequency As Single
 
-        ' Stores hertz, e.g. 2.4 GHz gives 2.4E9; empty or non-numeric text throws here.
-        SingleFrequency = CSng(CStr(CSng(FrequenciesTextBox.Text) * Multiplier))
+        ' Stores hertz, e.g. 2.4 GHz gives 2.4E9; empty or non-numeric text is rejected here.
+        Try
+            SingleFrequency = CSng(CStr(CSng(FrequenciesTextBox.Text) * Multiplier))
+        Catch ex As Exception
+            PartLayout.ChartUtilities.ShowErrorMessage("Error reading the frequency.", ex)
+            Exit Sub
+        End Try
 
         Frmmain.NoOfAntennaFrequenciesArrayList.Add(SingleFrequency)
         If Frmmain.NoOfAntennaFrequenciesArrayList.Count > 1 Then
