@@ -61,16 +61,17 @@ Public Class BoardSizeForm
     Public Sub DoFormResize()
         Dim heightDum As Double = circuitBoardHeight
         Dim widthDum As Double = circuitBoardWidth
+        Dim zHeightDum As Double = FDTDzHeight
         circuitBoardWidth = PartLayout.BoardOperations.ParseFloatOrZero(xmmTextBox.Text)
         circuitBoardHeight = PartLayout.BoardOperations.ParseFloatOrZero(ymmTextBox.Text)
 
-        ' Clearing runs before the z check, so a rejected z height still leaves the board cleared
-        ' with the new width and height stored.
-        frmmain.ClearAllArrays1(True)
+        ' Clearing runs only after the z check passes; a rejected z height restores the old width,
+        ' height and z height.
         FDTDzHeight = PartLayout.BoardOperations.ParseFloatOrZero(zmmTextBox.Text)
         ' Only a z height above the board thickness goes on; otherwise a message is shown and the
         ' dialog stays open.
         If FDTDzHeight > boardThickness Then
+            frmmain.ClearAllArrays1(True)
 
             frmmain.BoardSizeForm.Close()
             frmmain.BootUp(False)
@@ -88,6 +89,9 @@ Public Class BoardSizeForm
             ResizePortsOpenClosed()
             frmmain.PictureBox1.Refresh()
         Else
+            circuitBoardWidth = widthDum
+            circuitBoardHeight = heightDum
+            FDTDzHeight = zHeightDum
             PartLayout.ChartUtilities.ShowMessage("FDTD Z height is grater than the vertical height. Won't proceed.")
         End If
 
