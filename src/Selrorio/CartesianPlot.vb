@@ -325,8 +325,8 @@ Public Class CartesianPlot
         Dim Sparam(sParameters.GetUpperBound(0), sParameters.GetUpperBound(1)) As Frmmain.MagnitudeAngle
 
         For i = 0 To pointNumber
-            Sparam(0, i).mag = sParameters(0, i).re
-            Sparam(0, i).ang = 0
+            Sparam(i, 0).mag = sParameters(i, 0).re
+            Sparam(i, 0).ang = 0
 
         Next
 
@@ -334,9 +334,9 @@ Public Class CartesianPlot
 
             For j = 1 To sParameters.GetUpperBound(1)
                 Sparam(i, j).mag = Math.Sqrt(Math.Pow(sParameters(i, j).re, 2) + Math.Pow(sParameters(i, j).im, 2))
-                ' Math.Atan returns radians in -pi/2..pi/2, so negative real parts fold into that
-                ' range. re = 0 gives ±pi/2, or NaN when im is also 0.
-                Sparam(i, j).ang = Math.Atan(sParameters(i, j).im / sParameters(i, j).re)
+                ' Math.Atan2 returns radians in -pi..pi, taking the quadrant from the signs of re
+                ' and im. re = 0 gives ±pi/2, or 0 when im is also 0.
+                Sparam(i, j).ang = Math.Atan2(sParameters(i, j).im, sParameters(i, j).re)
             Next
         Next
 
@@ -351,11 +351,16 @@ Public Class CartesianPlot
         Dim heightCalibration As Single
         Dim nameOfFrequencyLabel As String
 
+        Dim labelFont As Font = Nothing
+        Dim cursorPen As Pen = Nothing
+        Dim bluePen As Pen = Nothing
+        Dim linePen As Pen = Nothing
+
         Try
-            Dim labelFont As Font = New System.Drawing.Font(ResourceStrings.GetString(11297), 8)
-            Dim cursorPen As Pen = New Pen(System.Drawing.Color.White, 2)
-            Dim bluePen As Pen = New Pen(System.Drawing.Color.Black, 2)
-            Dim linePen As Pen = New Pen(System.Drawing.Color.LightGray, 2)
+            labelFont = New System.Drawing.Font(ResourceStrings.GetString(11297), 8)
+            cursorPen = New Pen(System.Drawing.Color.White, 2)
+            bluePen = New Pen(System.Drawing.Color.Black, 2)
+            linePen = New Pen(System.Drawing.Color.LightGray, 2)
             '-----------------------------------------------
 
             Select Case frequencyUnit
@@ -457,6 +462,7 @@ Public Class CartesianPlot
                 End If
                 ' From here the axis line uses the shared 1-pixel black pen instead of the 2-pixel
                 ' pen created above.
+                bluePen.Dispose()
                 bluePen = System.Drawing.Pens.Black
                 ' The + 1 keeps the last gridline despite Single rounding of the step. Example:
                 ' 500 pixels gives a step of 50 and lines at 0, 50 … 500, which is 11 lines.
@@ -478,7 +484,7 @@ Public Class CartesianPlot
                     If Frmmain.FDTDModeFlag Then
                         If Frmmain.FDTDModeDisplay = Frmmain.SPar_Wave.wave Then
                             'Code applies to the FDTD mode
-                            e.Graphics.DrawString(Str(Int(j * 100.0 + 0.05) / 100), labelFont, System.Drawing.Brushes.Black, i + 30, heightCalibration + _yHeightOffset)
+                            e.Graphics.DrawString(Str(Int(j * 100.0 + 0.5) / 100), labelFont, System.Drawing.Brushes.Black, i + 30, heightCalibration + _yHeightOffset)
 
                         Else
 
@@ -508,7 +514,7 @@ Public Class CartesianPlot
                             End If
                         Else
                             ' Component sweep values are rounded to two decimals.
-                            e.Graphics.DrawString(Str(Int(j * 100 + 0.05) / 100), labelFont, System.Drawing.Brushes.Black, i + 30, heightCalibration + _yHeightOffset)
+                            e.Graphics.DrawString(Str(Int(j * 100 + 0.5) / 100), labelFont, System.Drawing.Brushes.Black, i + 30, heightCalibration + _yHeightOffset)
                         End If
                     End If
 
@@ -586,6 +592,11 @@ Public Class CartesianPlot
             End If
 
         Catch ex As Exception
+        Finally
+            If labelFont IsNot Nothing Then labelFont.Dispose()
+            If cursorPen IsNot Nothing Then cursorPen.Dispose()
+            If linePen IsNot Nothing Then linePen.Dispose()
+            If bluePen IsNot Nothing AndAlso bluePen IsNot System.Drawing.Pens.Black Then bluePen.Dispose()
         End Try
     End Sub       'End of drawing lines for the Y-axis
 
@@ -639,13 +650,13 @@ Public Class CartesianPlot
         Dim y1 As Single
         Dim x_Graph1 As Single
         Dim y_Graph1 As Single
+        Dim blueLine As Pen = Nothing
 
         Try
             Dim heightCalibration As Single
             Dim logWidthPerPoint As Single
             Dim widthPerPoint As Single
             Dim firstTime As Boolean = True
-            Dim blueLine As Pen
 
             'This function takes in the S-Parameter data object 
             Dim i As Integer
@@ -704,7 +715,8 @@ Public Class CartesianPlot
 
             Next
         Catch ex As Exception
-
+        Finally
+            If blueLine IsNot Nothing Then blueLine.Dispose()
         End Try
     End Sub
 
@@ -727,9 +739,13 @@ Public Class CartesianPlot
 
     Public ReadOnly Property MouseFromFrequency(ByVal frequency As Single) As Integer
         Get
-            ' Uses the linear mapping whatever bodeFlag is. Assigning the Single result to Integer
-            ' rounds to the nearest whole number, with halves going to even.
-            Return ((frequency - xAxisMinValuePrint) / widthCalibration) + cXOrigin
+            ' The inverse of FrequencyFromMouse for the scale bodeFlag selects. Assigning the Single
+            ' result to Integer rounds to the nearest whole number, with halves going to even.
+            If Frmmain.bodeFlag = False Then
+                Return ((frequency - xAxisMinValuePrint) / widthCalibration) + cXOrigin
+            Else
+                Return (Math.Log10(frequency / xAxisMinValuePrint) / logWidthCalibration * widthPartition) + cXOrigin
+            End If
         End Get
     End Property
 
