@@ -92,7 +92,8 @@ Public Class ColouredCheckListBoxClass
         Dim top As Integer = Frmmain.CheckListPictureBox.Height
         Dim left As Integer = Frmmain.CheckListPictureBox.Width
         If fontHeight * Frmmain.textArray.Count > top Then
-            Frmmain.CheckListPictureBox.Height = top
+            Frmmain.CheckListPictureBox.Height = fontHeight * Frmmain.textArray.Count
+            If Frmmain.ColouredCheckGraphics IsNot Nothing Then Frmmain.ColouredCheckGraphics.Dispose()
             Frmmain.ColouredCheckGraphics = Frmmain.CheckListPictureBox.CreateGraphics
         End If
         vertical = 0
