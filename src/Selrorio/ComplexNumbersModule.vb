@@ -102,9 +102,9 @@ Public Module ComplexNumbersModule
     Public Function ComplexAng(ByVal num1 As ComplexNumber) As Double
         ' Calculate the angle of a complex number in radians.
         Dim sign As Integer
-        ' The sign of re is ignored, so the result stays within -pi/2..pi/2. re = 0 with nonzero
-        ' im gives Atan of infinity, which is pi/2.
-        ComplexAng = Abs(Atan(Abs(num1.im) / Abs(num1.re)))
+        ' The sign of re selects the half plane, so the result lies within -pi..pi. re = 0 with nonzero
+        ' im gives pi/2 or -pi/2, and 0 + 0i gives 0.
+        ComplexAng = Abs(Atan2(num1.im, num1.re))
 
         ' If in the third or fourth quadrant, the angle is negative
         If num1.im < 0 Then
@@ -118,7 +118,7 @@ Public Module ComplexNumbersModule
     Public Function ComplexAngDeg(ByVal num1 As ComplexNumber) As Double
         ' Calculate the angle of a complex number in degrees
         Dim sign As Integer
-        ComplexAngDeg = Abs(Atan(Abs(num1.im) / Abs(num1.re)))
+        ComplexAngDeg = Abs(Atan2(num1.im, num1.re))
 
         ' If in the third or fourth quadrant, the angle is negative
         If num1.im < 0 Then
@@ -149,7 +149,7 @@ Public Module ComplexNumbersModule
         If num.re > 0 And num.im > 0 Then  '1st quad
             ComplexAngDeg2 = ComplexAngDeg2
 
-        ElseIf num.re < 0 And num.im > 0 Then  '2nd quad
+        ElseIf num.re < 0 And num.im >= 0 Then  '2nd quad
             ComplexAngDeg2 = (180 - ComplexAngDeg2)
         ElseIf num.re < 0 And num.im < 0 Then  '3rd quad
             ComplexAngDeg2 = (-180 + ComplexAngDeg2)
@@ -204,7 +204,7 @@ Public Module ComplexNumbersModule
         Dim ang As Double
 
         mag = ComplexMag(num1)
-        ' The angle comes from ComplexAng, so it lies within -pi/2..pi/2. Example: (0 + 2i)^2 has
+        ' The angle comes from ComplexAng, so it lies within -pi..pi. Example: (0 + 2i)^2 has
         ' mag 4 and angle pi, giving about -4 + 0i.
         ang = ComplexAng(num1)
         mag = Pow(mag, powerNum)        'magnitude to N power
@@ -235,7 +235,7 @@ Public Module ComplexNumbersModule
         Dim degree As Double
 
         'get the angle value and calculate its actual position on a circle
-        degree = Abs(polar.im)
+        degree = polar.im
         If Abs(degree) > 360 Then
             degree = degree Mod 360
         End If
@@ -248,22 +248,22 @@ Public Module ComplexNumbersModule
         result.re = Abs(polar.re * Cos(radian))
         result.im = Abs(polar.re * Sin(radian))
 
-        ' Signs are taken from the unreduced input angle. Example: magnitude 1 at 135 degrees
-        ' gives -0.707 + 0.707i. Angles exactly on an axis keep both parts positive.
-        If polar.im > 90 And polar.im < 180 Then
+        ' Signs are taken from the reduced input angle. Example: magnitude 1 at 135 degrees
+        ' gives -0.707 + 0.707i. Angles exactly on an axis take the signs of that axis.
+        If degree >= 90 And degree <= 180 Then
             result.re = -result.re
-        ElseIf polar.im > 180 And polar.im < 270 Then
+        ElseIf degree > 180 And degree <= 270 Then
             result.re = -result.re
             result.im = -result.im
-        ElseIf polar.im > 270 Then
+        ElseIf degree > 270 Then
             result.im = -result.im
 
-        ElseIf polar.im < 0 And polar.im > -90 Then
+        ElseIf degree < 0 And degree >= -90 Then
             result.im = -result.im
-        ElseIf polar.im < -90 And polar.im > -180 Then
+        ElseIf degree < -90 And degree >= -180 Then
             result.re = -result.re
             result.im = -result.im
-        ElseIf polar.im < -180 And polar.im > -270 Then
+        ElseIf degree < -180 And degree >= -270 Then
             result.re = -result.re
         End If
 
