@@ -276,6 +276,8 @@ Namespace Selrorio
         For q = viasArrayList.Count - 1 To viasArrayCount Step -1
             viasArrayList.RemoveAt(q)
         Next
+        brush.Dispose()
+        brush2.Dispose()
     End Sub
     Public Sub DrawVias(ByRef e As PaintEventArgs, ByRef viasArrayList As ArrayList, ByRef drawFlag As Boolean)
 
@@ -361,6 +363,7 @@ Namespace Selrorio
                 e.Graphics.DrawEllipse(bPen, dotRect)
             End If
         End If
+        bPen.Dispose()
     End Sub
     Public Sub PrinterDraw(ByRef e As PrintPageEventArgs, ByVal topFlag As Boolean, ByRef circuitBoardWidth As Single, ByRef circuitBoardHeight As Single, ByRef backroudFlag As Boolean, ByRef mirrorFlag As Boolean, ByRef negativeFlag As Boolean, ByVal printingOriginOffset As PointF)
 
@@ -475,11 +478,8 @@ Namespace Selrorio
                     dragRect.Y = pCopy.Y - (((viaPart.part.length * 1000) - dragRect.Height) / 2) + printingOriginOffset1.Y
                     'mirror drag rect across the board
                     dragRect = PartLayout.BoardOperations.MirrorRectangleHorizontally(dragRect, circuitBoardWidth, printingOriginOffset1.X)
-                    ' Here vias are filled only when backroudFlag is set, which is the reverse of
-                    ' the pours above.
-                    If backroudFlag = True Then
-                        e.Graphics.FillEllipse(brush2, dragRect)
-                    End If
+                    ' As in the unmirrored branch, vias are filled whatever backroudFlag is.
+                    e.Graphics.FillEllipse(brush2, dragRect)
                 Next
             End If
         Else
@@ -559,6 +559,8 @@ Namespace Selrorio
         For q = viasArraylist.Count - 1 To viasArrayCount Step -1
             viasArraylist.RemoveAt(q)
         Next
+        brush.Dispose()
+        brush2.Dispose()
     End Sub
     'function to save copper pour lines
     Public Sub SavePour(ByVal location As Integer)
@@ -699,16 +701,16 @@ Namespace Selrorio
                 'check correct copper array list
                 If copperColourDrawFlag = copperColourDrawFlagEnum.CopperPour Then
                     tempPoints = CType(copperArrayList(pointCount), PointF())
-                    ' The hit area starts at corner 0 on screen and takes the absolute size
-                    ' between corners 0 and 2.
-                    tempRect.X = CInt(frmmain.LayoutBoxMain.convertBoardToMouseX(tempPoints(0).X))
-                    tempRect.Y = CInt(frmmain.LayoutBoxMain.convertBoardToMouseY(tempPoints(0).Y))
+                    ' The hit area starts at the top-left of corners 0 and 2 on screen and takes
+                    ' the absolute size between corners 0 and 2.
+                    tempRect.X = CInt(Min(frmmain.LayoutBoxMain.convertBoardToMouseX(tempPoints(0).X), frmmain.LayoutBoxMain.convertBoardToMouseX(tempPoints(2).X)))
+                    tempRect.Y = CInt(Min(frmmain.LayoutBoxMain.convertBoardToMouseY(tempPoints(0).Y), frmmain.LayoutBoxMain.convertBoardToMouseY(tempPoints(2).Y)))
                     tempRect.Width = CInt(Abs(frmmain.LayoutBoxMain.convertBoardToMouseX(tempPoints(2).X) - frmmain.LayoutBoxMain.convertBoardToMouseX(tempPoints(0).X)))
                     tempRect.Height = CInt(Abs(frmmain.LayoutBoxMain.convertBoardToMouseY(tempPoints(2).Y) - frmmain.LayoutBoxMain.convertBoardToMouseY(tempPoints(0).Y)))
                 ElseIf copperColourDrawFlag = copperColourDrawFlagEnum.BoardPour Then
                     tempPoints = CType(boardArrayList(pointCount), PointF())
-                    tempRect.X = CInt(frmmain.LayoutBoxMain.convertBoardToMouseX(tempPoints(0).X))
-                    tempRect.Y = CInt(frmmain.LayoutBoxMain.convertBoardToMouseY(tempPoints(0).Y))
+                    tempRect.X = CInt(Min(frmmain.LayoutBoxMain.convertBoardToMouseX(tempPoints(0).X), frmmain.LayoutBoxMain.convertBoardToMouseX(tempPoints(2).X)))
+                    tempRect.Y = CInt(Min(frmmain.LayoutBoxMain.convertBoardToMouseY(tempPoints(0).Y), frmmain.LayoutBoxMain.convertBoardToMouseY(tempPoints(2).Y)))
                     tempRect.Width = CInt(Abs(frmmain.LayoutBoxMain.convertBoardToMouseX(tempPoints(2).X) - frmmain.LayoutBoxMain.convertBoardToMouseX(tempPoints(0).X)))
                     tempRect.Height = CInt(Abs(frmmain.LayoutBoxMain.convertBoardToMouseY(tempPoints(2).Y) - frmmain.LayoutBoxMain.convertBoardToMouseY(tempPoints(0).Y)))
                 ElseIf copperColourDrawFlag = copperColourDrawFlagEnum.Vias Then
