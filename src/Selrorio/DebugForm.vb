@@ -89,7 +89,7 @@ Public Class DebugForm
         _dt = 3.8917795E-13 ' WARNING!  Only valid if line d = all V
 
         y0 = 2.9979245E+08F / (2.0F * topSquared * bottomSquared) * heightTop / 5.995849E+08F
-        ' Not reset per device, so each device's rows follow on from the previous device's rows.
+        ' Reset per device, so each device writes its rows starting from 0.
         Dim stepNo As Integer = 0 ' WARNING Only valid if sampfreq = 10
         impedanceZero.re = Math.Sqrt(Frmmain.CharacteristicImpedance)
         impedanceZero.im = 0.0#
@@ -98,10 +98,13 @@ Public Class DebugForm
         For Each partObject In Frmmain.boardComponentsTop
             If partObject.part.partType = Frmmain.Devicee Then
                 With partObject
-                    ' d also indexes sum12 and vFFT12, whose first dimension is only 0 to 1, so a
-                    ' third device would be out of range.
+                    ' d also indexes sum12 and vFFT12, whose first dimension is sized to this
+                    ' part's device count.
+                    ReDim sum12(0 To partObject.multipleDevice.deviceArray.Count - 1, 0 To Frmmain.FDTDNoOfPoints, 0 To 1)
+                    ReDim vFFT12(0 To partObject.multipleDevice.deviceArray.Count - 1, 0 To 1)
                     For d As Integer = 0 To partObject.multipleDevice.deviceArray.Count - 1
                         With CType(partObject.multipleDevice.deviceArray(d), DeviceClass).port
+                            stepNo = 0
                             wavePort(0).re = 0.0# ' Port 1
                             wavePort(0).im = 0.0#
                             wavePort(1).re = 0.0#
