@@ -836,7 +836,7 @@ Namespace Selrorio
 
             For a = 0 To noOfPorts2
                 For b = 0 To noOfPorts2
-                    c = ((noOfPorts2 + 1) * b) + a + 1
+                    c = ((noOfPorts2 + 1) * a) + b + 1
                     _Scattering(a, b).re = sParameters(0, c).real
                     _Scattering(a, b).im = sParameters(0, c).imaginary
 
@@ -1003,6 +1003,7 @@ Namespace Selrorio
                             rect.Y = rect.Y + temp2
 
                             device.port.measurementPositionIn = rect
+                            fdtd.AddMicrostripline(rect, conductivity, Frmmain.ElementType.deviceMeasurementSourceIn, Layer, layerNumber)
                             device.port.sourcePositionIn = rect
 
                             fdtd.AddDeviceCurrentSourceZ(rect, 1.0E+30F, part.part.orientationVertical, Layer)
@@ -1105,10 +1106,10 @@ Namespace Selrorio
 
 
                             Else
-                                r.Width = temp.rectangle.Width + Frmmain.copperPourGap
-                                r.Height = temp.rectangle.Width + Frmmain.copperPourGap
-                                r.X = temp.rectangle.X / 10 - (2 * Frmmain.copperPourGap)
-                                r.Y = temp.rectangle.Y / 10 - (2 * Frmmain.copperPourGap)
+                                r.Width = temp.rectangle.Width + (2 * Frmmain.copperPourGap)
+                                r.Height = temp.rectangle.Width + (2 * Frmmain.copperPourGap)
+                                r.X = temp.rectangle.X / 10 - Frmmain.copperPourGap
+                                r.Y = temp.rectangle.Y / 10 - Frmmain.copperPourGap
                                 FDTDTemp = 0
 
                                 FootprintTools.AddCurvedTrace(r, FDTDTemp, fdtd, My.Forms.Frmmain.fdtd.metalLayer, My.Forms.Frmmain.fdtd.metalLayerBottom, FDTDLayerEnd, layerNumber)
