@@ -434,11 +434,14 @@ Public Class DiagonalMicrostripClass
                 Me._errorFlag = True
             End If
             If Not Me._errorFlag Then
-                If efective_width <= 1 / (2 * Math.PI) Then
-                    deltaW = 0.39788735772973832 * Me._t / Me._d _
-                    * (1 + Math.Log(4 * Math.PI * Me._width / Me._t))
-                Else
-                    deltaW = 0.39788735772973832 * Me._t / Me._d * (1 + Math.Log(2 * Me._d / (Me._t)))
+                efective_width = Me._width / Me._d
+                If Me._t <> 0 Then
+                    If efective_width <= 1 / (2 * Math.PI) Then
+                        deltaW = 0.39788735772973832 * Me._t / Me._d _
+                        * (1 + Math.Log(4 * Math.PI * Me._width / Me._t))
+                    Else
+                        deltaW = 0.39788735772973832 * Me._t / Me._d * (1 + Math.Log(2 * Me._d / (Me._t)))
+                    End If
                 End If
                 Me._width = Me._width - deltaW * Me._d
                 efective_width = Me._width / Me._d
@@ -632,7 +635,11 @@ Public Class DiagonalMicrostripClass
 
             DoLineEquations()
 
-            startPoint.X = (positionX + point1.X) / 10000
+            If orientationVertical Then
+                startPoint.X = (positionY + point1.Y) / 10000
+            Else
+                startPoint.X = (positionX + point1.X) / 10000
+            End If
             depth = boardThickness / 1000
 
 
@@ -667,7 +674,7 @@ Public Class DiagonalMicrostripClass
             S22 = Me._scattering(1, 1)
             unity.re = 1 : unity.im = 0
 
-            ' Each pass folds one more slice into the running S11, S12, S21 and An.
+            ' Each pass folds one more slice into the running S11, S12, S21 and S22.
             For i = 2 To 20
 
                 pX = startPoint.X + i * du
@@ -678,17 +685,17 @@ Public Class DiagonalMicrostripClass
 
                 An = Me._scattering(0, 0) : b = Me._scattering(0, 1) : c = Me._scattering(1, 0) : d = Me._scattering(1, 1)
                 'calculate S11
-                tempMatrix = ComplexMult(S12, d)
-                ' tempMatrix comes from the previous S12 and this slice's d. It is the common
+                tempMatrix = ComplexMult(S22, d)
+                ' tempMatrix is 1 - S22 * d, from the previous S22 and this slice's d. It is the common
                 ' divisor for all four updates below.
-                tempMatrix = ComplexSub(tempMatrix, unity)
+                tempMatrix = ComplexSub(unity, tempMatrix)
                 sum = ComplexMult(S12, S21)
                 sum = ComplexMult(sum, d)
                 sum = ComplexDiv(sum, tempMatrix)
                 S11 = ComplexAdd(S11, sum)
                 'calculate S12
                 sum = ComplexMult(S12, c)
-                ' S12 is replaced only after S11 and tempMatrix have used its old value.
+                ' S12 is replaced only after S11 has used its old value.
                 S12 = ComplexDiv(sum, tempMatrix)
                 'calculate S21
                 sum = ComplexMult(b, S21)
@@ -697,15 +704,15 @@ Public Class DiagonalMicrostripClass
                 sum = ComplexMult(b, S22)
                 sum = ComplexMult(sum, c)
                 sum = ComplexDiv(sum, tempMatrix)
-                An = ComplexSub(An, sum)
+                S22 = ComplexAdd(An, sum)
 
 
             Next
 
             ' save the sum
             Me._scattering(0, 0) = S11 : Me._scattering(0, 1) = S12
-            ' An is what ends up in the (2,2) slot.
-            Me._scattering(1, 0) = S21 : Me._scattering(1, 1) = An
+            ' S22 is what ends up in the (2,2) slot.
+            Me._scattering(1, 0) = S21 : Me._scattering(1, 1) = S22
 
 
         Catch ex As Exception
@@ -757,6 +764,7 @@ Public Class DiagonalMicrostripClass
         For n = 0 To boardComponentsTop.Count - 1 Step 1
 
             partObj = boardComponentsTop(n)
+            lineObject = New partObjectClass
             Dim nL As Integer
             Dim i, nnode As Integer
 
@@ -912,6 +920,11 @@ Public Class DiagonalMicrostripClass
 
             ans = CreatDiagonalMicrostripline(tempPartObject, dWidths, dOrientationFlag, _
                             dPartNumber, dWhichNodeNumber, subcircuitpartNumber, subcircuitNodeNumber)
+
+            If ans = ids(CAN_ONLY_CONNECT_TO_SIMILAR_LINES) Then
+                DeSelectActiveNodes()
+                Return ans
+            End If
 
             FillRestOfDiagonalPart(tempPartObject)
             DeSelectActiveNodes()
