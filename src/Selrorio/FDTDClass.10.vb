@@ -372,15 +372,23 @@ Partial Public Class FDTDClass
             yintercept2 = point2(1).Y - (slope2 * point2(1).X)
         End If
 
-        ' A zero-length edge gives 0/0, which is NaN. It is replaced by a very steep slope with a
-        ' zero intercept so the fill below stays finite.
+        ' A zero-length edge gives 0/0, which is NaN. It takes the slope of the opposite edge,
+        ' drawn through its own corner, so the fill below stays finite.
         If Single.IsNaN(slope1) Then
-            slope1 = 10000000000.0
-            yintercept1 = 0
+            slope1 = slope2
+            If placePartsFlag Then
+                yintercept1 = point(0).Y - (slope1 * point(0).X)
+            Else
+                yintercept1 = point2(0).Y - (slope1 * point2(0).X)
+            End If
         End If
         If Single.IsNaN(slope2) Then
-            slope2 = 10000000000.0
-            yintercept2 = 0
+            slope2 = slope1
+            If placePartsFlag Then
+                yintercept2 = point(1).Y - (slope2 * point(1).X)
+            Else
+                yintercept2 = point2(1).Y - (slope2 * point2(1).X)
+            End If
         End If
 
         Dim tempy1 As Single
@@ -575,10 +583,10 @@ Partial Public Class FDTDClass
         Dim Z2 As Single = _sizeOfSubstrate
         Dim z1 As Single = height + 1
 
-        ' Series cells along z are counted as Z2 - z1, parallel cells as the x and y counts.
-        ' Example: R = 100, 3 by 1 cells, z from 4 to 8 gives 100 * 3 * 1 / 4 = 75. When height +
-        ' 1 equals _sizeOfSubstrate the divisor is zero.
-        Dim resistance2 As Single = resistance * (x2 - x1 + 1) * (y2 - y1 + 1) / (Z2 - z1)
+        ' Series cells along z are counted as Z2 - z1 + 1, parallel cells as the x and y counts.
+        ' Example: R = 100, 3 by 1 cells, z from 4 to 8 gives 100 * 3 * 1 / 5 = 60. When height +
+        ' 1 equals _sizeOfSubstrate a single series cell is counted.
+        Dim resistance2 As Single = resistance * (x2 - x1 + 1) * (y2 - y1 + 1) / (Z2 - z1 + 1)
         Dim i1 As Single
 
         If orientationVertical Then
