@@ -603,6 +603,7 @@ Partial Public Class FDTDClass
                 If placePartsFlags Then
                     AddMicrostripline(rectangle, _metalConductivity, type.metal, tempMetalLayer, layerNumber)
                 Else
+                    copperPourWidth = ConvertRectangleFToRectangle(copperPourWidth)
                     copperPourWidth = ClipIfOutSideBoard(copperPourWidth)
                     AddMicrostripline(copperPourWidth, 0, type.removeMetal, tempMetalLayer, layerNumber)
 
