@@ -37,7 +37,7 @@ Partial Public Class FDTDClass
                         rectf.X = coordinates(0).X / 10
                         rectf.Y = coordinates(2).Y / 10
                         rectf.Width = (coordinates(1).X - coordinates(0).X) / 10
-                        rectf.Height = (coordinates(2).Y - coordinates(1).Y) / 10
+                        rectf.Height = (coordinates(0).Y - coordinates(2).Y) / 10
                     End If
                 Else
                     If coordinates(0).Y < coordinates(2).Y Then
@@ -46,7 +46,7 @@ Partial Public Class FDTDClass
                         rectf.Width = (coordinates(0).X - coordinates(1).X) / 10
                         rectf.Height = (coordinates(2).Y - coordinates(0).Y) / 10
                     Else
-                        rectf.X = coordinates(0).X / 10
+                        rectf.X = coordinates(1).X / 10
                         rectf.Y = coordinates(2).Y / 10
                         rectf.Width = (coordinates(0).X - coordinates(1).X) / 10
                         rectf.Height = (coordinates(0).Y - coordinates(2).Y) / 10
@@ -74,7 +74,7 @@ Partial Public Class FDTDClass
                         rectf.X = coordinates(0).X / 10
                         rectf.Y = coordinates(2).Y / 10
                         rectf.Width = (coordinates(1).X - coordinates(0).X) / 10
-                        rectf.Height = (coordinates(2).Y - coordinates(1).Y) / 10
+                        rectf.Height = (coordinates(0).Y - coordinates(2).Y) / 10
                     End If
                 Else
                     If coordinates(0).Y < coordinates(2).Y Then
@@ -83,7 +83,7 @@ Partial Public Class FDTDClass
                         rectf.Width = (coordinates(0).X - coordinates(1).X) / 10
                         rectf.Height = (coordinates(2).Y - coordinates(0).Y) / 10
                     Else
-                        rectf.X = coordinates(0).X / 10
+                        rectf.X = coordinates(1).X / 10
                         rectf.Y = coordinates(2).Y / 10
                         rectf.Width = (coordinates(0).X - coordinates(1).X) / 10
                         rectf.Height = (coordinates(0).Y - coordinates(2).Y) / 10
@@ -171,7 +171,7 @@ Partial Public Class FDTDClass
             zMax = metalLayerActual
             For meshPositionz = 0 To zMax
                 If meshPositionx * meshPositionx + meshPositiony * meshPositiony <= radiusSquared Then
-                    AddMetalCoefficients2(meshPositionx, meshPositiony, meshPositionz, _metalConductivity, type)
+                    AddMetalCoefficients2(rectf.X + meshPositionx, rectf.Y + meshPositiony, meshPositionz, _metalConductivity, type)
                 End If
             Next
             angle = angle + 1
