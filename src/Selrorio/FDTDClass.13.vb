@@ -173,16 +173,16 @@ Partial Public Class FDTDClass
                     'Top and bottom of wire...
                     j = rect.Y
                     For i = rect.X To rect.X + rect.Width
-                        ' Posts always start at metalLayer and rise wireHeightFdtd cells
-                        ' inclusive, whatever layerNumber is. Only the two end rows get posts.
-                        For k = metalLayer To metalLayer + wireHeightFdtd
+                        ' Posts start at whichLayer and rise wireHeightFdtd cells
+                        ' inclusive. Only the two end rows get posts.
+                        For k = whichLayer To whichLayer + wireHeightFdtd
                             AddMetalCoefficientsForViasAndWireZ(i, j, k, _metalConductivity, Frmmain.ElementType.wire, layerNumber)
                         Next
                     Next
 
                     j = rect.Y + rect.Height
                     For i = rect.X To rect.X + rect.Width
-                        For k = metalLayer To metalLayer + wireHeightFdtd
+                        For k = whichLayer To whichLayer + wireHeightFdtd
                             AddMetalCoefficientsForViasAndWireZ(i, j, k, _metalConductivity, Frmmain.ElementType.wire, layerNumber)
                         Next
                     Next
@@ -197,14 +197,14 @@ Partial Public Class FDTDClass
                     'Left and right of wire....
                     i = rect.X
                     For j = rect.Y To rect.Y + rect.Height
-                        For k = metalLayer To metalLayer + wireHeightFdtd
+                        For k = whichLayer To whichLayer + wireHeightFdtd
                             AddMetalCoefficientsForViasAndWireZ(i, j, k, _metalConductivity, Frmmain.ElementType.wire, layerNumber)
                         Next
                     Next
 
                     i = rect.X + rect.Width
                     For j = rect.Y To rect.Y + rect.Height
-                        For k = metalLayer To metalLayer + wireHeightFdtd
+                        For k = whichLayer To whichLayer + wireHeightFdtd
                             AddMetalCoefficientsForViasAndWireZ(i, j, k, _metalConductivity, Frmmain.ElementType.wire, layerNumber)
                         Next
                     Next
