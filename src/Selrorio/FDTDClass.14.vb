@@ -31,9 +31,10 @@ Partial Public Class FDTDClass
 
         Dim k As Integer
 
-        ' CInt on the text box throws if the text is not a number. The parsed value also sets
-        ' zLevel for the rest of the form.
-        zLevel = CInt(MainForm.ZViewCellToolStripTextBox.Text)
+        ' The text box is used only when it holds a layer index inside the grid. The parsed value
+        ' also sets zLevel for the rest of the form.
+        Dim parsedLevel As Integer
+        If Integer.TryParse(MainForm.ZViewCellToolStripTextBox.Text, parsedLevel) AndAlso parsedLevel >= 0 AndAlso parsedLevel <= partsGrid.GetUpperBound(2) Then zLevel = parsedLevel
         k = zLevel
 
         For county = 0 To _sizeOfY - 1
@@ -198,6 +199,8 @@ Partial Public Class FDTDClass
             PlotCursor(e, sweepVariableString, "Sparam1")
 
         End If
+        drawSolidBrush.Dispose()
+        foregroundPen.Dispose()
 
     End Sub
 
@@ -249,6 +252,10 @@ Partial Public Class FDTDClass
         Dim y2 As Single
         Dim z2 As Single
 
+        x1 = rect.X
+        y1 = rect.Y
+        x2 = rect.X + rect.Width
+        y2 = rect.Y + rect.Height
 
         If (orientationVertical = True) Then
 
@@ -380,16 +387,18 @@ Partial Public Class FDTDClass
 
         ' The loop variables are Single and step by 1 from the fractional start, so every visit
         ' keeps the start's fraction. Each cell's value is its covered width times its covered
-        ' height. The first row and the first column count as 1.
+        ' height. The first row and the first column count the part after the start edge.
         For county = rect.Y To y2
             widthY1 = county - y1
             If (county = y1) Then widthY1 = 1
+            If (county = rect.Y) Then widthY1 = y1 + 1 - county
             x2 = Int(rect.X)
-            ' With rect.X = 2.3 and Width = 1.5, this visits 2.3 and 3.3 with widths 0.3 and 1. It
+            ' With rect.X = 2.3 and Width = 1.5, this visits 2.3 and 3.3 with widths 0.7 and 1. It
             ' exits with countx = 4.3, which is used for the trailing cell.
             For countx = rect.X To rect.X + rect.Width
                 widthX1 = countx - x2
                 If (countx = x2) Then widthX1 = 1
+                If (countx = rect.X) Then widthX1 = x2 + 1 - countx
                 blockAreaFraction = widthX1 * widthY1 'caculating area of first part
                 ' On layer 0 only the coverage is stored and partsGrid is left as it was.
                 If (metalLayer <> 0) Then partsGrid(CInt(countx), CInt(county), metalLayer) = CInt(type)
@@ -422,6 +431,7 @@ Partial Public Class FDTDClass
         For countx = rect.X To rect.X + rect.Width
             widthX1 = countx - x2
             If (countx = x2) Then widthX1 = 1
+            If (countx = rect.X) Then widthX1 = x2 + 1 - countx
             blockAreaFraction = widthX1 * widthY
             If (metalLayer <> 0) Then partsGrid(CInt(countx), CInt(county), metalLayer) = CInt(type)
             metalGrid(CInt(countx), CInt(county), metalLayer) = blockAreaFraction
