@@ -163,7 +163,7 @@ Partial Public Class FDTDClass
                 ' 45°, then 135° from the quadrant-2 branch, and log = 20·log10(0.707) ≈ −3.01 dB.
                 FDTDSParameterData.sParameters(count, ports(k).arrayPosition, activePort).mag = Math.Sqrt(tempSDev(ports(k).arrayPosition, activePort).re ^ 2 + tempSDev(ports(k).arrayPosition, activePort).im ^ 2)
                 If tempSDev(ports(k).arrayPosition, activePort).re = 0 Then
-                    FDTDSParameterData.sParameters(count, ports(k).arrayPosition, activePort).ang = 0
+                    FDTDSParameterData.sParameters(count, ports(k).arrayPosition, activePort).ang = CSng(Sign(tempSDev(ports(k).arrayPosition, activePort).im) * 90)
                 Else : FDTDSParameterData.sParameters(count, ports(k).arrayPosition, activePort).ang = CSng(System.Math.Atan(Abs(tempSDev(ports(k).arrayPosition, activePort).im) / Abs(tempSDev(ports(k).arrayPosition, activePort).re)) * 180 / PI)    ' Angle in Degrees
                 End If
                 'Quadrants 1,2,3,4 give a positive angle, quadrants 2, and 3 require minus.
@@ -268,6 +268,7 @@ Partial Public Class FDTDClass
         For Freq1 = 0 To 1 * 10 ^ 10 Step 1 * 10 ^ 10 / noOfPoints
 
             VvsTmax = 0
+            ReDim portVFFTDeviceV(1, noOfPoints, 1)
 
             i1 = 0
             ' Samples every 25 ps up to 1 ns, about 41 points, and keeps the peak of Vrefed(0) in
@@ -335,7 +336,8 @@ Partial Public Class FDTDClass
         Dim stepFrequency As Single
 
         numberOfPorts = 1
-        ' A non-numeric entry makes CInt throw, and zero leads to division by noOfPoints below.
+        ' A non-numeric entry or a count below one leaves the routine before noOfPoints is changed.
+        If Not IsNumeric(Frmmain.NoOfPointsTextBox.Text) OrElse CInt(Frmmain.NoOfPointsTextBox.Text) < 1 Then Exit Sub
         noOfPoints = CInt(Frmmain.NoOfPointsTextBox.Text)
         ReDim portIFFTDevice(0, noOfPoints, 1)
 
@@ -357,9 +359,8 @@ Partial Public Class FDTDClass
         Else : tempdx = CellSizeY
         End If
 
-        If (CellSizeY > CellSizeZ) Then
-            tempdx = CellSizeY
-        Else : tempdx = CellSizeZ
+        If (CellSizeZ > tempdx) Then
+            tempdx = CellSizeZ
         End If
 
 
@@ -369,9 +370,8 @@ Partial Public Class FDTDClass
         Else : tempdf = CellSizeX
         End If
 
-        If (CellSizeY > CellSizeZ) Then
+        If (CellSizeZ < tempdf) Then
             tempdf = CellSizeZ
-        Else : tempdf = CellSizeY
         End If
 
 
@@ -398,7 +398,7 @@ Partial Public Class FDTDClass
             tempSDevice(0) = incidentV(0)
             tempCmpExp.re = incidentV(0)
             tempCmpExp.im = 0
-            tempArray(index, 0) = incidentV(0)
+            tempArray(index, 0) = currentTime
 
             tempCmp.re = 2
             tempCmp.im = 0
@@ -440,7 +440,7 @@ Partial Public Class FDTDClass
         Dim i, j, k As Integer
         Dim lineSpotPen1 As New Pen(Brushes.Red)
         Dim lineSpotPen2 As New Pen(Brushes.Blue)
-        Dim linePen As New Pen(Brushes.Red)
+        Dim linePen As Pen = lineSpotPen1
         maxMin.minFrequency = 0
         row = displayArray.GetUpperBound(0)
         col = displayArray.GetUpperBound(1)
@@ -464,7 +464,7 @@ Partial Public Class FDTDClass
         ' nppp is x units per pixel. Adding 1.0E-45 keeps the divisor nonzero when the maximum x
         ' value is 0.
         nppp = (maxMin.maxFrequency) / (Frmmain.PictureBox3.Width - 2 * Frmmain.cartesianPictureBox3.XOrigin) + 1.0E-45
-        precision = (maxDisplayPlotGrid - minDisplayPlotGrid) / (Frmmain.PictureBox3.Height - Frmmain.cartesianPictureBox3.XOrigin + Frmmain.cartesianPictureBox3._yHeightOffset - 10)
+        precision = (maxDisplayPlotGrid - minDisplayPlotGrid) / (Frmmain.PictureBox3.Height - Frmmain.cartesianPictureBox3.YOrigin + Frmmain.cartesianPictureBox3._yHeightOffset - 10)
 
         Frmmain.cartesianPictureBox3.PlotAxis(e, "Magnitude - Z + 0 Number", False, 0, 2, maxMin, "Frequency (Hz)")
         plotStepY = Frmmain.cartesianPictureBox3.Height - Frmmain.cartesianPictureBox3.YOrigin + Frmmain.cartesianPictureBox3._yHeightOffset - 10
@@ -500,6 +500,8 @@ Partial Public Class FDTDClass
                 End If
             Next j
         Next i
+        lineSpotPen1.Dispose()
+        lineSpotPen2.Dispose()
     End Sub
 
     Public Sub Swap(ByRef x As Single, ByRef y As Single)
