@@ -451,6 +451,7 @@ Partial Public Class FDTDClass
                 ' The ReDim zeroes the time-domain Y accumulator for every device, so one device's
                 ' sums never carry into the next.
                 ReDim YParametersRange(FDTDNoOfPoints, 2, 2)
+                ReDim tempArray(3)
                 vArray(0) = GetV(left.measurementPositionIn, left.topFlag)
                 vArray(1) = GetV(left.measurementPositionOut, left.topFlag)
                 ' The voltage history is a ring buffer of FDTDNoOfPoints slots. For example, with
@@ -502,10 +503,10 @@ Partial Public Class FDTDClass
 
                 UpdateCurrentSource2(tempArray(0), left.sourcePositionIn)
                 UpdateCurrentSource2(tempArray(1), left.sourcePositionOut)
-            End If
-                ' i advances for every part in the list, not only devices. The deviceArray index
-                ' is therefore the part's position in boardComponentsTop.
+                ' i advances only for device and subcircuit parts. The deviceArray index
+                ' is therefore the part's device order.
                 i += 1
+            End If
             Next
 
 
@@ -590,7 +591,7 @@ Partial Public Class FDTDClass
     ''' </summary>
     Public Function Sineusoid(ByVal time As Single, ByVal frequency As Single, ByVal activeTime As Single) As Single
         If time < activeTime Then
-            Sineusoid = Math.Sin(2 * Math.PI * time / frequency)
+            Sineusoid = Math.Sin(2 * Math.PI * time * frequency)
 
         Else
             Sineusoid = 0
