@@ -150,6 +150,9 @@ Partial Public Class FDTDClass
                                     yFDTD = (MagneticFieldZ(x, y, z) - minDisplayViewGrid) / exScale * 160
                             End Select
 
+                            If exScale = 0 Then
+                                yFDTD = 0
+                            End If
                             coll = Frmmain.partsFrm.GetColour(yFDTD, 0.5, 0.5)
                             MeshBrush.Color = Color.FromArgb(CInt(coll.R), CInt(coll.G), CInt(coll.B))
                             e.Graphics.FillRectangle(MeshBrush, pRectangle)
@@ -204,10 +207,10 @@ Partial Public Class FDTDClass
 
                     pRectangle.Width = CSng(Frmmain.CellSizeX / Frmmain.xScale * 1000)
                     pRectangle.Height = CSng(Frmmain.CellSizeY / Frmmain.xScale * 1000)
-                    ' Inverse of the cell placement above. CInt rounds to the nearest index, so
-                    ' the readout moves to the next cell half way across a drawn cell.
-                    x = CInt((Frmmain.LayoutBoxMain.mouseXPos - Frmmain.LayoutBoxMain.boardRectangle.X) / pRectangle.Width + _CFS_PML_Depth + Frmmain.portdxLeft + Frmmain.FDTDmarginX)
-                    y = CInt((Frmmain.LayoutBoxMain.mouseYPos - Frmmain.LayoutBoxMain.boardRectangle.Y) / pRectangle.Height + _CFS_PML_Depth + Frmmain.portdyTop + Frmmain.FDTDmarginY)
+                    ' Inverse of the cell placement above. Floor keeps the readout on the drawn
+                    ' cell that contains the pointer.
+                    x = CInt(Floor((Frmmain.LayoutBoxMain.mouseXPos - Frmmain.LayoutBoxMain.boardRectangle.X) / pRectangle.Width + _CFS_PML_Depth + Frmmain.portdxLeft + Frmmain.FDTDmarginX))
+                    y = CInt(Floor((Frmmain.LayoutBoxMain.mouseYPos - Frmmain.LayoutBoxMain.boardRectangle.Y) / pRectangle.Height + _CFS_PML_Depth + Frmmain.portdyTop + Frmmain.FDTDmarginY))
 
                     ' Keeps a pointer outside the grid from indexing the arrays. The status label
                     ' then keeps its previous text.
@@ -228,6 +231,8 @@ Partial Public Class FDTDClass
                         End Select
                         Frmmain.FDTDValueToolStripStatusLabel.Text = Frmmain.FDTDMousePositionValue.ToString("#0.000") & zUnit
                     End If
+                    DisplayFont.Dispose()
+                    MeshBrush.Dispose()
 
                 End If
             End If
@@ -293,7 +298,7 @@ Partial Public Class FDTDClass
 
     End Sub
     ''' <summary>
-    ''' The multiplier cancels, so the result is CInt(n * 1000) / 1000, which is n rounded to three
+    ''' The multiplier cancels, so the result is Round(n * 1000) / 1000, which is n rounded to three
     ''' decimal places. For 12.34567 the multiplier is 10 and the result is 12.346.
     ''' </summary>
     Public Function ConvertTo3DP(ByVal n As Single) As Single
@@ -310,7 +315,7 @@ Partial Public Class FDTDClass
             End If
 
             multiplier = CSng(Pow(10, multiplier))
-            ConvertTo3DP = CInt(n / multiplier * 1000 * multiplier) / 1000.0F
+            ConvertTo3DP = CSng(Round(n / multiplier * 1000 * multiplier) / 1000.0F)
         Catch ex As Exception
             y = 0
             ConvertTo3DP = y
@@ -365,8 +370,8 @@ Partial Public Class FDTDClass
         x1 = CInt((rectangle.X / 10 + rectangle.Width) / Frmmain.CellSizeX)
         For y = y0 To y1
             For x = x0 To x1
-                d1 = x - (rectangle.X / 10 + _width / 2)
-                d2 = y - (rectangle.Y / 10 + _height / 2)
+                d1 = CSng(x * Frmmain.CellSizeX - (rectangle.X / 10 + _width / 2))
+                d2 = CSng(y * Frmmain.CellSizeY - (rectangle.Y / 10 + _height / 2))
                 A = d1 * d1 + d2 * d2
                 If A <= r1 Then
                     partsGrid(x, y, layerNumber) = addRemove
