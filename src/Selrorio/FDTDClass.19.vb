@@ -84,8 +84,8 @@ Partial Public Class FDTDClass
 
                     ' update psi field of Ez and Ex
                     ' Ey
-                    PsiEZyNegative(i, j, k) = BetaEYNegative(j) * PsiEZyNegative(i, j, k) + AlphaEYNegative(j) * (MagneticFieldX(i, j, k) - MagneticFieldX(i, j, k))
-                    psiexyn(i, j, k) = BetaEYNegative(j) * psiexyn(i, j, k) + AlphaEYNegative(j) * (MagneticFieldZ(i, j, k) - MagneticFieldZ(i, j, k))
+                    PsiEZyNegative(i, j, k) = BetaEYNegative(j) * PsiEZyNegative(i, j, k) + AlphaEYNegative(j) * (MagneticFieldX(i, j + 1, k) - MagneticFieldX(i, j, k))
+                    psiexyn(i, j, k) = BetaEYNegative(j) * psiexyn(i, j, k) + AlphaEYNegative(j) * (MagneticFieldZ(i, j + 1, k) - MagneticFieldZ(i, j, k))
 
                 Next i
             Next j
@@ -526,10 +526,10 @@ Partial Public Class FDTDClass
         deltaI = deltaI * Frmmain.CellSizeX
         currentOut = currentOut - deltaI
 
-        'Step 4 of 4 %Right Col
+        'Step 4 of 4 %Left Col
         deltaI = 0
 
-        i5 = CInt(new1.X + new1.Width + 1)
+        i5 = CInt(new1.X - 1)
         For j5 = CInt(new1.Y) To CInt(new1.Y + new1.Height + 1)
 
             deltaI += MagneticFieldY(i5, j5, k5)
