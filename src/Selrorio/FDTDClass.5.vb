@@ -183,7 +183,7 @@ Partial Public Class FDTDClass
             sigmamm = VacuumPermeability / (VacuumPermittivity * Frmmain.Permittivity) * sigmaMax * (deltam ^ order)
 
             CoeffBE0ZNegative(kk - 1) = Math.Exp(-Frmmain.TimeStep / VacuumPermittivity * (sigma / RGb0zn(kk - 1) + cor))
-            CoeffBErZNegative(kk - 1) = Math.Exp(-Frmmain.TimeStep / (VacuumPermittivity * Frmmain.Permittivity) * (sigma / RGb0zn(kk - 1) + cor))
+            CoeffBErZNegative(kk - 1) = Math.Exp(-Frmmain.TimeStep / (VacuumPermittivity * Frmmain.Permittivity) * (sigmam / RGb0zn(kk - 1) + cor))
             CoeffAE0ZNegative(kk - 1) = 1 / Frmmain.CellSizeZ * (CoeffBE0ZNegative(kk - 1) - 1) * (sigma / (RGb0zn(kk - 1) * (sigma + RGb0zn(kk - 1) * cor)))
             CoeffAErZNegative(kk - 1) = 1 / Frmmain.CellSizeZ * (CoeffBErZNegative(kk - 1) - 1) * (sigmam / (RGb0zn(kk - 1) * (sigmam + RGb0zn(kk - 1) * cor)))
             BetaUZNegative(kk - 1) = Math.Exp(-Frmmain.TimeStep / VacuumPermeability * (sigman / RGbmxn(kk - 1) + corm))
@@ -213,7 +213,7 @@ Partial Public Class FDTDClass
             sigmamm = VacuumPermeability / (VacuumPermittivity * Frmmain.Permittivity) * sigmaMax * (deltam ^ order)
 
             BetaEZPositive(kk - 1) = Math.Exp(-Frmmain.TimeStep / VacuumPermittivity * (sigma / RGb0zp(kk - 1) + cor))
-            CoeffBErZPositive(kk - 1) = Math.Exp(-Frmmain.TimeStep / (VacuumPermittivity * Frmmain.Permittivity) * (sigma / RGb0zp(kk - 1) + cor))
+            CoeffBErZPositive(kk - 1) = Math.Exp(-Frmmain.TimeStep / (VacuumPermittivity * Frmmain.Permittivity) * (sigmam / RGb0zp(kk - 1) + cor))
             AlphaEZPositive(kk - 1) = 1 / Frmmain.CellSizeZ * (BetaEZPositive(kk - 1) - 1) * (sigma / (RGb0zp(kk - 1) * (sigma + RGb0zp(kk - 1) * cor)))
             CoeffAErZPositive(kk - 1) = 1 / Frmmain.CellSizeZ * (CoeffBErZPositive(kk - 1) - 1) * (sigmam / (RGb0zp(kk - 1) * (sigmam + RGb0zp(kk - 1) * cor)))
             BetaUZPositive(kk - 1) = Math.Exp(-Frmmain.TimeStep / VacuumPermeability * (sigman / RGbmxp(kk - 1) + corm))
