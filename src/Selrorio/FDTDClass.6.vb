@@ -184,7 +184,7 @@ Partial Public Class FDTDClass
             L2r = mu0 / (VacuumPermittivity * Frmmain.Permittivity) * sigmaMax * sigmaI2 ^ order
             ' Z uses the same per-cell formulas as X and Y, with CellSizeZ as the cell size.
             CoeffBE0ZNegative(depth - i + 1) = Math.Exp(-Frmmain.TimeStep / VacuumPermittivity * (L1 / kappaEzn(depth - i + 1) + alfaI1))
-            CoeffBErZNegative(depth - i + 1) = Math.Exp(-Frmmain.TimeStep / (VacuumPermittivity * Frmmain.Permittivity) * (L1 / kappaEzn(depth - i + 1) + alfaI1))
+            CoeffBErZNegative(depth - i + 1) = Math.Exp(-Frmmain.TimeStep / (VacuumPermittivity * Frmmain.Permittivity) * (L1r / kappaEzn(depth - i + 1) + alfaI1))
             CoeffAE0ZNegative(depth - i + 1) = 1 / Frmmain.CellSizeZ * (CoeffBE0ZNegative(depth - i + 1) - 1) * (L1 / (kappaEzn(depth - i + 1) * (L1 + kappaEzn(depth - i + 1) * alfaI1)))
             CoeffAErZNegative(depth - i + 1) = 1 / Frmmain.CellSizeZ * (CoeffBErZNegative(depth - i + 1) - 1) * (L1r / (kappaEzn(depth - i + 1) * (L1r + kappaEzn(depth - i + 1) * alfaI1)))
             BetaUZNegative(depth - i + 1) = Math.Exp(-Frmmain.TimeStep / mu0 * (L2 / kappaHzn(depth - i + 1) + alfaI2))
@@ -209,7 +209,7 @@ Partial Public Class FDTDClass
             L1r = sigmaMax * sigmaI1 ^ order
             L2r = mu0 / (VacuumPermittivity * Frmmain.Permittivity) * sigmaMax * sigmaI2 ^ order
             BetaEZPositive(i - 1) = Math.Exp(-Frmmain.TimeStep / VacuumPermittivity * (L1 / kappaEzp(i - 1) + alfaI1))
-            CoeffBErZPositive(i - 1) = Math.Exp(-Frmmain.TimeStep / (VacuumPermittivity * Frmmain.Permittivity) * (L1 / kappaEzp(i - 1) + alfaI1))
+            CoeffBErZPositive(i - 1) = Math.Exp(-Frmmain.TimeStep / (VacuumPermittivity * Frmmain.Permittivity) * (L1r / kappaEzp(i - 1) + alfaI1))
             AlphaEZPositive(i - 1) = 1 / Frmmain.CellSizeZ * (BetaEZPositive(i - 1) - 1) * (L1 / (kappaEzp(i - 1) * (L1 + kappaEzp(i - 1) * alfaI1)))
             CoeffAErZPositive(i - 1) = 1 / Frmmain.CellSizeZ * (CoeffBErZPositive(i - 1) - 1) * (L1r / (kappaEzp(i - 1) * (L1r + kappaEzp(i - 1) * alfaI1)))
             BetaUZPositive(i - 1) = Math.Exp(-Frmmain.TimeStep / mu0 * (L2 / kappaHzp(i - 1) + alfaI2))
