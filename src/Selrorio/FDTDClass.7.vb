@@ -159,7 +159,7 @@ Partial Public Class FDTDClass
             For count = 0 To FDTDNoOfPoints
                 ' This builds a running transform of vIn at every frequency point. Both port slots
                 ' are fed from vIn.
-                portVFFTDeviceV(deviceCounter, count, portCounter) = ComplexMult(ComplexAdd(portVFFTDeviceV(deviceCounter, count, portCounter), ComplexMult(jExp(fourierConstants(count).constant * steps), vIn)), dt)
+                portVFFTDeviceV(deviceCounter, count, portCounter) = ComplexAdd(portVFFTDeviceV(deviceCounter, count, portCounter), ComplexMult(ComplexMult(jExp(fourierConstants(count).constant * steps), vIn), dt))
             Next
         Next
 
