@@ -177,10 +177,10 @@ Partial Public Class FDTDClass
             portnumbers(i).portNo = Frmmain.FDTDPortnumbers(i).portNo
         Next
         ' ReDim without Preserve clears the array, so the port data is copied out before it and
-        ' back in after it. The size comes from noOfSParameters before it is updated below, so it
-        ' reflects the previous run's port count. Entries past the shorter length keep default
+        ' back in after it. The size comes from this run's port count, which noOfSParameters is
+        ' set to below. Entries past the shorter length keep default
         ' values.
-        ReDim Frmmain.FDTDPortnumbers(Frmmain.FDTDSParameterData.noOfSParameters)
+        ReDim Frmmain.FDTDPortnumbers(numberOfPorts)
         For i = 0 To Min(Frmmain.FDTDPortnumbers.GetUpperBound(0), portnumbers.GetUpperBound(0))
             Frmmain.FDTDPortnumbers(i).arrayPosition = portnumbers(i).arrayPosition
             Frmmain.FDTDPortnumbers(i).node = portnumbers(i).node
