@@ -343,7 +343,7 @@ Partial Public Class FDTDClass
             Window = 0.35875
             Window -= 0.488 * Math.Cos(2 * Math.PI * time / Tw)
             Window += 0.14128 * Math.Cos(4 * Math.PI * time / Tw)
-            Window -= 0.0168 * Math.Cos(6 * Math.PI * time / Tw)
+            Window -= 0.01168 * Math.Cos(6 * Math.PI * time / Tw)
 
         Else
             Window = 0
