@@ -67,14 +67,14 @@ Public Class FDTDForm
             If e.KeyData = Keys.Enter Then
                 dz = BoardOperations.ParseFloatOrZero(dzTextBox.Text)
 
-                zPoints = Frmmain.boardThickness / dz
+                zPoints = Frmmain.FDTDzHeight / dz
 
-                ' At least three cells are kept through the thickness. The cell size is then
-                ' recomputed to fit. For example, a thickness of 1.6 with dz 1 rounds to 2 cells,
+                ' At least three cells are kept through the z height. The cell size is then
+                ' recomputed to fit. For example, a z height of 1.6 with dz 1 rounds to 2 cells,
                 ' is raised to 3, and dz becomes 0.5333.
                 If zPoints < 3 Then
                     zPoints = 3
-                    dz = Frmmain.boardThickness / zPoints
+                    dz = Frmmain.FDTDzHeight / zPoints
                     dzTextBox.Text = dz
                 End If
 
@@ -92,6 +92,9 @@ Public Class FDTDForm
         Try
             If e.KeyData = Keys.Enter Then
                 xPoints = BoardOperations.ParseIntOrZero(xPointsTextBox.Text)
+                If xPoints < 1 Then
+                    Throw New System.ArgumentOutOfRangeException("xPoints")
+                End If
                 dx = Frmmain.circuitBoardWidth / xPoints
                 dxTextBox.Text = dx
                 e.SuppressKeyPress = True
@@ -107,6 +110,9 @@ Public Class FDTDForm
         Try
             If e.KeyData = Keys.Enter Then
                 yPoints = BoardOperations.ParseIntOrZero(yPointsTextBox.Text)
+                If yPoints < 1 Then
+                    Throw New System.ArgumentOutOfRangeException("yPoints")
+                End If
                 dy = Frmmain.circuitBoardHeight / yPoints
                 dyTextBox.Text = dy
                 e.SuppressKeyPress = True
