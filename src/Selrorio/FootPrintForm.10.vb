@@ -172,19 +172,19 @@ Partial Public Class FootPrintForm
                 ' Atan of the absolute ratio only gives 0..90 degrees. The branches below move it
                 ' into the right quadrant: re=-1, im=1 gives 45 then 135, and re=-1, im=-1 gives
                 ' -135.
-                device.sParameters(i, j).ang = Math.Atan(Math.Abs(device.sParameters(i, j).imaginary) / _
+                device.sParameters(i, j).ang = Math.Atan2(Math.Abs(device.sParameters(i, j).imaginary), _
                     Math.Abs(device.sParameters(i, j).real)) * 180 / Math.PI
 
 
-                ' Points with a zero real or imaginary part match no branch and keep the unsigned
-                ' 0..90 value.
+                ' A zero real part with a non-negative imaginary part, or a zero imaginary part
+                ' with a non-negative real part, matches no branch and keeps the unsigned value.
                 If device.sParameters(i, j).real > 0 And device.sParameters(i, j).imaginary > 0 Then
                     device.sParameters(i, j).ang = device.sParameters(i, j).ang
-                ElseIf device.sParameters(i, j).real < 0 And device.sParameters(i, j).imaginary > 0 Then
+                ElseIf device.sParameters(i, j).real < 0 And device.sParameters(i, j).imaginary >= 0 Then
                     device.sParameters(i, j).ang = 180 - device.sParameters(i, j).ang
                 ElseIf device.sParameters(i, j).real < 0 And device.sParameters(i, j).imaginary < 0 Then
                     device.sParameters(i, j).ang = -180 + device.sParameters(i, j).ang
-                ElseIf device.sParameters(i, j).real > 0 And device.sParameters(i, j).imaginary < 0 Then
+                ElseIf device.sParameters(i, j).real >= 0 And device.sParameters(i, j).imaginary < 0 Then
                     device.sParameters(i, j).ang = -device.sParameters(i, j).ang
 
                 End If
