@@ -103,9 +103,14 @@ Partial Public Class FootPrintForm
                         Dim result As MsgBoxResult = MsgBox("No comma was entered so the paste was aborted")
                     Else
                         ' Y is the text after the first comma. Text that cannot convert to Single
-                        ' makes CType throw.
-                        padCoordinate.X = CType(Strings.Left(answer, i), Single)
-                        padCoordinate.Y = CType(Strings.Right(answer, answer.Length - i), Single)
+                        ' aborts the paste with a message.
+                        Try
+                            padCoordinate.X = CType(Strings.Left(answer, i), Single)
+                            padCoordinate.Y = CType(Strings.Right(answer, answer.Length - i), Single)
+                        Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
+                            MsgBox("The coordinate could not be read so the paste was aborted")
+                            Return MyBase.ProcessCmdKey(msg, keyData)
+                        End Try
 
                         For i = 0 To clipBoardPadArray.padArrayList.Count - 1
                             Dim newPad As New PadClass
