@@ -85,17 +85,20 @@ Partial Public Class FootPrintForm
             ' _isCursorVisible is True only while OnResetClick runs, so a reset clears the
             ' footprint but neither rereads the library file nor shows the missing-file message.
             If System.IO.File.Exists(Frmmain.footPrintPath & Frmmain.footPrintLibraryName) And Not _isCursorVisible Then
-                Dim footprintstream As Stream
-                Dim footprintstreamreader As StreamReader
+                Dim footprintstream As Stream = Nothing
+                Dim footprintstreamreader As StreamReader = Nothing
                 Frmmain.footPrintFileExitsFlag = True
-                footprintstream = New FileStream(Frmmain.footPrintPath & Frmmain.footPrintLibraryName, FileMode.Open, FileAccess.Read)
-                footprintstreamreader = New StreamReader(footprintstream)
+                Try
+                    footprintstream = New FileStream(Frmmain.footPrintPath & Frmmain.footPrintLibraryName, FileMode.Open, FileAccess.Read)
+                    footprintstreamreader = New StreamReader(footprintstream)
 
-                LibraryNameTextBox.Text = Frmmain.footPrintLibraryName
-                'Set up tree view for Gasket mode foot pints
-                FootprintTools.LoadTreeFromFile(footprintstreamreader, TreeView1)
-                footprintstreamreader.Close()
-                footprintstream.Close()
+                    LibraryNameTextBox.Text = Frmmain.footPrintLibraryName
+                    'Set up tree view for Gasket mode foot pints
+                    FootprintTools.LoadTreeFromFile(footprintstreamreader, TreeView1)
+                Finally
+                    If footprintstreamreader IsNot Nothing Then footprintstreamreader.Close()
+                    If footprintstream IsNot Nothing Then footprintstream.Close()
+                End Try
                 TreeView1.ExpandAll()
 
                 ' For an added footprint, the node whose text equals the pad array name is
@@ -103,7 +106,7 @@ Partial Public Class FootPrintForm
                 If addedFlag Then
                     Dim sure As Boolean = SearchTreeView(TreeView1.Nodes(0))
                 End If
-            Else
+            ElseIf Not _isCursorVisible Then
                 Dim dr As DialogResult = MessageBox.Show(ResourceStrings.GetString(30297))
             End If
 
@@ -162,8 +165,9 @@ Partial Public Class FootPrintForm
         OpenFileDialog1.FileName = ""
         If OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
             Try
-                Dim footprintstream As Stream
-                Dim footprintstreamreader As StreamReader
+                Dim footprintstream As Stream = Nothing
+                Dim footprintstreamreader As StreamReader = Nothing
+                Try
 
                 footprintstream = New FileStream(OpenFileDialog1.FileName, FileMode.Open, FileAccess.Read)
                 footprintstreamreader = New StreamReader(footprintstream)
@@ -178,8 +182,10 @@ Partial Public Class FootPrintForm
                 Frmmain.footPrintLibraryName = System.IO.Path.GetFileName(OpenFileDialog1.FileName)
                 LibraryNameTextBox.Text = Frmmain.footPrintLibraryName
                 FootprintTools.LoadTreeFromFile(footprintstreamreader, TreeView1)
-                footprintstreamreader.Close()
-                footprintstream.Close()
+                Finally
+                    If footprintstreamreader IsNot Nothing Then footprintstreamreader.Close()
+                    If footprintstream IsNot Nothing Then footprintstream.Close()
+                End Try
 
             Catch ex As Exception
                 ChartUtilities.ShowErrorMessage(ResourceStrings.GetString(30412), ex)
@@ -192,8 +198,9 @@ Partial Public Class FootPrintForm
         SaveFileDialog1.FileName = ""
         If SaveFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
             Try
-                Dim footprintstream As Stream
-                Dim footprintstreamwriter As StreamWriter
+                Dim footprintstream As Stream = Nothing
+                Dim footprintstreamwriter As StreamWriter = Nothing
+                Try
 
                 ' FileMode.Create replaces any existing file, so the previous library contents are
                 ' lost once the stream opens.
@@ -210,8 +217,10 @@ Partial Public Class FootPrintForm
                 'Save current footprint mode to treeview
                 FootprintTools.SaveTreeLine(footprintstreamwriter, TreeView1.Nodes, _defaultCaption)
 
-                footprintstreamwriter.Close()
-                footprintstream.Close()
+                Finally
+                    If footprintstreamwriter IsNot Nothing Then footprintstreamwriter.Close()
+                    If footprintstream IsNot Nothing Then footprintstream.Close()
+                End Try
 
             Catch ex As Exception
                 ChartUtilities.ShowErrorMessage(ResourceStrings.GetString(30466), ex)
