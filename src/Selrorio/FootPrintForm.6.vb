@@ -253,6 +253,9 @@ Partial Public Class FootPrintForm
                     FootprintTools.DrawPad(e, pad, footScale, zoom)
                 Next
             End If
+            myFont.Dispose()
+            brushPin.Dispose()
+            myBrush.Dispose()
 
         Catch ex As Exception
             ChartUtilities.ShowErrorMessage(ResourceStrings.GetString(30775), ex)
@@ -299,6 +302,7 @@ Partial Public Class FootPrintForm
                 px.Height = Panel1.Width
             End If
             PictureBox1.Size = px
+            If _graphics IsNot Nothing Then _graphics.Dispose()
             _graphics = PictureBox1.CreateGraphics()
             _graphics.Clear(Frmmain.boardBrush.Color)
             ' Scrolls to the middle after a resize so the view stays centred.
