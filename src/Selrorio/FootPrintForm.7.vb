@@ -116,7 +116,9 @@ Partial Public Class FootPrintForm
                 ' since its tag is the live pad array. A node with no tag throws and the Catch
                 ' reports it.
                 If treeNode.Tag.GetType().ToString() = "Selrorio.PadArrayListClass" Then
-                    partObj.multipleDevice.padArray.padArrayList.Clear()
+                    If partObj.multipleDevice.padArray IsNot treeNode.Tag Then
+                        partObj.multipleDevice.padArray.padArrayList.Clear()
+                    End If
                     mPadArrayList = CType(treeNode.Tag, PadArrayListClass)
                     ' Loads a clone so editing does not alter the stored footprint.
                     partObj.multipleDevice.padArray = CType(mPadArrayList.Clone, PadArrayListClass)
@@ -143,7 +145,7 @@ Partial Public Class FootPrintForm
             ' With no selected node, or a tag of another type, this throws and the Catch reports
             ' it, leaving the tree unchanged.
             mPadArrayList = CType(TreeView1.SelectedNode.Tag, PadArrayListClass)
-            If IsNothing(mPadArrayList) Then
+            If Not IsNothing(mPadArrayList) Then
                 mPadArrayList.Dispose()
             End If
             ' The node removes itself from whichever level holds it; under Mono the top-level
@@ -260,7 +262,7 @@ Partial Public Class FootPrintForm
             End If
 
             If _historyList.Count > 0 Then
-                partObj.multipleDevice.padArray = CType(_historyList.Item(_historyIndex), PadArrayListClass)
+                partObj.multipleDevice.padArray = CType(CType(_historyList.Item(_historyIndex), PadArrayListClass).Clone, PadArrayListClass)
                 ' The origin is restored with the layout because pad positions are drawn relative
                 ' to it.
                 Frmmain.origin.X = partObj.multipleDevice.padArray.origin.X
@@ -282,7 +284,7 @@ Partial Public Class FootPrintForm
                 _historyIndex = _historyList.Count - 1
             End If
             If _historyList.Count > 0 Then
-                partObj.multipleDevice.padArray = CType(_historyList.Item(_historyIndex), PadArrayListClass)
+                partObj.multipleDevice.padArray = CType(CType(_historyList.Item(_historyIndex), PadArrayListClass).Clone, PadArrayListClass)
                 Frmmain.origin.X = partObj.multipleDevice.padArray.origin.X
                 Frmmain.origin.Y = partObj.multipleDevice.padArray.origin.Y
                 PictureBox1.Refresh()
