@@ -78,7 +78,7 @@ Partial Public Class FootPrintForm
                     Next
                     ' Each device has a P-N and an N-N pad, so half the counted pads is the number
                     ' of windings. For example, 6 pads give 3. An odd count such as 5 gives 2.5,
-                    ' which passes the range check but matches neither naming branch below.
+                    ' which matches neither naming branch below and is reported as a mismatch.
                     portNumber = portNumber / 2
                     ' Later checks overwrite earlier codes, so only the last failing check is
                     ' reported. Ratio mismatches outrank the range check, which outranks an
@@ -87,6 +87,8 @@ Partial Public Class FootPrintForm
                         padPortNumber = 2
                     ElseIf portNumber > 3 Then
                         padPortNumber = 3
+                    ElseIf portNumber <> Math.Floor(portNumber) Then
+                        padPortNumber = 4
                     End If
                     ' For a two-winding part, index 2 is never filled, so both values stay 0 and
                     ' this check passes.
@@ -153,6 +155,8 @@ Partial Public Class FootPrintForm
                         padPortNumber = 2
                     ElseIf portNumber > 3 Then
                         padPortNumber = 3
+                    ElseIf portNumber <> Math.Floor(portNumber) Then
+                        padPortNumber = 12
                     End If
                     If pNValue(0) <> nNValue(0) Then
                         padPortNumber = 12
@@ -269,21 +273,22 @@ Partial Public Class FootPrintForm
                 padObj.connectionPointOffset.Y = padObj.connectionPoint.Y + origin.Y - centerPoint.Y
                 padObj.selectedPadFlag = False
                 partObj.multipleDevice.padArray.padArrayList(j) = padObj
-                ' This is not the pad's own width. For a pad with X=100 and Width=50 it gives 150,
-                ' so the right edge counted is 100+150=250.
-                shortRect.Width = Math.Abs(padObj.rectangle.X + padObj.rectangle.Width)
-                shortRect.Height = Math.Abs(padObj.rectangle.Y - padObj.rectangle.Height)
+                ' This is the pad's own width. For a pad with X=100 and Width=50 it gives 50,
+                ' so the right edge counted is 100+50=150.
+                shortRect.Width = Math.Abs(padObj.rectangle.Width)
+                shortRect.Height = Math.Abs(padObj.rectangle.Height)
                 If padObj.rectangle.X < minPoint.X Then
                     minPoint.X = padObj.rectangle.X
                 End If
                 If (padObj.rectangle.X + shortRect.Width) > maxPoint.X Then
                     maxPoint.X = padObj.rectangle.X + shortRect.Width
                 End If
-                If padObj.rectangle.Y < minPoint.Y Then
-                    minPoint.Y = padObj.rectangle.Y
+                ' Y is the pad's top edge and the pad reaches down to Y minus its height.
+                If (padObj.rectangle.Y - shortRect.Height) < minPoint.Y Then
+                    minPoint.Y = padObj.rectangle.Y - shortRect.Height
                 End If
-                If (padObj.rectangle.Y + shortRect.Height) > maxPoint.Y Then
-                    maxPoint.Y = padObj.rectangle.Y + shortRect.Height
+                If padObj.rectangle.Y > maxPoint.Y Then
+                    maxPoint.Y = padObj.rectangle.Y
                 End If
 
 
