@@ -529,7 +529,7 @@ Partial Class FootPrintForm
         Me.HeightTextBox.Name = "HeightTextBox"
         Me.HeightTextBox.Size = New System.Drawing.Size(132, 22)
         Me.HeightTextBox.TabIndex = 10
-        Me.HeightTextBox.Text = "100%"
+        Me.HeightTextBox.Text = "100000"
         Me.HeightTextBox.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'HeightLabel
