@@ -135,6 +135,10 @@ Partial Public Class Frmmain
             End If
         Catch ex As Exception
             ChartUtilities.ShowErrorMessage("SmithPictureBox_Paint", ex)
+        Finally
+            SmithPen.Dispose()
+            penAdmittance.Dispose()
+            penAxes.Dispose()
         End Try
     End Sub
 
@@ -178,11 +182,13 @@ Partial Public Class Frmmain
 
         If OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
             ' read the contents of the file into the array
+            Dim fileReader As FileStream = Nothing
+            Dim r As BinaryReader = Nothing
             Try
                 Dim copperPourTop, copperPourBottom As Integer
                 Dim Title As Object
-                Dim fileReader As FileStream = New FileStream(OpenFileDialog1.FileName, FileMode.Open, FileAccess.Read)
-                Dim r As BinaryReader = New BinaryReader(fileReader)
+                fileReader = New FileStream(OpenFileDialog1.FileName, FileMode.Open, FileAccess.Read)
+                r = New BinaryReader(fileReader)
                 ' The current design is cleared before the header is read. A file whose copper
                 ' pour pair is not 1, 0 leaves an empty design, and OpenFileSetup still runs.
                 Me.ClearAllArrays1(False)
@@ -210,6 +216,9 @@ Partial Public Class Frmmain
                 BoardOperations.FillBottomCopperPour()
             Catch ex As Exception
                 ChartUtilities.ShowErrorMessage("OpenToolStripButton_Click", ex)
+            Finally
+                If r IsNot Nothing Then r.Close()
+                If fileReader IsNot Nothing Then fileReader.Close()
             End Try
         End If
     End Sub
@@ -280,11 +289,14 @@ Partial Public Class Frmmain
         Me.SaveFileDialog1.Title = "Save " & Title
         Me.SaveFileDialog1.FileName = Frmmain.openSaveName
         If SaveFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
+            Dim fileWriter As FileStream = Nothing
+            Dim w As BinaryWriter = Nothing
             Try
                 Me.SaveFileDialog1.FileName = BoardOperations.AppendIfMissing(SaveFileDialog1.FileName, fileName)
                 ' FileMode.Create overwrites an existing file of the same name.
-                Dim fileWriter As FileStream = New FileStream(SaveFileDialog1.FileName, FileMode.Create, FileAccess.Write)
-                Dim w As BinaryWriter = New BinaryWriter(fileWriter)
+                fileWriter = New FileStream(SaveFileDialog1.FileName, FileMode.Create, FileAccess.Write)
+                w = New BinaryWriter(fileWriter)
+                Dim originalTopFlag As Boolean = Frmmain.containscopperPourFlagTop
                 ' if no flags are set then copper pour has been set as false
                 If Frmmain.TopLayerFlag Then
                     Frmmain.containscopperPourFlagTop = Frmmain.containscopperPourFlag
@@ -299,7 +311,7 @@ Partial Public Class Frmmain
                 If Frmmain.TopLayerFlag Then
                     Frmmain.containscopperPourFlagTop = Frmmain.containscopperPourFlagTop
                 Else
-                    Frmmain.containscopperPourFlagTop = Frmmain.containsCopperPourFlagBottom
+                    Frmmain.containscopperPourFlagTop = originalTopFlag
                 End If
                 w.Close()
                 fileWriter.Close()
@@ -308,6 +320,9 @@ Partial Public Class Frmmain
                 Me.Text = Frmmain.Titletext & ": " & Frmmain.TitleFileText
             Catch ex As System.Exception
                 ChartUtilities.ShowErrorMessage("SaveToolStripButton_Click", ex)
+            Finally
+                If w IsNot Nothing Then w.Close()
+                If fileWriter IsNot Nothing Then fileWriter.Close()
             End Try
         End If
     End Sub
@@ -318,12 +333,15 @@ Partial Public Class Frmmain
             ' Both sweep modes share the start, stop and point-count boxes. The values on screen
             ' are stored in the component sweep fields, and the stored frequency values are shown
             ' in their place.
+            Dim wasComponentSweep As Boolean = Frmmain.componentSweepFlag
             Frmmain.componentSweepFlag = False
             ComponentSweepToolStripMenuItem.Checked = False
             ComponentSweepToolStripSplitButton.Image = ImageResources.FrequencySweep_F
-            Frmmain.startComponentSweep = BoardOperations.ParseFloatOrZero(Me.StartFrequencyTextBox.Text)
-            Frmmain.stopComponentSweep = BoardOperations.ParseFloatOrZero(Me.StopFrequencyTextBox.Text)
-            Frmmain.noOfPointsComponentSweep = BoardOperations.ParseIntOrZero(Me.NoOfPointsTextBox.Text)
+            If wasComponentSweep Then
+                Frmmain.startComponentSweep = BoardOperations.ParseFloatOrZero(Me.StartFrequencyTextBox.Text)
+                Frmmain.stopComponentSweep = BoardOperations.ParseFloatOrZero(Me.StopFrequencyTextBox.Text)
+                Frmmain.noOfPointsComponentSweep = BoardOperations.ParseIntOrZero(Me.NoOfPointsTextBox.Text)
+            End If
             Me.StartFrequencyTextBox.Text = Frmmain.startFrequency
             Me.StopFrequencyTextBox.Text = Frmmain.stopFrequency
             loadedFlag = True
@@ -347,12 +365,15 @@ Partial Public Class Frmmain
         Try
             ' This mirrors the frequency sweep switch. The boxes' values go to the frequency
             ' fields, and the component sweep values are shown.
+            Dim wasFrequencySweep As Boolean = Not Frmmain.componentSweepFlag
             Frmmain.componentSweepFlag = True
             FrequencySweepToolStripMenuItem.Checked = False
             Me.ComponentSweepToolStripSplitButton.Image = ImageResources.ComponentSweep
-            Frmmain.startFrequency = BoardOperations.ParseFloatOrZero(Me.StartFrequencyTextBox.Text)
-            Frmmain.stopFrequency = BoardOperations.ParseFloatOrZero(Me.StopFrequencyTextBox.Text)
-            Frmmain.NoOfPoints = BoardOperations.ParseIntOrZero(Me.NoOfPointsTextBox.Text)
+            If wasFrequencySweep Then
+                Frmmain.startFrequency = BoardOperations.ParseFloatOrZero(Me.StartFrequencyTextBox.Text)
+                Frmmain.stopFrequency = BoardOperations.ParseFloatOrZero(Me.StopFrequencyTextBox.Text)
+                Frmmain.NoOfPoints = BoardOperations.ParseIntOrZero(Me.NoOfPointsTextBox.Text)
+            End If
             Me.StartFrequencyTextBox.Text = Frmmain.startComponentSweep
             Me.StopFrequencyTextBox.Text = Frmmain.stopComponentSweep
             Me.NoOfPointsTextBox.Text = Frmmain.noOfPointsComponentSweep
