@@ -75,6 +75,12 @@ Partial Public Class Frmmain
                     paintbrush.Color = Color.Black
                 End If
                 blacksb.Color = paintbrush.Color
+                boardrecF.X = printingOriginOffsetBottom.X
+                boardrecF.Y = printingOriginOffsetBottom.Y
+                If (mirrorflag = False) Then
+                    boardrecF = BoardOperations.MirrorRectangleHorizontally(boardrecF, circuitBoardWidth, printingOriginOffsetBottom.X)
+                End If
+                ev.Graphics.FillRectangle(blacksb, boardrecF)
                 If (AlignmentLinesToolStripMenuItem.CheckState = CheckState.Checked) Then
                     ev.Graphics.DrawLine(graylinesP, printingOriginOffsetBottom.X - 5 - alignmentLinesOffset, printingOriginOffsetBottom.Y - alignmentLinesOffset, printingOriginOffsetBottom.X + 5 - alignmentLinesOffset, printingOriginOffsetBottom.Y - alignmentLinesOffset)
                     ev.Graphics.DrawLine(graylinesP, printingOriginOffsetBottom.X - alignmentLinesOffset, printingOriginOffsetBottom.Y - 5 - alignmentLinesOffset, printingOriginOffsetBottom.X - alignmentLinesOffset, printingOriginOffsetBottom.Y + 5 - alignmentLinesOffset)
@@ -96,6 +102,8 @@ Partial Public Class Frmmain
 
                 LayoutBoxMain.ReverseDevice(boardComponentsTop, circuitBoardWidth)
                 bottomFlag = True
+                BoardOperations.DrawPrintedParts(ev, False, boardComponentsTop, circuitBoardWidth, circuitBoardHeight, bottomFlag, Not mirrorflag, negativeVal)
+                LayoutBoxMain.ReverseDevice(boardComponentsTop, circuitBoardWidth)
             End If
 
         Catch ex As Exception
@@ -207,11 +215,13 @@ Partial Public Class Frmmain
     Private Sub UndoClick(ByVal sender As Object, ByVal e As EventArgs) Handles UndoToolStripButton.Click
         Try
             Dim undo123 As New UndoClass
-            ' The arrays are cleared before the check, so undoing from the first step leaves the
-            ' board empty. Snapshot 0 is never reapplied here, only entries with an index above 0.
+            ' The arrays are cleared before the check and the counter stops at -1, so undoing
+            ' from the second step reapplies snapshot 0 and from the first leaves the board empty.
             ClearAllArrays1(False)
-            undoCounter = undoCounter - 1
-            If (undoCounter > 0) Then
+            If (undoCounter >= 0) Then
+                undoCounter = undoCounter - 1
+            End If
+            If (undoCounter >= 0 And undoCounter < undoArraylist.Count) Then
                 undo123 = CType(undoArraylist.Item(undoCounter), UndoClass)
                 undo123.UnFillUndoClass()
             End If
