@@ -21,30 +21,36 @@ Partial Public Class Frmmain
             Try
 
                 ' FileMode.Create overwrites any existing file of this name.
-                Dim fs As FileStream = New FileStream(SaveFileDialog1.FileName + PartLayout.ResourceStrings.GetString(38365), FileMode.Create, FileAccess.Write)
-                Dim sw As StreamWriter = New StreamWriter(fs)
+                Using fs As FileStream = New FileStream(SaveFileDialog1.FileName + PartLayout.ResourceStrings.GetString(38365), FileMode.Create, FileAccess.Write)
+                Using sw As StreamWriter = New StreamWriter(fs)
 
 
                 PartLayout.GerberWriter.WriteGerberOutput(sw, boardComponentsTop, copperPourTop, parts, SaveFileDialog1.FileName + PartLayout.ResourceStrings.GetString(38365), True)
                 ' Close the writer before its stream so buffered text is flushed into the file.
                 sw.Close()
                 fs.Close()
-                Dim flFileStream As FileStream = New FileStream(SaveFileDialog1.FileName + PartLayout.ResourceStrings.GetString(38374), FileMode.Create, FileAccess.Write)
-                Dim fw As StreamWriter = New StreamWriter(flFileStream)
+                End Using
+                End Using
+                Using flFileStream As FileStream = New FileStream(SaveFileDialog1.FileName + PartLayout.ResourceStrings.GetString(38374), FileMode.Create, FileAccess.Write)
+                Using fw As StreamWriter = New StreamWriter(flFileStream)
 
 
                 PartLayout.GerberWriter.WritePlotFile(fw, boardComponentsTop, parts, SaveFileDialog1.FileName + PartLayout.ResourceStrings.GetString(38374))
                 fw.Close()
                 flFileStream.Close()
+                End Using
+                End Using
 
-                Dim flFileStream2 As FileStream = New FileStream(SaveFileDialog1.FileName + PartLayout.ResourceStrings.GetString(38393), FileMode.Create, FileAccess.Write)
-                Dim fw2 As StreamWriter = New StreamWriter(flFileStream2)
+                Using flFileStream2 As FileStream = New FileStream(SaveFileDialog1.FileName + PartLayout.ResourceStrings.GetString(38393), FileMode.Create, FileAccess.Write)
+                Using fw2 As StreamWriter = New StreamWriter(flFileStream2)
 
 
                 PartLayout.GerberWriter.WriteDrillFile(fw2, boardComponentsTop, parts, SaveFileDialog1.FileName + PartLayout.ResourceStrings.GetString(38393))
 
                 fw2.Close()
                 flFileStream2.Close()
+                End Using
+                End Using
 
                 '''''''''leave these in for compatibility for now.....
                 Dim flFileStream3 As FileStream = New FileStream(SaveFileDialog1.FileName + PartLayout.ResourceStrings.GetString(38406), FileMode.Create, FileAccess.Write)
@@ -70,8 +76,8 @@ Partial Public Class Frmmain
         SaveFileDialog1.FileName = ""
         If SaveFileDialog1.ShowDialog() = DialogResult.OK Then
             Try
-                Dim fs As FileStream = New FileStream(SaveFileDialog1.FileName + PartLayout.ResourceStrings.GetString(7761), FileMode.Create, FileAccess.Write)
-                Dim sw As StreamWriter = New StreamWriter(fs)
+                Using fs As FileStream = New FileStream(SaveFileDialog1.FileName + PartLayout.ResourceStrings.GetString(7761), FileMode.Create, FileAccess.Write)
+                Using sw As StreamWriter = New StreamWriter(fs)
 
 
                 ' This is a shared field, so the value stays set after this export.
@@ -81,6 +87,8 @@ Partial Public Class Frmmain
 
                 sw.Close()
                 fs.Close()
+                End Using
+                End Using
             Catch ex As Exception
                 PartLayout.ChartUtilities.ShowErrorMessage(PartLayout.ResourceStrings.GetString(38430), ex)
 
@@ -100,13 +108,15 @@ Partial Public Class Frmmain
             Try
                 ' This uses the same suffix as the computed export, so choosing the same base name
                 ' overwrites that file.
-                Dim fs As FileStream = New FileStream(SaveFileDialog1.FileName + PartLayout.ResourceStrings.GetString(7761), FileMode.Create, FileAccess.Write)
-                Dim sw As StreamWriter = New StreamWriter(fs)
+                Using fs As FileStream = New FileStream(SaveFileDialog1.FileName + PartLayout.ResourceStrings.GetString(7761), FileMode.Create, FileAccess.Write)
+                Using sw As StreamWriter = New StreamWriter(fs)
 
                 exportSeparator = PartLayout.ResourceStrings.GetString(7118)
                 PartLayout.GerberWriter.WriteSParameterCsv(sw, FDTDSParameterData, SaveFileDialog1.FileName + PartLayout.ResourceStrings.GetString(38492), PartLayout.ResourceStrings.GetString(7770))
                 sw.Close()
                 fs.Close()
+                End Using
+                End Using
             Catch ex As Exception
                 PartLayout.ChartUtilities.ShowErrorMessage(PartLayout.ResourceStrings.GetString(38501), ex)
             End Try
