@@ -41,7 +41,9 @@ Partial Public Class Frmmain
                         ' chosen "result.txt" becomes "result.txt.z2p". FileMode.Create replaces
                         ' an existing file of that name without a further prompt here.
                         Dim fs As New FileStream(SaveFileDialog1.FileName + ".z2p", FileMode.Create, FileAccess.Write)
-                        Dim sw As New StreamWriter(fs)
+                        Dim sw As StreamWriter = Nothing
+                        Try
+                        sw = New StreamWriter(fs)
 
                         Dim counter As Integer
                         Dim scatteringval As New ComplexNumber
@@ -432,11 +434,13 @@ Partial Public Class Frmmain
                         ' it is still a tab after this method returns.
                         GerberWriter.WriteSParameterCsv(sw, zParameters, SaveFileDialog1.FileName, "Selrorio")
 
+                        Finally
                         'Close the stream writer
-                        sw.Close()
+                        If sw IsNot Nothing Then sw.Close()
 
                         'Close the file stream
                         fs.Close()
+                        End Try
                     End If
                 End If
             Next
