@@ -36,8 +36,8 @@ Partial Public Class Frmmain
                 ' The resource string is appended to the name the dialog returned, so the file
                 ' created is not exactly the chosen name. FileMode.Create replaces an existing
                 ' file with that name.
-                Dim fsExport As New IO.FileStream(sfd1.FileName & ResourceStrings.GetString(7761), FileMode.Create, FileAccess.Write)
-                Dim swExport As New IO.StreamWriter(fsExport)
+                Using fsExport As New IO.FileStream(sfd1.FileName & ResourceStrings.GetString(7761), FileMode.Create, FileAccess.Write)
+                Using swExport As New IO.StreamWriter(fsExport)
 
                 Dim index As Integer
                 Dim buffer As ComplexNumbersModule.ComplexNumber
@@ -324,8 +324,8 @@ Partial Public Class Frmmain
                 GerberWriter.WriteSParameterCsv(swExport, spData, SaveFileDialog1.FileName, ResourceStrings.GetString(15897))
                 ' The writer is closed before the stream so that any text still held in its buffer
                 ' is flushed into the file first.
-                swExport.Close()
-                fsExport.Close()
+                End Using
+                End Using
             Next
 
         Catch ex As Exception
