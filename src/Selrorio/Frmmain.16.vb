@@ -37,8 +37,8 @@ Partial Public Class Frmmain
                     SaveFileDialog1.Title = "Save S-Parameters to file"
                     SaveFileDialog1.FileName = ""
                     If SaveFileDialog1.ShowDialog = DialogResult.OK Then
-                        Dim filestream As New System.IO.FileStream(SaveFileDialog1.FileName + ".s2p", System.IO.FileMode.Create, System.IO.FileAccess.Write)
-                        Dim streamwriter As New System.IO.StreamWriter(filestream)
+                        Using filestream As New System.IO.FileStream(SaveFileDialog1.FileName + ".s2p", System.IO.FileMode.Create, System.IO.FileAccess.Write)
+                        Using streamwriter As New System.IO.StreamWriter(filestream)
 
                         Dim spd As New SParameterDataClass(device.noOfPoints, device.noOfSParameters / 2)
 
@@ -90,6 +90,8 @@ Partial Public Class Frmmain
                         ' Closing the writer flushes its buffered text into the file.
                         streamwriter.Close()
                         filestream.Close()
+                        End Using
+                        End Using
                     End If
                 End If
 
@@ -109,12 +111,14 @@ Partial Public Class Frmmain
         SaveFileDialog1.FileName = ""
         If SaveFileDialog1.ShowDialog = DialogResult.OK Then
             Try
-                Dim filestream As New System.IO.FileStream(SaveFileDialog1.FileName, System.IO.FileMode.Create, System.IO.FileAccess.Write)
-                Dim streamwriter As New System.IO.StreamWriter(filestream)
-                exportSeparator = vbTab
-                GerberWriter.WriteSParameterCsv(streamwriter, SParameterData, SaveFileDialog1.FileName, ".s2p")
-                streamwriter.Close()
-                filestream.Close()
+                Using filestream As New System.IO.FileStream(SaveFileDialog1.FileName, System.IO.FileMode.Create, System.IO.FileAccess.Write)
+                    Using streamwriter As New System.IO.StreamWriter(filestream)
+                        exportSeparator = vbTab
+                        GerberWriter.WriteSParameterCsv(streamwriter, SParameterData, SaveFileDialog1.FileName, ".s2p")
+                        streamwriter.Close()
+                        filestream.Close()
+                    End Using
+                End Using
             Catch ex As Exception
                 ChartUtilities.ShowErrorMessage("e 7789 while exporting S-parameters", ex)
             End Try
@@ -126,14 +130,16 @@ Partial Public Class Frmmain
         SaveFileDialog1.FileName = ""
         If SaveFileDialog1.ShowDialog = DialogResult.OK Then
             Try
-                Dim filestream As New System.IO.FileStream(SaveFileDialog1.FileName, System.IO.FileMode.Create, System.IO.FileAccess.Write)
-                Dim streamwriter As New System.IO.StreamWriter(filestream)
-                exportSeparator = vbTab
-                ' The stream opens the chosen path as typed, while the name passed to the writer
-                ' carries an extra ".fdtds" suffix.
-                GerberWriter.WriteSParameterCsv(streamwriter, FDTDSParameterData, SaveFileDialog1.FileName + ".fdtds", ".s2p")
-                streamwriter.Close()
-                filestream.Close()
+                Using filestream As New System.IO.FileStream(SaveFileDialog1.FileName, System.IO.FileMode.Create, System.IO.FileAccess.Write)
+                    Using streamwriter As New System.IO.StreamWriter(filestream)
+                        exportSeparator = vbTab
+                        ' The stream opens the chosen path as typed, while the name passed to the writer
+                        ' carries an extra ".fdtds" suffix.
+                        GerberWriter.WriteSParameterCsv(streamwriter, FDTDSParameterData, SaveFileDialog1.FileName + ".fdtds", ".s2p")
+                        streamwriter.Close()
+                        filestream.Close()
+                    End Using
+                End Using
             Catch ex As Exception
                 ChartUtilities.ShowErrorMessage("e 7822 while exporting S-parameters", ex)
             End Try
