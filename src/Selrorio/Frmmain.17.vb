@@ -96,18 +96,20 @@ Partial Public Class Frmmain
 
             Try
 
-                Dim FileStream1 As New System.IO.FileStream(OpenFileDialog1.FileName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+                Dim deviceFlag As Boolean
+                Using FileStream1 As New System.IO.FileStream(OpenFileDialog1.FileName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
                 Dim BinaryReader1 As New System.IO.BinaryReader(FileStream1)
                 'clear current part to an empty part before deserialisation
                 currentpartObject.multipleDevice.partArray.Clear()
                 currentpartObject.multipleDevice.padArray.padArrayList.Clear()
 
-                Dim deviceFlag As Boolean = GerberWriter.PasteFromStream(BinaryReader1)
+                deviceFlag = GerberWriter.PasteFromStream(BinaryReader1)
 
                 ' The reader and stream are closed before pasting, so the file is not held open
                 ' while the paste runs.
                 BinaryReader1.Close()
                 FileStream1.Close()
+                End Using
                 ' When PasteFromStream returns False, the file is taken as a subcircuit and pasted
                 ' at once with the paste counter reset. Otherwise the current part is replaced by
                 ' currentpartEmpty.
@@ -138,7 +140,7 @@ Partial Public Class Frmmain
         ' Process input if the user clicked OK.
         If userClickedOKFlag = Windows.Forms.DialogResult.OK Then
             Try
-                Dim FileStream1 As New System.IO.FileStream(OpenFileDialog1.FileName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+                Using FileStream1 As New System.IO.FileStream(OpenFileDialog1.FileName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
                 Dim BinaryReader2 As New System.IO.BinaryReader(FileStream1)
                 Dim tempPartObject As partObjectClass
                 tempPartObject = GerberWriter.ReadPartObject2(BinaryReader2)
@@ -175,6 +177,7 @@ Partial Public Class Frmmain
 
                 BinaryReader2.Close()
                 FileStream1.Close()
+                End Using
             Catch Ex As Exception
                 ChartUtilities.ShowErrorMessage("Frmmain.vb OpenAsDeviceToolStripMenuItem_Click :- ", Ex)
             End Try
@@ -207,7 +210,7 @@ Partial Public Class Frmmain
                     & "." & System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.Build & "." & _
                     System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.Revision & vbNewLine
         aboutText = aboutText & vbNewLine
-        aboutText = aboutText & "©" & Chr(169) & " John Doe, 2006.  All rights reserved."
+        aboutText = aboutText & Chr(169) & " John Doe, 2006.  All rights reserved."
         MessageBox.Show(aboutText)
 
     End Sub
@@ -297,7 +300,11 @@ Partial Public Class Frmmain
                         ' Cancel also returns, leaves the handler.
                         Dim deviceNumberString As String = InputBox("Please enter device count from last device (1 to " & CStr(lastDeviceIndex + 1) & ") current = " & CStr(lastDeviceIndex + 1), "Device Count?", "")
                         If deviceNumberString <> "" Then
-                            deviceNumber = CInt(deviceNumberString) - 1
+                            Try
+                                deviceNumber = CInt(deviceNumberString) - 1
+                            Catch ex As Exception
+                                deviceNumber = -1
+                            End Try
                         Else
                             Beep()
                             ChartUtilities.ShowMessage("Frmmain.vb SParameterTextToolStripMenuItem_Click:-  Cancel pressed!")
