@@ -206,7 +206,7 @@ Partial Public Class Frmmain
             copperPourFlagTop = copperPourFlag
             copperPourFlag = copperPourFlagBottom
             containsCopperPourFlagBottom = containscopperPourFlag
-            containscopperPourFlagTop = containscopperPourFlagTop
+            containscopperPourFlag = containscopperPourFlagTop
             PictureBox1.Refresh()
         End If
     End Sub
@@ -225,8 +225,7 @@ Partial Public Class Frmmain
             LayoutBoxMain.ReverseDevice(boardComponentsTop, circuitBoardWidth)
             copperPourFlagBottom = copperPourFlag
             copperPourFlag = copperPourFlagTop
-            containscopperPourFlagTop = containsCopperPourFlagBottom
-            containscopperPourFlagTop = containscopperPourFlagTop
+            containscopperPourFlag = containsCopperPourFlagBottom
             PictureBox1.Refresh()
         End If
     End Sub
