@@ -38,8 +38,8 @@ Partial Public Class Frmmain
                 ' A further resource suffix is added after the extension check, so the file on
                 ' disk is not exactly the name returned by the dialog. FileMode.Create overwrites
                 ' any existing file of that name.
-                Dim myStream As New FileStream(SaveFileDialog1.FileName + ResourceStrings.GetString(7761), FileMode.Create, FileAccess.Write)
-                Dim outStream As New StreamWriter(myStream)
+                Using myStream As New FileStream(SaveFileDialog1.FileName + ResourceStrings.GetString(7761), FileMode.Create, FileAccess.Write)
+                Using outStream As New StreamWriter(myStream)
                 ' Only this export writes a title line and a blank line before the data. The other
                 ' two start directly with the slices.
                 outStream.WriteLine((ResourceStrings.GetString(10708)))
@@ -64,6 +64,8 @@ Partial Public Class Frmmain
                 ' outStream is closed first so its buffered text is flushed into myStream before
                 ' the stream itself is closed.
                 myStream.Close()
+                End Using
+                End Using
             Catch Ex As Exception
                 ChartUtilities.ShowErrorMessage(ResourceStrings.GetString(38430), Ex)
             End Try
@@ -76,8 +78,8 @@ Partial Public Class Frmmain
         If (SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK) Then
             Try
                 SaveFileDialog1.FileName = BoardOperations.AppendIfMissing(SaveFileDialog1.FileName, (ResourceStrings.GetString(10699)))
-                Dim myStream As New FileStream(SaveFileDialog1.FileName + ResourceStrings.GetString(7761), FileMode.Create, FileAccess.Write)
-                Dim outStream As New StreamWriter(myStream)
+                Using myStream As New FileStream(SaveFileDialog1.FileName + ResourceStrings.GetString(7761), FileMode.Create, FileAccess.Write)
+                Using outStream As New StreamWriter(myStream)
                 exportSeparator = (ResourceStrings.GetString(7118))
 
                 For x As Integer = 0 To NoOfPoints
@@ -87,6 +89,8 @@ Partial Public Class Frmmain
                 'D-Theta, D-Phi
                 outStream.Close()
                 myStream.Close()
+                End Using
+                End Using
             Catch Ex As Exception
                 ChartUtilities.ShowErrorMessage(ResourceStrings.GetString(38430), Ex)
             End Try
@@ -99,8 +103,8 @@ Partial Public Class Frmmain
         If (SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK) Then
             Try
                 SaveFileDialog1.FileName = BoardOperations.AppendIfMissing(SaveFileDialog1.FileName, (ResourceStrings.GetString(10699)))
-                Dim myStream As New FileStream(SaveFileDialog1.FileName + ResourceStrings.GetString(7761), FileMode.Create, FileAccess.Write)
-                Dim outStream As New StreamWriter(myStream)
+                Using myStream As New FileStream(SaveFileDialog1.FileName + ResourceStrings.GetString(7761), FileMode.Create, FileAccess.Write)
+                Using outStream As New StreamWriter(myStream)
                 exportSeparator = (ResourceStrings.GetString(7118))
 
                 For x As Integer = 0 To NoOfPoints
@@ -110,6 +114,8 @@ Partial Public Class Frmmain
                 'D-Theta, D-Phi
                 outStream.Close()
                 myStream.Close()
+                End Using
+                End Using
             Catch Ex As Exception
                 ChartUtilities.ShowErrorMessage(ResourceStrings.GetString(38430), Ex)
             End Try
