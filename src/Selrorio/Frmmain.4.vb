@@ -45,6 +45,7 @@ Partial Public Class Frmmain
             checkListPictureBoxMinSize = CheckListPictureBox.Size
 
             'for the default start-up carry out Frequency Sweep
+            If ColouredCheckGraphics IsNot Nothing Then ColouredCheckGraphics.Dispose()
             ColouredCheckGraphics = CheckListPictureBox.CreateGraphics()
             'Set the most recent edit part port to the Start / End CheckBox (green / amber dots)
             FrequencySweepToolStripMenuItem_Click(ee, e)
@@ -346,9 +347,11 @@ Partial Public Class Frmmain
             PictureBox1.Size = picBoxSize
             ' Graphics from CreateGraphics draws straight to the screen, and anything drawn
             ' through it is lost when the control repaints.
+            If PicBoxMain IsNot Nothing Then PicBoxMain.Dispose()
             PicBoxMain = PictureBox1.CreateGraphics()
             PicBoxMain.Clear(boardBrush.Color)
             'The section below provides for a more central part
+            If PlotPicturebox IsNot Nothing Then PlotPicturebox.Dispose()
             PlotPicturebox = PictureBox3.CreateGraphics()
             ' Half of each Maximum starts the scrolled view near the middle of the enlarged
             ' picture box.
