@@ -104,6 +104,7 @@ Partial Public Class Frmmain
                                 ' point test.
                                 copperPour.boxIndex = copperPour.CollisionDetectBox(centerToMouse)
 
+                                If copperPour.boxIndex >= 0 AndAlso copperPour.boxIndex < copperPour.viasArraylist.Count Then
                                 currentpartObject = copperPour.viasArraylist(copperPour.boxIndex)
                                 copperPour.viasArraylist.RemoveAt(copperPour.boxIndex)
 
@@ -123,6 +124,7 @@ Partial Public Class Frmmain
                                 'Clear picturbox1
                                 PicBoxMain.Clear(boardBrush.Color)
                                 PictureBox1.Refresh()
+                                End If
                             End If
 
                         Else
