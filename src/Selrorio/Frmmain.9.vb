@@ -288,8 +288,7 @@ Partial Public Class Frmmain
                 SmithPictureBox.Refresh()
 
             ElseIf e.Button = Windows.Forms.MouseButtons.Right Then
-                Dim aDialog As New ColorDialog()
-                Dim myPen As New Pen(Brushes.Black, 2)
+                Using aDialog As New ColorDialog(), myPen As New Pen(Brushes.Black, 2)
                 Dim textElement As New ListItemData()
                 checkListPictureBoxFontHeight = Me.Font.GetHeight()
                 Dim fontheight As Integer = Me.Font.GetHeight()
@@ -321,6 +320,7 @@ Partial Public Class Frmmain
                     SmithPictureBox.Refresh()
                     PictureBox3.Refresh()
                 End If
+                End Using
             End If
         Catch ex As Exception
             ChartUtilities.ShowErrorMessage(ResourceStrings.GetString(37568), ex)
