@@ -243,7 +243,7 @@ Public Class IdealTransformerClass
                 _Scattering(1, 1) = ComplexMult(one, alpha)
                 _Scattering(2, 2) = _Scattering(1, 1)
                 _Scattering(1, 2) = ComplexSub(one, _Scattering(1, 1))
-                _Scattering(2, 1) = _Scattering(3, 4)
+                _Scattering(2, 1) = _Scattering(1, 2)
 
                 'Pij
                 N2Tmp = ComplexMult(N, alpha)
