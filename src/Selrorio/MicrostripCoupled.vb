@@ -608,11 +608,11 @@ Public Class MicrostripCoupled
             Wa = (i1 - 1) / (i1 + 1)
             coupling = -20.0# * Log10(Wa)
 
-            ' This call sets Ereff to the even-mode value as a side effect. The two lines after it
-            ' read Ereff, so it must stay first.
+            ' This call sets Ereff to the even-mode value as a side effect. The line after it
+            ' reads Ereff, so it must stay first.
             EreffEven = ErEffEvensFunction(wBar, sBar, RelativePermittivity)
             EreffOdd = ErEffOddsFunction(wBar, sBar, RelativePermittivity, Ereff)
-            theta = GetThetaFromLength(length, frequency, Ereff)
+            theta = GetThetaFromLength(length, frequency, Sqrt(EreffEven * EreffOdd))
         Catch ex As Exception
         End Try
 
