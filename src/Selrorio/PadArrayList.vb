@@ -64,7 +64,7 @@ Public Class PadArrayListClass
             ' The managed handle is released only on the Dispose() path, where disposing is True.
             If disposing Then
 
-                Me.handle.Dispose()
+                If Me.handle IsNot Nothing Then Me.handle.Dispose()
             End If
 
             Me.disposed = True
