@@ -136,7 +136,7 @@ Public Class PatchAntennaCalculator
                 dLTextBox.Text = dL.ToString("0.00")
 
                 Dim lambda0 As Single = 299792458.0F / frequency
-                Dim k0 As Single = 2 * Math.PI * lambda0
+                Dim k0 As Single = 2 * Math.PI / lambda0
 
                 ' widthA / 1000 undoes the scaling applied above.
                 Dim Rd As Single = (widthA / 1000) / 120 / lambda0 * (1 - (1 / 24) * ((k0 * h_m) ^ 2))
