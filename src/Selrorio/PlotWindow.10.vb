@@ -152,7 +152,7 @@ Partial Public Class PlotWindow
         End If
 
         ' The far pin sits at the scaled length from the left edge.
-        x_Channel1 = _partRect.X + part.length / Frmmain.yScale * partScaleShortLength
+        x_Channel1 = _partRect.X + part.length / Frmmain.xScale * partScaleShortLength
         firstnodepoint.X = x_Channel1 - deltapinsize1
         secondnodepoint.X = x_Channel1 + deltapinsize1
 
@@ -272,6 +272,8 @@ Partial Public Class PlotWindow
         ' drawStringBrush ends up white.
         part.drawStringBrush = MainForm.drawImage.stringColour
 
+        independentPartBrush.Dispose()
+        independentPartBrushTransparent.Dispose()
         Return functionRectangle
 
     End Function
