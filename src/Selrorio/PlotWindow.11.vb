@@ -382,7 +382,7 @@ Partial Public Class PlotWindow
 
         ' In the example the label is at (86,87), which is 4 left of the horizontal middle and 8
         ' above the node line.
-        partLabelPosition.X = _partRect.X + ((part.length / Frmmain.xScale) * scaleFactor) / 2 - 4
+        partLabelPosition.X = _partRect.X + ((part.length / Frmmain.yScale) * scaleFactor) / 2 - 4
         partLabelPosition.Y = tmpY - 8
 
         AppAccessors.Forms.MainForm.drawImage.position.X = part.positionX
