@@ -233,6 +233,7 @@ Partial Public Class PlotWindow
                             If PartPlacement.IsFootprintPart(part.part) Then
                                 pad = CType(part.multipleDevice.padArray.padArrayList.Item(padNumber), PadClass)
                                 pad.nodeColour = Frmmain.connectingCrossesInactive
+                                NodeArray(0) = pad.node
                                 If Frmmain.TopLayerFlag Then ' Choose the displayed layer seting the top layer
                                     If pad.layerNumber = 1 Then
                                         NodeArray(0) = pad.node
@@ -246,7 +247,6 @@ Partial Public Class PlotWindow
                                         NodeArray(0) = pad.node
                                     End If
                                 End If
-                                NodeArray(0) = pad.node
                                 ' For a footprint part only slot 0, holding this pad's node, can
                                 ' match; slots 1 to 3 are set to 1 so the zero test at the
                                 ' collision check fails for them.
@@ -298,8 +298,8 @@ Partial Public Class PlotWindow
 
                                             ' The port count is saved and forced to 1 so the loop
                                             ' over the current part's nodes runs once per pad. It
-                                            ' is put back from portNumber when the pad is written
-                                            ' back below.
+                                            ' is put back from portNumber after each pad is
+                                            ' checked below.
                                             portNumber = currentPart.part.numberOfPorts
                                             currentPart.part.numberOfPorts = 1
 
@@ -496,6 +496,9 @@ Partial Public Class PlotWindow
                                                 Frmmain.collision.node(padIndex) = collisionNode(padIndex)
                                             End If
 
+                                        End If
+                                        If PartPlacement.IsFootprintPart(currentPart.part) Then
+                                            currentPart.part.numberOfPorts = portNumber
                                         End If
                                     Next
 
