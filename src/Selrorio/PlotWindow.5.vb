@@ -319,6 +319,8 @@ Partial Public Class PlotWindow
 
         End If
 
+        partBrush.Dispose()
+
         Return pt
 
     End Function
@@ -356,10 +358,6 @@ Partial Public Class PlotWindow
             colourBrush.Color = partColour.Color
         End If
 
-        ' Must run before the circle branch, which reads outerRect, innerRect and copperPourRect
-        ' from partPosition.
-        partPosition.GetPadPosition(pad)
-
         If cursorMode = CursorModeEnum.Board Then
 
             location.X = AppAccessors.Forms.MainForm.convertMouseToBoardPositionX(mousePos.X)
@@ -377,6 +375,10 @@ Partial Public Class PlotWindow
             pad.connectionPoint.Y = location.Y - pad.connectionPointOffset.Y * 10
 
         End If
+
+        ' Must run before the circle branch, which reads outerRect, innerRect and copperPourRect
+        ' from partPosition.
+        partPosition.GetPadPosition(pad)
 
         Select Case pad.drawtype
 
@@ -448,7 +450,7 @@ Partial Public Class PlotWindow
                     If copperPourFlag Then
                         ' The clearance rectangle grows by copperPourSize on every side: the
                         ' corner moves by 10 times it before conversion, and the size grows by
-                        ' twice it before dividing by xScale.
+                        ' twice that before dividing by xScale.
                         copperPourRect.X = LayoutBoxMain.convertBoardToMouseX(pad.rectangle.X - copperPourSize * 10)
                         copperPourRect.Y = LayoutBoxMain.convertBoardToMouseY(pad.rectangle.Y - copperPourSize * 10)
                         copperPourRect.Width = (pad.rectangle.Width + 2 * copperPourSize) / xScale
@@ -505,6 +507,10 @@ Partial Public Class PlotWindow
             ' shows one-based: device 0 shows as 1.
             e.Graphics.DrawString(pad.portName & ResourceStrings.GetString(7516) & pad.deviceNumber + 1, textFont, Brushes.Black, textLocation)
         End If
+
+        padBrush.Dispose()
+        colourBrush.Dispose()
+        textFont.Dispose()
 
 
     End Sub
@@ -575,6 +581,7 @@ Partial Public Class PlotWindow
         ' label.
         textLocation.Y = convertBoardToMouseY(bounds.Y + bounds.Height) + 16
         e.Graphics.DrawString(part.part.drawDescriptionString, textFont, Brushes.Black, textLocation)
+        textFont.Dispose()
 
         Return qp
 
