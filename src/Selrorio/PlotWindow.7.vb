@@ -226,6 +226,9 @@ Partial Public Class PlotWindow
         MainForm.drawImage.xOffset = xOffset
         MainForm.drawImage.yOffset = yOffset
         part.nodePosition1 = retPoints.pointA
+        x1.Dispose()
+        tBrush.Dispose()
+        paintBrush.Dispose()
         Return retPoints
     End Function
     ''' <summary>
@@ -430,6 +433,7 @@ Partial Public Class PlotWindow
         MainForm.drawImage.xOffset = xOffset
         MainForm.drawImage.yOffset = yOffset
         part.nodePosition1 = retPoints.pointA
+        paintBrush.Dispose()
 
         Return retPoints
     End Function
