@@ -220,6 +220,7 @@ Partial Public Class PlotWindow
         ' The node is kept in board coordinates so the paste branch can rebuild the position from
         ' it.
         part.nodePosition1 = p.pointA
+        b.Dispose()
         Return p
     End Function
 
