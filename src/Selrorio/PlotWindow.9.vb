@@ -237,6 +237,8 @@ Partial Public Class PlotWindow
         part.drawString = My.Forms.MainForm.drawImage.drawString
         part.drawStringBrush = My.Forms.MainForm.drawImage.stringColour
 
+        boardColour.Dispose()
+        boardBrush1.Dispose()
         Return point
     End Function
 
