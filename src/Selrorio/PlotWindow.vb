@@ -449,9 +449,10 @@ Partial Public Class PlotWindow
 
                         tempSpace = -part.part.point1.X
                         part.part.point1.X = -part.part.point3.X
-                        part.part.point2.X = -part.part.point4.X
-
                         part.part.point3.X = tempSpace
+
+                        tempSpace = -part.part.point2.X
+                        part.part.point2.X = -part.part.point4.X
                         part.part.point4.X = tempSpace
 
                         tempSpace = part.part.point3.Y
