@@ -101,14 +101,15 @@ Public Class PropertiesData
                 End If
 
                 frmmain.boardComponentsTop(i) = tmppartObject
+                Dim selectedIndex As Integer = i
 
 
-                ' For vias, the top copper pour flag is copied to the first part in the list with
+                ' For vias, the top copper pour flag is copied to the first other part in the list with
                 ' the same part number. i is overwritten here, after the store above has used it.
                 If tmppartObject.part.partType = frmmain.Viass Then
                     For i = 0 To frmmain.boardComponentsTop.Count - 1
                         tmppartObject2 = frmmain.boardComponentsTop(i)
-                        If tmppartObject.part.partNumber = tmppartObject2.part.partNumber Then
+                        If i <> selectedIndex AndAlso tmppartObject.part.partNumber = tmppartObject2.part.partNumber Then
                             tmppartObject2.part.topCopperPourFlag = tmppartObject.part.topCopperPourFlag
                             frmmain.boardComponentsTop(i) = tmppartObject2
                             Exit For
