@@ -426,6 +426,8 @@ Public Class RadialStubClass
         Else
             e.Graphics.FillPolygon(boardBrush, mousePosArray)
         End If
+        boardBrush.Dispose()
+        backgroundBrush.Dispose()
     End Sub
 
     ''' <summary>
@@ -596,13 +598,14 @@ Public Class RadialStubClass
             End If
 
             For y = y_min To y_max Step dy / 2
-                If y > sizeOfX Then
-                    y = sizeOfY
+                ypos = y
+                If ypos > sizeOfY Then
+                    ypos = sizeOfY
                 End If
-                If y < 0 Then
-                    y = 0
+                If ypos < 0 Then
+                    ypos = 0
                 End If
-                dummyPartsGrid(xpos, y, layerNumber) = True
+                dummyPartsGrid(xpos, ypos, layerNumber) = True
             Next y
         Else
             'drawing a general angled line seen below.
@@ -746,6 +749,7 @@ Public Class RadialStubClass
             e.Graphics.DrawString(indexNumberStr, _picboxFont, Brushes.White, crossPoint1)
         End If
 
+        partBrush.Dispose()
         part.nodePosition1 = returnPoints.pointA
         DrawRadialStub = returnPoints
 
@@ -1013,7 +1017,7 @@ Public Class RadialStubClass
                 number = RadialStubArrayList.Add(lineModel)
                 loopIndex = loopIndex - 1
             Loop While loopIndex >= 0
-            length = (((OuterRadius - Ro_P)) / 1000)
+            length = ((OuterRadius / 1000) - Ro_P)
             Ro_Ms = length / 30
             loopIndex = 0
             Do
@@ -1064,7 +1068,7 @@ Public Class RadialStubClass
 
 
                 ' Phase constant for the section; temp below is its electrical length βl.
-                temp1 = 2 * Math.PI * (_frequency) * (Math.Sqrt(_Ereff)) / (299792448.0)
+                temp1 = 2 * Math.PI * (_frequency) * (Math.Sqrt(lineModel.Ereff)) / (299792458.0)
 
                 temp = temp1 * length
 
