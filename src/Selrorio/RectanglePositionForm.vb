@@ -11,12 +11,14 @@ Public Class RectanglePositionForm
     End Sub
 
     Private Sub OKButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OKButton.Click
+        Dim signX As Integer = If(Frmmain.copperPour.secondMousePos.X < Frmmain.copperPour.firstMousePos.X, -1, 1)
+        Dim signY As Integer = If(Frmmain.copperPour.secondMousePos.Y < Frmmain.copperPour.firstMousePos.Y, -1, 1)
         Frmmain.copperPour.firstMousePos.X = PartLayout.BoardOperations.ParseFloatOrZero(XTextBox.Text) * 10
         Frmmain.copperPour.firstMousePos.Y = PartLayout.BoardOperations.ParseFloatOrZero(YTextBox.Text) * 10
-        ' Second corner is the new first corner plus the entered size, so the first corner must be
-        ' assigned beforehand.
-        Frmmain.copperPour.secondMousePos.X = Frmmain.copperPour.firstMousePos.X + PartLayout.BoardOperations.ParseFloatOrZero(WidthTextBox.Text) * 10
-        Frmmain.copperPour.secondMousePos.Y = Frmmain.copperPour.firstMousePos.Y + PartLayout.BoardOperations.ParseFloatOrZero(HeightTextBox.Text) * 10
+        ' Second corner is the new first corner plus the entered size in the original direction, so the
+        ' first corner must be assigned beforehand.
+        Frmmain.copperPour.secondMousePos.X = Frmmain.copperPour.firstMousePos.X + signX * PartLayout.BoardOperations.ParseFloatOrZero(WidthTextBox.Text) * 10
+        Frmmain.copperPour.secondMousePos.Y = Frmmain.copperPour.firstMousePos.Y + signY * PartLayout.BoardOperations.ParseFloatOrZero(HeightTextBox.Text) * 10
         Frmmain.copperPour.MoveSize()
         Frmmain.copperPour.SavePour(Frmmain.copperPour.boxIndex)
         Frmmain.PictureBox1.Refresh()
