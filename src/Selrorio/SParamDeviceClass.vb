@@ -18,6 +18,8 @@ Public Class SParamDeviceClass
 
     Sub New(ByVal noOfPoints As Integer, ByVal noOfSParameters As Integer)
 
+        Me.noOfPoints = noOfPoints
+        Me.noOfSParameters = noOfSParameters
         ' ReDim takes upper bounds, so 10 points gives indices 0 to 10, which is eleven slots.
         ReDim Me.sParameters(noOfPoints, noOfSParameters)
         ReDim Me.sMin(noOfSParameters)
