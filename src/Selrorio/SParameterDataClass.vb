@@ -161,7 +161,6 @@ Public Class SParameterDataClass
         If preserveFlag Then
             For h = 0 To loopMax
                 For hh = 0 To R
-                    tempColourMag2(h, hh) = New SolidBrush(Color.Black)
                     tempColourMag2(h, hh) = colourMag(h, hh)
                 Next
             Next
@@ -172,7 +171,7 @@ Public Class SParameterDataClass
         For h = 0 To noOfSParameters
             For hh = 0 To noOfSParameters
                 Me.colourMag(h, hh) = New SolidBrush(Color.Black)
-                sNames(h, hh) = ""
+                If sNames(h, hh) Is Nothing Then sNames(h, hh) = ""
             Next
         Next
 
