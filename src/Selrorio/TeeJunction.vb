@@ -346,8 +346,8 @@ Public Class TeeJunction
                 ' Rescales the capacitance and both inductances by the impedance and
                 ' effective-permittivity ratio of the two analysed lines.
                 reflections = reflections * ZlLine / Zl * System.Math.Sqrt(EreffL / EreffW)
-                L2 = L2 / ZlLine / Zl * System.Math.Sqrt(EreffL / EreffW)
-                L1 = L1 / ZlLine / Zl * System.Math.Sqrt(EreffL / EreffW)
+                L2 = L2 / ZlLine * Zl * System.Math.Sqrt(EreffL / EreffW)
+                L1 = L1 / ZlLine * Zl * System.Math.Sqrt(EreffL / EreffW)
                 '//Write the branch matix
                 '//The reactance of the complex transition (inductive)
                 temp1.im = 2.0 * Math.PI * frequency * L2
@@ -499,7 +499,7 @@ Public Class TeeJunction
                 ' _Zla window 25 to 100 ohms, inclusive; outside it the ideal split stays.
                 If 25.0 <= _Zla And _Zla <= 100.0F Then
                     '//Total length of the line extending the transition
-                    L1 = (100.0F / System.Math.Tanh(0.0072 * _Zla) + 0.64 * _Zl2 - 261.0F) * 10 ^ -12
+                    L1 = (100.0F / System.Math.Tanh(0.0072 * _Zla) + 0.64 * _Zla - 261.0F) * 10 ^ -12
                     '//Length from center of line to start of line extending the transition
                     beta = Me.height / 1000.0F * -Width2 * (Width2 * (-0.016 * Width1 + 0.064) + 0.016 / Width1) * Zl
                     L2 = Me.height / 1000.0F * ((0.12 * Width1 - 0.47) * Width2 + 0.195 * Width1 - 0.357 + 0.0283 * System.Math.Sin(Math.PI * Width1 - 3 * Math.PI / 4)) * Zi
