@@ -61,13 +61,13 @@ Public Class UndoClass
         For Each item In PartLayout.AppAccessors.Forms.MainForm.collisionList
             collisionList.Add(item)
         Next
-        For Each item In lumpedResistorArray
+        For Each item In PartLayout.AppAccessors.Forms.MainForm.lumpedResistorArray
             Dim thing = lumpedResistorArray.Add(item)
         Next
-        For Each item In lumpedCapacitorArray
+        For Each item In PartLayout.AppAccessors.Forms.MainForm.lumpedCapacitorArray
             lumpedCapacitorArray.Add(item)
         Next
-        For Each item In lumpedInductorArray
+        For Each item In PartLayout.AppAccessors.Forms.MainForm.lumpedInductorArray
             lumpedInductorArray.Add(item)
         Next
         For Each item In PartLayout.AppAccessors.Forms.MainForm.microStripLArray
@@ -145,13 +145,13 @@ Public Class UndoClass
             Dim thing = PartLayout.AppAccessors.Forms.MainForm.collisionList.Add(item)
         Next
         For Each item In Me.lumpedResistorArray
-            Dim thing = lumpedResistorArray.Add(item)
+            Dim thing = PartLayout.AppAccessors.Forms.MainForm.lumpedResistorArray.Add(item)
         Next
         For Each item In Me.lumpedCapacitorArray
-            Dim thing = lumpedCapacitorArray.Add(item)
+            Dim thing = PartLayout.AppAccessors.Forms.MainForm.lumpedCapacitorArray.Add(item)
         Next
         For Each item In Me.lumpedInductorArray
-            Dim thing = lumpedInductorArray.Add(item)
+            Dim thing = PartLayout.AppAccessors.Forms.MainForm.lumpedInductorArray.Add(item)
         Next
         For Each item In Me.microStripLArray
             Dim thing = PartLayout.AppAccessors.Forms.MainForm.microStripLArray.Add(item)
