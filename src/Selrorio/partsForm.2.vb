@@ -76,6 +76,8 @@ Partial Public Class partsForm
             ' Cases 13, 15 and 16 disable the combo box, so it is turned back on here for every
             ' other part type.
             LumpedComboBox.Enabled = True
+            DesignFrequencyTextBox.Enabled = True
+            DeviceLabel.Enabled = True
             footPrintSelectedFlag = False
 
             ' A plain String built by concatenation. Only cases 6, 15 and 16 use it.
@@ -579,8 +581,8 @@ Partial Public Class partsForm
 
                     ImpedanceTextBox.Enabled = False
                     ErTextBox.Enabled = True
-                    ' DesignFrequencyTextBox is disabled in cases 13, 15 and 16. No case in this
-                    ' method enables it.
+                    ' DesignFrequencyTextBox is disabled in cases 13, 15 and 16. The reset at the
+                    ' top of this method enables it again.
                     DesignFrequencyTextBox.Enabled = False
                     AngleTextBox.Enabled = False
 
@@ -629,7 +631,7 @@ Partial Public Class partsForm
 
                     sTextBox.Enabled = False
                     DeviceTextBox.Enabled = False
-                    ' DeviceLabel is disabled here and in case 16. No other case re-enables it.
+                    ' DeviceLabel is disabled here and in case 16. The reset at the top re-enables it.
                     DeviceLabel.Enabled = False
 
                     FootPrintTextBox.Enabled = True
