@@ -254,7 +254,7 @@ Partial Public Class partsForm
                 ErTextBox.Text = CStr(part.radialStub.RelativePermittivity)
                 hTextBox.Text = CStr(part.radialStub.Distance * 1000.0!)
                 LengthTextBox.Text = CStr(part.part.length * 1000.0!)
-                LumpedTextBox.Text = CStr(part.radialStub.width)
+                WidthTextBox.Text = CStr(part.radialStub.width)
                 DesignFrequencyTextBox.Text = CStr(part.radialStub.designFrequency / Frmmain.frequencyRange)
 
             Case Frmmain.Viass
