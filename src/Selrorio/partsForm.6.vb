@@ -114,6 +114,8 @@ Partial Public Class partsForm
                         sParameterData.SX2(i) = portNode2.portNo
 
                         ColouredCheckListBox.Add(data1)
+                        plotPen.Dispose()
+                        blackBrush.Dispose()
 
 
                         total = total + 1
@@ -243,7 +245,10 @@ Partial Public Class partsForm
                         Case Portt
                             For counter = 0 To portNodeData.Count - 1
                                 portNode = CType(portNodeData(counter), PortNode)
-                                If f.part.portNumber(1) = portNode.portNo Then returnCode = positionToRemovePortNodeDataArrayList.Add(counter)
+                                If f.part.portNumber(1) = portNode.portNo Then
+                                    returnCode = positionToRemovePortNodeDataArrayList.Add(counter)
+                                    returnCode = unusedPortNodeCounterArrayList.Add(portNode.arrayPosition)
+                                End If
                             Next
 
                             ' Copy the matching indices in reverse so the removals below run from
