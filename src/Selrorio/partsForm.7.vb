@@ -9,8 +9,8 @@ Partial Public Class partsForm
 
 
     Private Sub SaveParametersOnClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        ' Any exception skips every assignment after it and only shows a message; the form still
-        ' closes, so later fields keep their old values.
+        ' Any exception skips every assignment after it, shows a message and cancels a close by the user,
+        ' so the edits stay on the form to be corrected.
         Try
 
             ChartUtilities.ParseValueWithUnit(LossTangentTextBox.Text, Frmmain.lossTangentMultiplier, Frmmain.lossTangentMultiplierString, Frmmain.lossTangentFrequency)
@@ -60,6 +60,7 @@ Partial Public Class partsForm
 
         Catch ex As Exception
             ChartUtilities.ShowErrorMessage(ResourceStrings.GetString(74844), ex)
+            If e.CloseReason = CloseReason.UserClosing Then e.Cancel = True
         End Try
 
 
@@ -258,8 +259,8 @@ Partial Public Class partsForm
         Try
 
 
-            ' This flag blocks repeat clicks. It is cleared only when the dialog is cancelled;
-            ' after a load, or an exception inside the dialog block, later clicks do nothing and
+            ' This flag blocks repeat clicks. It is cleared when the dialog is cancelled or an
+            ' exception occurs inside the dialog block; after a load, later clicks do nothing and
             ' FootPrintButton stays disabled.
             If deviceButtonClickFlag = True Then
                 Exit Sub
@@ -324,7 +325,10 @@ Partial Public Class partsForm
                         Frmmain.deviceAddedFlag = False
                     End If
                 Catch exx As Exception
-
+                    deviceButtonClickFlag = False
+                    DeviceButton.Enabled = True
+                    FootPrintButton.Enabled = True
+                    Frmmain.deviceAddedFlag = False
                     Dim iii As DialogResult = MessageBox.Show(exx.Message)
                 End Try
             End If
@@ -348,7 +352,7 @@ Partial Public Class partsForm
         If ErTextBox.Text <> "" Then Frmmain.Permittivity = BoardOperations.ParseFloatOrZero(ErTextBox.Text)
 
     End Sub
-    Private Sub OnCharacteristicImpedanceChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ImpedanceTextBox.LostFocus
+    Private Sub OnCharacteristicImpedanceChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CharacteristicImpedanceTextBox.LostFocus
 
         If CharacteristicImpedanceTextBox.Text <> "" Then Frmmain.CharacteristicImpedance = BoardOperations.ParseFloatOrZero(CharacteristicImpedanceTextBox.Text)
 
