@@ -59,7 +59,7 @@ Public Class CornerClass
             Return m_C
         End Get
         Set(ByVal value As Single)
-            m_C = n
+            m_C = value
         End Set
     End Property
 
@@ -68,7 +68,7 @@ Public Class CornerClass
             Return m_L
         End Get
         Set(ByVal value As Single)
-            m_L = n
+            m_L = value
         End Set
     End Property
     Public Property matrixNodes(ByVal n As Integer) As Integer
@@ -232,6 +232,7 @@ Public Class CornerClass
         End Get
         Set(ByVal value As Single)
             m_d = value
+            m_modelArrived = False
         End Set
     End Property
 
@@ -241,6 +242,7 @@ Public Class CornerClass
         End Get
         Set(ByVal value As Single)
             m_Er = value
+            m_modelArrived = False
         End Set
     End Property
 
@@ -259,6 +261,7 @@ Public Class CornerClass
         End Get
         Set(ByVal value As Single)
             m_width = value
+            m_modelArrived = False
         End Set
     End Property
 
@@ -271,9 +274,9 @@ Public Class CornerClass
             If m_discontinuityModelFlag Then
                 m_errorFlag = False
                 m_errorString = ""
-                ' L and C are worked out only once per object, because m_modelArrived is never
-                ' reset after New. Changing width, RelativePermittivity or SubstrateThickness
-                ' afterwards does not change the model.
+                ' L and C are worked out on the first call, and again after width,
+                ' RelativePermittivity or SubstrateThickness is set, because those setters
+                ' clear m_modelArrived.
                 If Not m_modelArrived Then
                     ' The error is only recorded here; the L and C calculation below still runs.
                     If m_Er = 0 Then
@@ -341,10 +344,10 @@ Public Class CornerClass
                 tempComplex2.im = 0
 
                 'denominator of the S parameters
-                denominator = ComplexAdd(tempComplex1, ComplexMult(zSum, tempComplex2))
+                denominator = ComplexAdd(ComplexAdd(tempComplex1, ComplexMult(zSum, tempComplex2)), numerator)
 
-                ' tempComplex2 is now the real number 1, so tempComplex1 becomes 1 − Zo².
-                tempComplex2.re = 1
+                ' tempComplex2 is now zero, so tempComplex1 becomes −Zo².
+                tempComplex2.re = 0
                 tempComplex1 = ComplexSub(tempComplex2, tempComplex1)
 
                 m_scattering(0, 0) = ComplexDiv(ComplexAdd(tempComplex1, numerator), denominator)
@@ -689,7 +692,7 @@ Public Class CrossJunction
                 ' part1 feeds jwCp, part2 feeds jwCt, part3 feeds jwLt and C feeds jwLp.
                 Dim jwCp As ComplexNumber
                 jwCp.re = 0
-                jwCp.im = 1 / (2 * PI * frequency * part1)
+                jwCp.im = -1 / (2 * PI * frequency * part1)
                 Dim jwCt As ComplexNumber
                 jwCt.re = 0
                 jwCt.im = (2 * PI * frequency * part2)
