@@ -428,6 +428,7 @@ Public Class ViasClass : Implements ICloneable
             fdtd.AddMicrostripline(partRect, conductivity, Frmmain.ElementType.metal, metalLayer, layerNumber)
             PartLayout.FootprintTools.AddCurvedTrace(partInnerHoleRect, conductivity, fdtd, Frmmain.fdtd.metalLayer, Frmmain.fdtd.metalLayerBottom, 0, layerNumber)
         End If
+        partBrush.Dispose()
 
     End Sub
     Sub DebugShowVia()
@@ -568,6 +569,7 @@ Public Class ViasClass : Implements ICloneable
         End If
         ' pointA and pointB are set only for nodes whose offset flag is on. Otherwise they keep
         ' their zero defaults.
+        partBrush.Dispose()
         Return nodesPosition
     End Function
 
@@ -581,8 +583,8 @@ Public Class ViasClass : Implements ICloneable
         'see pg 79 for example 2.7.
         _err = False
         _error = ""
-        ' Both checks run. If both values are zero the flag is set and the message is the
-        ' impedance one, since it is written last.
+        ' All checks run. If several values are zero the flag is set and the message is the
+        ' one from the last failing check, since it is written last.
         If _Er = 0 Then
             _error = "No relative permittivity entered"
             _err = True
@@ -591,12 +593,15 @@ Public Class ViasClass : Implements ICloneable
             _error = "No impedance given for the microstripline"
             _err = True
         End If
+        If _d = 0 Then
+            _error = "No substrate height entered"
+            _err = True
+        End If
         If _err = False Then
             Dim a As Single 'variable a pg 159.(w) The width of the microstripline divided by substrate width
             'equation 90, pg 153
             a = PartLayout.MicrostripMath.ComputeMicrostripWidthRatio(_Zl, _Er)
-            ' _d is not checked. With _d = 0 the divisions below give Infinity or NaN rather than
-            ' an exception, because the operands are Single.
+            ' _d is checked above, so the divisions below are not by a zero substrate height.
             _w = a * _d 'units metres since d is in metres or inches. muse be consistent
             'equation 95 pg 155
             _Ereff = ((_Er + 1) / 2) + (_Er - 1) / 2 * (1 / Math.Sqrt(1 + (10 / a))) - (_Er - 1) / 4.6 * _t / _d / Math.Sqrt(a)
