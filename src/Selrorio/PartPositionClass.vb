@@ -36,12 +36,12 @@ Public Class PartPositionClass
         Dim offset As Single = Frmmain.copperPourGap
 
         Select Case pad.drawtype
-            Case Frmmain.DrawTypeEnum.square
+            Case Frmmain.DrawTypeEnum.square, Frmmain.DrawTypeEnum.circle
                 copperPourRect.X = Frmmain.LayoutBoxMain.convertBoardToMouseX(pad.rectangle.X - offset * 10)
                 copperPourRect.Y = Frmmain.LayoutBoxMain.convertBoardToMouseY(pad.rectangle.Y - offset * 10)
 
                 copperPourRect.Width = (pad.rectangle.Width + offset * 2) / Frmmain.xScale
-                ' A square pad takes its width for both sides.
+                ' A square or circle pad takes its width for both sides.
                 copperPourRect.Height = (pad.rectangle.Width + offset * 2) / Frmmain.xScale
 
                 outerRect.X = Frmmain.LayoutBoxMain.convertBoardToMouseX(pad.rectangle.X)
