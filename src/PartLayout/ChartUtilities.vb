@@ -1988,11 +1988,11 @@ Namespace PartLayout
                 Dim angle As Single = CSng(Math.Atan(Math.Abs(imaginaryPart) / Math.Abs(realPart)) * 180 / Math.PI)
                 If (realPart > 0 And imaginaryPart > 0) Then
                     'first quadrant: the angle stays as it is
-                ElseIf (realPart < 0 And imaginaryPart > 0) Then
+                ElseIf (realPart < 0 And imaginaryPart >= 0) Then
                     angle = 180 - angle
                 ElseIf (realPart < 0 And imaginaryPart < 0) Then
                     angle = -180 + angle
-                ElseIf (realPart > 0 And imaginaryPart < 0) Then
+                ElseIf (realPart >= 0 And imaginaryPart < 0) Then
                     angle = -angle
                 End If
                 ComplexPhaseDegrees = angle

@@ -169,7 +169,7 @@ Partial Public Class FDTDClass
                 'Quadrants 1,2,3,4 give a positive angle, quadrants 2, and 3 require minus.
                 If (tempSDev(ports(k).arrayPosition, activePort).re > 0 And tempSDev(ports(k).arrayPosition, activePort).im > 0) Then
                     FDTDSParameterData.sParameters(count, ports(k).arrayPosition, activePort).ang = FDTDSParameterData.sParameters(count, ports(k).arrayPosition, activePort).ang                                                    'Quadrant 1
-                ElseIf (tempSDev(ports(k).arrayPosition, activePort).re < 0 And tempSDev(ports(k).arrayPosition, activePort).im > 0) Then
+                ElseIf (tempSDev(ports(k).arrayPosition, activePort).re < 0 And tempSDev(ports(k).arrayPosition, activePort).im >= 0) Then
                     FDTDSParameterData.sParameters(count, ports(k).arrayPosition, activePort).ang = 180 - FDTDSParameterData.sParameters(count, ports(k).arrayPosition, activePort).ang                                        ' Quadrant 2
                 ElseIf (tempSDev(ports(k).arrayPosition, activePort).re < 0 And tempSDev(ports(k).arrayPosition, activePort).im < 0) Then
                     FDTDSParameterData.sParameters(count, ports(k).arrayPosition, activePort).ang = -180 + FDTDSParameterData.sParameters(count, ports(k).arrayPosition, activePort).ang                                       ' Quadrant 3

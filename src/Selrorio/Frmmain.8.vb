@@ -368,11 +368,11 @@ Partial Public Class Frmmain
                                                 End If
                                                 If gammaMatrix(row, column).re > 0 And gammaMatrix(row, column).im > 0 Then
                                                     SParameterData.sParameters(pointNumber, row, column).ang = SParameterData.sParameters(pointNumber, row, column).ang
-                                                ElseIf gammaMatrix(row, column).re < 0 And gammaMatrix(row, column).im > 0 Then
+                                                ElseIf gammaMatrix(row, column).re < 0 And gammaMatrix(row, column).im >= 0 Then
                                                     SParameterData.sParameters(pointNumber, row, column).ang = 180 - SParameterData.sParameters(pointNumber, row, column).ang
                                                 ElseIf gammaMatrix(row, column).re < 0 And gammaMatrix(row, column).im < 0 Then
                                                     SParameterData.sParameters(pointNumber, row, column).ang = -180 + SParameterData.sParameters(pointNumber, row, column).ang
-                                                ElseIf gammaMatrix(row, column).re > 0 And gammaMatrix(row, column).im < 0 Then
+                                                ElseIf gammaMatrix(row, column).re >= 0 And gammaMatrix(row, column).im < 0 Then
                                                     SParameterData.sParameters(pointNumber, row, column).ang = -SParameterData.sParameters(pointNumber, row, column).ang
                                                 End If
                                                 ' dB is 20 * Log10(magnitude); for example, 0.5
