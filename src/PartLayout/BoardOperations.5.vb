@@ -265,12 +265,12 @@ Partial Module BoardOperations
                 'layer of a via
                 If i.part.partType = Frmmain.Viass Then
 
-                    ' A via has a second entry with the same partNumber. After Exit For, k is that
-                    ' entry's index and is returned as index. Without a match, k ends at Count and
-                    ' index is not set.
+                    ' A via has a second entry with the same partNumber; the clicked entry, at count, is
+                    ' passed over. After Exit For, k is the other entry's index and is returned as
+                    ' index. Without a match, k ends at Count and index is not set.
                     For k = 0 To Frmmain.boardComponentsTop.Count - 1
                         ii = CType(Frmmain.boardComponentsTop(k), partObjectClass)
-                        If i.part.partNumber = ii.part.partNumber Then
+                        If i.part.partNumber = ii.part.partNumber AndAlso k <> count Then
                             hitFlag2 = True
                             Exit For
                         End If
