@@ -301,6 +301,7 @@ Partial Public Class FDTDClass
         Point4.X = Point4.X - 20
         Point4.Y = Point4.Y - 15
         e.Graphics.DrawString("Z", fon, Brushes.Black, Point4)
+        fon.Dispose()
 
     End Sub
 End Class

@@ -469,6 +469,7 @@ Partial Public Class PlotWindow
         ' Assigned a second time, so the stored string brush is the white string colour rather
         ' than s.
         part.drawStringBrush = MainForm.drawImage.stringColour
+        Pen.Dispose()
 
         Return rectP
     End Function
