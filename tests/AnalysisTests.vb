@@ -420,6 +420,27 @@ Public Class AnalysisTests
         Assert.Contains("Please select a device in the parts list box.", Assert.Single(Ui.Boxes))
     End Sub
 
+    ''' <summary>
+    ''' Rules the network analysis rests on: a corner, a lossless L-C network, keeps
+    ''' |S11|^2 + |S21|^2 = 1; inverting a matrix with a zero pivot swaps in a lower row, so a
+    ''' permutation's inverse is its transpose.
+    ''' </summary>
+    <Fact>
+    Public Sub CornerAndInverseKeepTheNetworkRules()
+        Dim corner As New CornerClass With {.discontinuityModelFlag = True, .width = 0.003, .SubstrateThickness = 0.0016, .RelativePermittivity = 4.3, .CharacteristicImpedance = 50}
+        corner.CalculateSParameters(1.0E+9F)
+        Dim s11 = corner.scattering(1, 1), s21 = corner.scattering(2, 1)
+        Assert.Equal(1, s11.re ^ 2 + s11.im ^ 2 + s21.re ^ 2 + s21.im ^ 2, 4)
+        Dim m(2, 2) As ComplexNumbersModule.ComplexNumber
+        m(0, 1).re = 1 : m(1, 2).re = 1 : m(2, 0).re = 1
+        Dim inverse = ComplexMatrixModule.InvertMatrix(m)
+        For r = 0 To 2
+            For c = 0 To 2
+                Assert.Equal(m(c, r).re, inverse(r, c).re, 5)
+            Next
+        Next
+    End Sub
+
     Private Shared ReadOnly Property Main As Frmmain
         Get
             Return AppAccessors.Forms.MainForm

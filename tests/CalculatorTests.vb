@@ -542,6 +542,11 @@ Public Class CalculatorTests
                    a.GammaLTextBox.Text = ""
                    a.CalculateConjGammaLToolStripMenuItem.PerformClick()
                    Assert.Equal(gammaL, a.GammaLTextBox.Text)
+                   ' A load of Z0 gives gamma L = 0, and gamma S is then conj(S11) = 0.3 - 0.4j.
+                   a.LumpedToolStripMenuItem.PerformClick()
+                   a.OutputImpedanceTextBox.Text = "50.000000 + 0.000000i"
+                   a.CalculateInputImpButton.PerformClick()
+                   Assert.Equal("0.300000 - 0.400000i", a.GammaSTextBox.Text)
                    CloseAmplifier()
                End Sub)
         NoBoxes()

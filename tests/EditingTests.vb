@@ -237,7 +237,10 @@ Public Class EditingTests
         Assert.Empty(Ui.Boxes)
     End Sub
 
-    ''' <summary>Job 22: Undo steps back one placement, Redo forward again; Redo at the newest step stays there.</summary>
+    ''' <summary>
+    ''' Job 22: Undo steps back one placement, Redo forward again; Redo at the newest step stays
+    ''' there; Undo goes back to the first placement, then to the empty board.
+    ''' </summary>
     <Fact>
     Public Sub UndoAndRedoStepThroughThePlacements()
         Ui.Run(Sub()
@@ -252,6 +255,11 @@ Public Class EditingTests
                    Assert.Equal(3, Board().Count)
                    Assert.Equal(2, Main.undoCounter)
                    Assert.Equal(4, Frmmain.parts.Count)
+                   Main.UndoToolStripButton.PerformClick()
+                   Main.UndoToolStripButton.PerformClick()
+                   Assert.Equal({Frmmain.Portt}, Board().Select(Function(p) p.partType))
+                   Main.UndoToolStripButton.PerformClick()
+                   Assert.Empty(Board())
                End Sub)
         Assert.Empty(Ui.Boxes)
     End Sub

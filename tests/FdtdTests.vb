@@ -17,7 +17,8 @@ Public Class FdtdTests
     ''' <summary>
     ''' Job 126: the settings window opens with the start-up values (0.5 mm = 25 mm / 50 points);
     ''' Enter in dx gives 25 mm / 1 mm = 25 points, Enter in z points raises 2 to the minimum 3 and
-    ''' dz to 10 mm / 3; Enter in margin and port length stores them at once, without Update.
+    ''' dz to 10 mm / 3, Enter in dz 1 mm gives the 10 mm z height 10 points; Enter in margin and
+    ''' port length stores them at once, without Update.
     ''' </summary>
     <Fact>
     Public Sub SettingsWindowShowsStartValuesAndEnterRecomputes()
@@ -34,6 +35,9 @@ Public Class FdtdTests
                    WindowsSteps.Raise(form.zPointsTextBox, "OnKeyDown", New KeyEventArgs(Keys.Enter))
                    Assert.Equal("3", form.zPointsTextBox.Text)
                    Assert.Equal(10 / 3, CDbl(form.dzTextBox.Text), 5)
+                   form.dzTextBox.Text = "1"
+                   WindowsSteps.Raise(form.dzTextBox, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+                   Assert.Equal("10", form.zPointsTextBox.Text)
                    form.MarginXTextBox.Text = "4"
                    form.PortLengthTextBox.Text = "6"
                    WindowsSteps.Raise(form.MarginXTextBox, "OnKeyDown", New KeyEventArgs(Keys.Enter))

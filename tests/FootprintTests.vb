@@ -504,6 +504,8 @@ Public Class FootprintTests
                    Dim d = CType(f.partObj.multipleDevice.deviceArray(0), DeviceClass)
                    ' Port 1 grounded: S11 = c - s22 s32 / (1 + s41) and so on.
                    Assert.Equal({-0.2F, 0.4F, 0.4F, 0.2F}, s(d))
+                   ' A negative real S11 lies at 180 degrees.
+                   Assert.Equal(180.0F, d.sParameters(1, 1).ang)
                    Assert.Equal(2.0E+9F, d.sParameters(1, 0).frequency)
                    Assert.Equal(DeviceClass.TransistorTerminal.BaseGate, d.TerminalType)
                    Assert.True(f.CommonBaseGateToolStripMenuItem.Checked)

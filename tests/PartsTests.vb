@@ -182,11 +182,15 @@ Public Class PartsTests
         Ui.Run(Sub() Assert.Equal(Frmmain.Portt, CType(Frmmain.parts(0), partObjectClass).part.partType))
     End Sub
 
-    ''' <summary>Job 115: a two-port file chosen in the Open dialog becomes the device, Add puts it in the library, a second click before Add opens nothing.</summary>
+    ''' <summary>
+    ''' Job 115: a two-port file chosen in the Open dialog becomes the device, Add puts it in the
+    ''' library, a second click before Add opens nothing. The option line may be indented, and a
+    ''' row's last number is read whole.
+    ''' </summary>
     <Fact>
     Public Sub DeviceFileBecomesADevicePart()
         Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "parts-amp.tdp")
-        IO.File.WriteAllText(file, "! GHZ S RI R 50" & vbLf & "1 0.5 -0.2 0.05 0.02 1.0 1.7 0.4 -0.3" & vbLf & "2 0.4 -0.3 0.06 0.03 0.9 1.6 0.3 -0.4" & vbLf)
+        IO.File.WriteAllText(file, " ! GHZ S RI R 50" & vbLf & "1 0.5 -0.2 0.05 0.02 1.0 1.7 0.4 -0.3" & vbLf & "2 0.4 -0.3 0.06 0.03 0.9 1.6 0.3 -0.4" & vbLf)
         Ui.Run(Sub()
                    Parts.partsSelectListBox.SelectedIndex = 7
                    Parts.DeviceButton.PerformClick()
@@ -195,6 +199,9 @@ Public Class PartsTests
                    Assert.True(Frmmain.device.deviceAdded)
                    Assert.Equal(DeviceClass.NumberOfPorts.TwoPort, Frmmain.device.noOfPorts)
                    Assert.Equal({1.0E+9F, 2.0E+9F}, {Frmmain.device.sParameters(0, 0).frequency, Frmmain.device.sParameters(1, 0).frequency})
+                   ' The number that ends a row is read whole.
+                   Dim at As Integer = 2
+                   Assert.Equal(-0.35, Val(ChartUtilities.ReadNumberToken("1 -0.35", at)))
                End Sub)
         Ui.Run(Sub() Parts.DeviceButton.PerformClick())
         Assert.Empty(Ui.Boxes)

@@ -79,7 +79,8 @@ Public Class WindowsTests
 
     ''' <summary>
     ''' Enter in a box acts as OK; Yes to the unsaved-board question only closes; Cancel closes; a z
-    ''' height not above the 1.6 mm board is refused with a message and the window stays open.
+    ''' height not above the 1.6 mm board is refused with a message, the window stays open and the
+    ''' board, its size and z height are kept.
     ''' </summary>
     <Fact>
     Public Sub BoardSizeEnterYesCancelAndTooLowZ()
@@ -98,8 +99,10 @@ Public Class WindowsTests
                    Main.BoardSizeToolStripMenuItem.PerformClick()
                    Main.BoardSizeForm.CancelButton2.PerformClick()
                    Assert.True(Main.BoardSizeForm.IsDisposed)
+                   BoardSteps.Place(BoardSteps.AddPort(1), 5, 5)
                    Frmmain.savedFlag = True
                    Main.BoardSizeToolStripMenuItem.PerformClick()
+                   Main.BoardSizeForm.xmmTextBox.Text = "40"
                    Main.BoardSizeForm.zmmTextBox.Text = "1"
                End Sub)
         Dim message As String = ""
@@ -110,6 +113,10 @@ Public Class WindowsTests
         Assert.Equal("FDTD Z height is grater than the vertical height. Won't proceed.", message)
         Ui.Run(Sub()
                    Assert.True(Main.BoardSizeForm.Visible)
+                   Assert.Single(Frmmain.boardComponentsTop)
+                   Assert.NotEqual(40, Frmmain.circuitBoardWidth)
+                   Assert.NotEqual(1, Frmmain.FDTDzHeight)
+                   Main.BoardSizeForm.xmmTextBox.Text = CStr(Frmmain.circuitBoardWidth)
                    Main.BoardSizeForm.zmmTextBox.Text = "10"
                    enter(Main.BoardSizeForm.ymmTextBox)
                    Assert.True(Main.BoardSizeForm.IsDisposed)
