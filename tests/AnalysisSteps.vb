@@ -6,9 +6,9 @@ Friend Module AnalysisSteps
     ''' <summary>
     ''' New board with port 1, a 50 ohm line (60 degrees at 5 GHz, 5.37 mm) and port 2, placed upright
     ''' end to end and joined with the Join nodes tool (library lines 0, 1, 2; board parts 0, 1, 2).
-    ''' Upright, because a line placed across records no node positions (PlotWindow.10.vb
+    ''' Upright, because a line placed across records no node positions (PlotWindow.HorizontalComponent.vb
     ''' DrawHorizontalComponent waits for "Odd"/"Even") and placement does not snap to a node under the
-    ''' placeholder strings (PlotWindow.8.vb saveCursorPosition), so the nodes are joined by hand.
+    ''' placeholder strings (PlotWindow.OpenCircuit.vb saveCursorPosition), so the nodes are joined by hand.
     ''' </summary>
     Friend Sub BuildLineBetweenPorts()
         BoardSteps.NewBoard()
