@@ -61,7 +61,7 @@ Partial Module BoardOperations
             ' ports squared.
             Dim portNumberArray(IOption) As Integer
             Dim portNumberArrayTemp(IOption) As String
-            Dim ichip As String
+            Dim fileLine As String
 
             pDevice.name = pFilename
             pDevice.location = pLocation
@@ -112,53 +112,53 @@ Partial Module BoardOperations
                     portNumberArrayTemp(15) = "S(4,4)"
             End Select
 
-            ichip = ""
+            fileLine = ""
 
             While xStreamreader.Peek > -1 And readEnd = False
 
                 Select Case IOption
                     Case 0, 3
-                        ichip = xStreamreader.ReadLine
-                        ichip = ichip.Trim(" ")
+                        fileLine = xStreamreader.ReadLine
+                        fileLine = fileLine.Trim(" ")
                     Case 8
-                        ichip = xStreamreader.ReadLine
-                        Dim s As String = ichip.Trim(" ")
+                        fileLine = xStreamreader.ReadLine
+                        Dim s As String = fileLine.Trim(" ")
 
                         ' A three-port data row spans three physical lines, so the next two are
                         ' appended, joined with quote characters. Comment, option and empty lines
                         ' are not joined.
-                        If Strings.Left(ichip, 1) <> "!" And Strings.Left(ichip, 1) <> "#" And Strings.Left(ichip, 1) <> "" Then
-                            ichip = Chr(34) & ichip & Chr(34) & xStreamreader.ReadLine
-                            ichip = Chr(34) & ichip & Chr(34) & xStreamreader.ReadLine & Chr(34)
+                        If Strings.Left(fileLine, 1) <> "!" And Strings.Left(fileLine, 1) <> "#" And Strings.Left(fileLine, 1) <> "" Then
+                            fileLine = Chr(34) & fileLine & Chr(34) & xStreamreader.ReadLine
+                            fileLine = Chr(34) & fileLine & Chr(34) & xStreamreader.ReadLine & Chr(34)
                         End If
                     Case 15
-                        ichip = xStreamreader.ReadLine
-                        ichip.Trim(" ")
+                        fileLine = xStreamreader.ReadLine
+                        fileLine.Trim(" ")
                         ' A four-port data row spans four physical lines, so the next three are
                         ' appended the same way.
-                        If Strings.Left(ichip, 1) <> "!" And Strings.Left(ichip, 1) <> "#" And Strings.Left(ichip, 1) <> "" Then
-                            ichip = Chr(34) & ichip & Chr(34) & xStreamreader.ReadLine
-                            ichip = Chr(34) & ichip & Chr(34) & xStreamreader.ReadLine
-                            ichip = Chr(34) & ichip & Chr(34) & xStreamreader.ReadLine & Chr(34)
+                        If Strings.Left(fileLine, 1) <> "!" And Strings.Left(fileLine, 1) <> "#" And Strings.Left(fileLine, 1) <> "" Then
+                            fileLine = Chr(34) & fileLine & Chr(34) & xStreamreader.ReadLine
+                            fileLine = Chr(34) & fileLine & Chr(34) & xStreamreader.ReadLine
+                            fileLine = Chr(34) & fileLine & Chr(34) & xStreamreader.ReadLine & Chr(34)
                         End If
                 End Select
                 ' The raw line is stored before upper-casing, so the stored text keeps its
                 ' original case.
-                pDevice.sParameterText = pDevice.sParameterText & ichip & vbCrLf
-                ichip = ichip.ToUpper
-                Select Case Strings.Left(ichip, 1)
+                pDevice.sParameterText = pDevice.sParameterText & fileLine & vbCrLf
+                fileLine = fileLine.ToUpper
+                Select Case Strings.Left(fileLine, 1)
                     Case "#"
                         Select Case IOption
                             Case 0
                                 ' InStr gives a 1-based column, or 0 when the name is absent from
                                 ' the line.
-                                portNumberArray(0) = InStr(ichip, "S(1,1)", CompareMethod.Text)
+                                portNumberArray(0) = InStr(fileLine, "S(1,1)", CompareMethod.Text)
                             Case 3
 
-                                portNumberArray(0) = InStr(ichip, "S(1,1)", CompareMethod.Text)
-                                portNumberArray(1) = InStr(ichip, "S(2,1)", CompareMethod.Text)
-                                portNumberArray(2) = InStr(ichip, "S(1,2)", CompareMethod.Text)
-                                portNumberArray(3) = InStr(ichip, "S(2,2)", CompareMethod.Text)
+                                portNumberArray(0) = InStr(fileLine, "S(1,1)", CompareMethod.Text)
+                                portNumberArray(1) = InStr(fileLine, "S(2,1)", CompareMethod.Text)
+                                portNumberArray(2) = InStr(fileLine, "S(1,2)", CompareMethod.Text)
+                                portNumberArray(3) = InStr(fileLine, "S(2,2)", CompareMethod.Text)
 
                         End Select
                         ' Sorting runs only for two-port files whose "#" line names S(1,1). It
@@ -193,7 +193,7 @@ Partial Module BoardOperations
                         ' Only the first "!" line is parsed as the option line. A second one stops
                         ' reading with an error, so the device is not dimensioned or filled.
                         If paraFlag = False Then
-                            paraData = ChartUtilities.ParseOptionLine(ichip)
+                            paraData = ChartUtilities.ParseOptionLine(fileLine)
                             paraFlag = True
 
                         Else
@@ -207,7 +207,7 @@ Partial Module BoardOperations
                     Case Else
                         ' A data row before any "!" line is an error and ends reading.
                         If paraFlag Then
-                            Dim temp1sParameters As Frmmain.sParametersStruc = (ChartUtilities.ParseSParameterLine(ichip, prevFreq, deviceMaxMin, portNumberArrayTemp, IOption))
+                            Dim temp1sParameters As Frmmain.sParametersStruc = (ChartUtilities.ParseSParameterLine(fileLine, prevFreq, deviceMaxMin, portNumberArrayTemp, IOption))
                             ' Only strictly rising frequencies are kept. The first row that does
                             ' not rise sets firstElement, and every later row is then dropped. For
                             ' example, frequencies 1, 2, 2, 3 keep only 1 and 2.

@@ -23,11 +23,11 @@ Partial Module GerberWriter
             Dim xstring As String
             Dim number As Integer
             Dim ii As Integer
-            Dim excep1 As Boolean
+            Dim readFailed As Boolean
             Dim oldData As Frmmain.ListItemData
             Dim pen_blue As New System.Drawing.Pen(Brushes.Aqua)
             pen_blue.Dispose()
-            excep1 = False
+            readFailed = False
             ' Any other header skips every read below. The method still synthesizes and redraws
             ' with the existing globals, and returns True.
             If fileHeader = ResourceStrings.GetString(58197) Then
@@ -78,7 +78,7 @@ Partial Module GerberWriter
                 ' Only the eleventh string is checked; the first ten are read only to move past
                 ' them.
                 If xstring <> "COPPER POUR TOP" Then
-                    excep1 = True
+                    readFailed = True
                 End If
 
                 Frmmain.zLevel = reader.ReadInt32
@@ -194,7 +194,7 @@ Partial Module GerberWriter
                 ' value unchanged.
                 fileHeader = reader.ReadString
                 If fileHeader <> "PARTS" Then
-                    excep1 = True
+                    readFailed = True
                 End If
 
                 ' Both part loops append to existing lists, so those lists must be empty before
@@ -207,7 +207,7 @@ Partial Module GerberWriter
 
                 fileHeader = reader.ReadString
                 If fileHeader <> "COPPER POUR BOTTOM" Then
-                    excep1 = True
+                    readFailed = True
                 End If
 
                 number = reader.ReadInt32
@@ -218,7 +218,7 @@ Partial Module GerberWriter
 
                 xstring = reader.ReadString
                 If xstring <> "COMPONENTS LIST BOX" Then
-                    excep1 = True
+                    readFailed = True
                 End If
 
                 number = reader.ReadInt32
@@ -238,7 +238,7 @@ Partial Module GerberWriter
 
                 xstring = reader.ReadString
                 If xstring <> "PORT NUMBER" Then
-                    excep1 = True
+                    readFailed = True
                 End If
 
                 Frmmain.portNumber = reader.ReadInt32
@@ -270,7 +270,7 @@ Partial Module GerberWriter
                 ' The marker must match the file text apart from case, so its spelling stays
                 ' exactly as written.
                 If xstring <> "UNSUED PORT NODE COUNTER ARRAY LIST" Then
-                    excep1 = True
+                    readFailed = True
                 End If
 
                 Frmmain.unusedPortNodeCounterArrayList.Clear()
@@ -302,7 +302,7 @@ Partial Module GerberWriter
 
                 xstring = reader.ReadString
                 If xstring <> "PORT NODE ARRAY LIST" Then
-                    excep1 = True
+                    readFailed = True
                 End If
 
                 Frmmain.portNodeData.Clear()
@@ -318,7 +318,7 @@ Partial Module GerberWriter
 
                 xstring = reader.ReadString
                 If xstring <> "ARRAY LIST" Then
-                    excep1 = True
+                    readFailed = True
                 End If
 
                 Frmmain.portArrayList.Clear()
@@ -329,7 +329,7 @@ Partial Module GerberWriter
 
                 fileHeader = reader.ReadString
                 If fileHeader <> "S-PARAMETER DATA" Then
-                    excep1 = True
+                    readFailed = True
                 End If
 
                 sParameterData.noOfPoints = reader.ReadInt32
@@ -342,7 +342,7 @@ Partial Module GerberWriter
                 ReadSParameterData(reader, sParameterData)
                 fileHeader = reader.ReadString
                 If fileHeader <> "FDTD S-PARAMETER DATA" Then
-                    excep1 = True
+                    readFailed = True
                 End If
 
                 Frmmain.FDTDSParameterData.noOfPoints = reader.ReadInt32
@@ -352,7 +352,7 @@ Partial Module GerberWriter
                 ReadSParameterData(reader, Frmmain.FDTDSParameterData)
                 xstring = reader.ReadString
                 If xstring <> "TEXT ARRAY" Then
-                    excep1 = True
+                    readFailed = True
                 End If
 
                 number = reader.ReadInt32
@@ -372,7 +372,7 @@ Partial Module GerberWriter
 
                 xstring = reader.ReadString
                 If xstring <> "PORT NUMBERS" Then
-                    excep1 = True
+                    readFailed = True
                 End If
 
                 ' A count of zero gives ReDim (-1), an empty array, and the loop is skipped.
@@ -416,7 +416,7 @@ Partial Module GerberWriter
                 Dim tempCopper As New CopperPourClass
                 xstring = reader.ReadString
                 If xstring <> "COPPER POURS" Then
-                    excep1 = True
+                    readFailed = True
                 End If
 
                 ReadCopperPours(reader, Frmmain.copperPourTop, tempCopper)
@@ -444,7 +444,7 @@ Partial Module GerberWriter
                 My.Forms.MainForm.Redim_Farfield(Frmmain.NoOfAntennaFrequencies, Frmmain.noOfAngles, 2)
                 xstring = reader.ReadString
                 If xstring <> "FARFIELD_D_THETA" Then
-                    excep1 = True
+                    readFailed = True
                 End If
 
                 For k As Integer = 0 To 2
@@ -465,7 +465,7 @@ Partial Module GerberWriter
 
                 xstring = reader.ReadString
                 If xstring <> "FARFIELD_D_PHI" Then
-                    excep1 = True
+                    readFailed = True
                 End If
 
                 For k As Integer = 0 To 2
@@ -480,7 +480,7 @@ Partial Module GerberWriter
 
                 xstring = reader.ReadString
                 If xstring <> "FARFIELD_THETA" Then
-                    excep1 = True
+                    readFailed = True
                 End If
 
                 ' Unlike the D arrays, these have no frequency index, so each takes 3 ×
@@ -494,7 +494,7 @@ Partial Module GerberWriter
 
                 xstring = reader.ReadString
                 If xstring <> "FARFIELD_PHI" Then
-                    excep1 = True
+                    readFailed = True
                 End If
 
                 For k As Integer = 0 To 2
@@ -506,7 +506,7 @@ Partial Module GerberWriter
 
                 xstring = reader.ReadString
                 If xstring <> "ANTENNA PLACEMENT" Then
-                    excep1 = True
+                    readFailed = True
                 End If
 
                 Frmmain._sizeOfX = reader.ReadInt32
@@ -521,7 +521,7 @@ Partial Module GerberWriter
                 Frmmain.antenna.Depth = reader.ReadInt32
                 Frmmain.newFlag = False
             Else
-                excep1 = True
+                readFailed = True
             End If
 
             ' This block runs even when the header did not match, using whatever the globals
@@ -540,7 +540,7 @@ Partial Module GerberWriter
             My.Forms.MainForm.PictureBox3.Refresh()
             My.Forms.MainForm.CheckListPictureBox.Refresh()
             My.Forms.MainForm.SmithPictureBox.Refresh()
-            Return excep1
+            Return readFailed
         Catch ex As Exception
             ChartUtilities.ShowErrorMessage("READING FILE", ex)
             Return True

@@ -178,7 +178,7 @@ Partial Public Class Frmmain
     Private Sub OpenFile_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles OpenToolStripButton.Click
         OpenFileDialog1.Title = "Open File"
         OpenFileDialog1.FileName = Frmmain.openSaveName
-        Dim partsLoaded As Boolean
+        Dim loadFailed As Boolean
 
         If OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
             ' read the contents of the file into the array
@@ -198,7 +198,7 @@ Partial Public Class Frmmain
                 copperPourTop = r.ReadInt32()
                 copperPourBottom = r.ReadInt32()
                 If copperPourTop = 1 And copperPourBottom = 0 Then
-                    partsLoaded = GerberWriter.LoadProjectFile(r, Frmmain.boardComponentsTop, Frmmain.parts, Frmmain.SParameterData, Title)
+                    loadFailed = GerberWriter.LoadProjectFile(r, Frmmain.boardComponentsTop, Frmmain.parts, Frmmain.SParameterData, Title)
                     ' String.Contains is not affected by Option Compare Text, so this match is
                     ' case-sensitive. It must equal the suffix SaveFile_Click appends when far
                     ' fields are saved.
@@ -209,7 +209,7 @@ Partial Public Class Frmmain
                         AppAccessors.Forms2.DisplayMenu.CalculateAllFarFields()
                     End If
                 End If
-                If partsLoaded Then Beep()
+                If loadFailed Then Beep()
                 r.Close()
                 fileReader.Close()
                 OpenFileSetup()

@@ -181,7 +181,7 @@ Partial Public Class Frmmain
             Dim part As New partObjectClass
             Dim undopart As partObjectClass
             Dim c As Integer
-            Dim undo1 As New UndoClass
+            Dim snapshot As UndoClass
             If (e.KeyCode = Keys.Enter) Then
                 partNameTextBox.Visible = False
                 For c = 0 To boardComponentsTop.Count - 1
@@ -190,15 +190,15 @@ Partial Public Class Frmmain
                         'selected part so save and change its object
                         part.part.drawDescriptionString = partNameTextBox.Text
                         boardComponentsTop.Item(c) = part
-                        undo1 = CType(undoArraylist.Item(undoCounter), UndoClass)
+                        snapshot = CType(undoArraylist.Item(undoCounter), UndoClass)
                         ' The same name is written into the current undo snapshot at the same
                         ' index, so a later undo or redo doesn't bring back the old name. This
                         ' relies on the snapshot holding parts in the same order as
                         ' boardComponentsTop.
-                        undopart = undo1.boardComponents.Item(c)
+                        undopart = snapshot.boardComponents.Item(c)
                         undopart.part.drawDescriptionString = partNameTextBox.Text
-                        undo1.boardComponents.Item(c) = undopart
-                        undoArraylist.Item(undoCounter) = undo1
+                        snapshot.boardComponents.Item(c) = undopart
+                        undoArraylist.Item(undoCounter) = snapshot
                         ' Only the first selected part is renamed.
                         Exit For
                     End If
@@ -214,7 +214,7 @@ Partial Public Class Frmmain
 
     Private Sub UndoClick(ByVal sender As Object, ByVal e As EventArgs) Handles UndoToolStripButton.Click
         Try
-            Dim undo123 As New UndoClass
+            Dim snapshot As UndoClass
             ' The arrays are cleared before the check and the counter stops at -1, so undoing
             ' from the second step reapplies snapshot 0 and from the first leaves the board empty.
             ClearAllArrays1(False)
@@ -222,8 +222,8 @@ Partial Public Class Frmmain
                 undoCounter = undoCounter - 1
             End If
             If (undoCounter >= 0 And undoCounter < undoArraylist.Count) Then
-                undo123 = CType(undoArraylist.Item(undoCounter), UndoClass)
-                undo123.UnFillUndoClass()
+                snapshot = CType(undoArraylist.Item(undoCounter), UndoClass)
+                snapshot.UnFillUndoClass()
             End If
             PictureBox1.Refresh()
         Catch ex As Exception
@@ -233,7 +233,7 @@ Partial Public Class Frmmain
 
     Private Sub RedoClick(ByVal sender As Object, ByVal e As EventArgs) Handles ReDoToolStripButton.Click
         Try
-            Dim undo123 As New UndoClass
+            Dim snapshot As UndoClass
             ClearAllArrays1(False)
             undoCounter = undoCounter + 1
             ' The counter is clamped to the last snapshot, so redo at the end reapplies the newest
@@ -243,8 +243,8 @@ Partial Public Class Frmmain
                 undoCounter = undoArraylist.Count - 1
             End If
             If (undoArraylist.Count > 0) Then
-                undo123 = CType(undoArraylist.Item(undoCounter), UndoClass)
-                undo123.UnFillUndoClass()
+                snapshot = CType(undoArraylist.Item(undoCounter), UndoClass)
+                snapshot.UnFillUndoClass()
             End If
             PictureBox1.Refresh()
         Catch ex As Exception
