@@ -396,10 +396,10 @@ Partial Module BoardOperations
                         ' currentPartNumber 0 are skipped so they cannot match every part pasted
                         ' earlier.
                         If currentPart.part.oldPartNumber = nodeItem.currentPartNumber And nodeItem.currentPartNumber <> 0 Then
-                            Dim incrementnum13 As Integer = nodeItem.partNumber
+                            Dim relatedPartNumber As Integer = nodeItem.partNumber
 
                             For Each relatedPart In parts
-                                If relatedPart.part.partNumber = incrementnum13 Then Exit For
+                                If relatedPart.part.partNumber = relatedPartNumber Then Exit For
                             Next
 
                             ' Copies the related part's node at partNode into this pasted part's
@@ -462,12 +462,12 @@ Partial Module BoardOperations
 
                         ' The +1 puts the subcircuit index on the oldPartNumber scale: index 0
                         ' looks for a pasted part whose oldPartNumber is 1.
-                        Dim incrementnum13 As Integer = nodeItem.currentPartSubcircuitIndex + 1
+                        Dim relatedPartNumber As Integer = nodeItem.currentPartSubcircuitIndex + 1
                         Dim partIsNew As Boolean = True
 
                         For relatedIndex = 0 To parts.Count - 1 'check for partnumber related
                             relatedPart = CType(parts.Item(relatedIndex), partObjectClass)
-                            If relatedPart.part.oldPartNumber = incrementnum13 Then
+                            If relatedPart.part.oldPartNumber = relatedPartNumber Then
                                 partIsNew = False
                                 Exit For
                             End If

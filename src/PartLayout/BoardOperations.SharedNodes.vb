@@ -325,8 +325,8 @@ Module BoardOperations
         nodes1(2) = device.part.node2
         nodes1(3) = device.part.node3
         nodes1(4) = device.part.node4
-        Dim getit As Boolean
-        getit = False
+        Dim matchFound As Boolean
+        matchFound = False
         For k = 0 To parts.Count - 1
             pp1 = parts.Item(k)
             nodes2(1) = pp1.part.node1
@@ -335,11 +335,11 @@ Module BoardOperations
             nodes2(4) = pp1.part.node4
             For i = 1 To 4
                 If nodes1(i) = 0 Or nodes1(i) = nodes2(1) And (pp1.part.partType = Frmmain.Portt Or pp1.part.partType = Frmmain.Openn Or pp1.part.partType = Frmmain.Closedd) Then
-                    getit = True
+                    matchFound = True
                     Exit For
                 End If
             Next i
-            If getit Then Exit For
+            If matchFound Then Exit For
         Next
         ' After the search, i is the pin where the loop stopped. With no match, i is 5 (or 0 for
         ' an empty list), so no pin case applies and the part's position is left unchanged.

@@ -302,39 +302,39 @@ Partial Module BoardOperations
     End Function
 
     Public Function GetPartBounds(ByRef device As partObjectClass) As RectangleF
-        Dim trap(3) As PointF
+        Dim cornerOffsets(3) As PointF
         Dim result As RectangleF
         ' Corners are offsets from the part position; the result is their axis-aligned box, with
         ' Width and Height holding the largest X and Y until the last step. Offsets 0, 10, 10, 0
         ' at positionX 100 give X 100, Width 10.
-        trap(0).X = (device.part.positionX + device.part.point1.X)
-        trap(0).Y = (device.part.positionY + device.part.point1.Y)
+        cornerOffsets(0).X = (device.part.positionX + device.part.point1.X)
+        cornerOffsets(0).Y = (device.part.positionY + device.part.point1.Y)
 
-        trap(1).X = (device.part.positionX + device.part.point2.X)
-        trap(1).Y = (device.part.positionY + device.part.point2.Y)
+        cornerOffsets(1).X = (device.part.positionX + device.part.point2.X)
+        cornerOffsets(1).Y = (device.part.positionY + device.part.point2.Y)
 
-        trap(2).X = (device.part.positionX + device.part.point3.X)
-        trap(2).Y = (device.part.positionY + device.part.point3.Y)
+        cornerOffsets(2).X = (device.part.positionX + device.part.point3.X)
+        cornerOffsets(2).Y = (device.part.positionY + device.part.point3.Y)
 
-        trap(3).X = (device.part.positionX + device.part.point4.X)
-        trap(3).Y = (device.part.positionY + device.part.point4.Y)
+        cornerOffsets(3).X = (device.part.positionX + device.part.point4.X)
+        cornerOffsets(3).Y = (device.part.positionY + device.part.point4.Y)
 
-        result.X = Math.Min(trap(0).X, trap(1).X) ' find the smallest x
-        result.X = Math.Min(result.X, trap(2).X)
-        result.X = Math.Min(result.X, trap(3).X)
+        result.X = Math.Min(cornerOffsets(0).X, cornerOffsets(1).X) ' find the smallest x
+        result.X = Math.Min(result.X, cornerOffsets(2).X)
+        result.X = Math.Min(result.X, cornerOffsets(3).X)
 
 
-        result.Y = Math.Min(trap(0).Y, trap(1).Y) ' find the smallest y
-        result.Y = Math.Min(result.Y, trap(2).Y)
-        result.Y = Math.Min(result.Y, trap(3).Y)
+        result.Y = Math.Min(cornerOffsets(0).Y, cornerOffsets(1).Y) ' find the smallest y
+        result.Y = Math.Min(result.Y, cornerOffsets(2).Y)
+        result.Y = Math.Min(result.Y, cornerOffsets(3).Y)
 
-        result.Width = Math.Max(trap(0).X, trap(1).X) ' find the maximum co-ordinates
-        result.Width = Math.Max(result.Width, trap(2).X)
-        result.Width = Math.Max(result.Width, trap(3).X)
+        result.Width = Math.Max(cornerOffsets(0).X, cornerOffsets(1).X) ' find the maximum co-ordinates
+        result.Width = Math.Max(result.Width, cornerOffsets(2).X)
+        result.Width = Math.Max(result.Width, cornerOffsets(3).X)
 
-        result.Height = Math.Max(trap(0).Y, trap(1).Y)
-        result.Height = Math.Max(result.Height, trap(2).Y)
-        result.Height = Math.Max(result.Height, trap(3).Y)
+        result.Height = Math.Max(cornerOffsets(0).Y, cornerOffsets(1).Y)
+        result.Height = Math.Max(result.Height, cornerOffsets(2).Y)
+        result.Height = Math.Max(result.Height, cornerOffsets(3).Y)
 
         result.Width = Math.Abs(result.X - result.Width)
         result.Height = Math.Abs(result.Y - result.Height)

@@ -36,7 +36,7 @@ Partial Module GerberWriter
 
             Case Frmmain.Devicee, Frmmain.Antennaa
 
-                Dim mppp As PadClass
+                Dim devicePad As PadClass
 
                 If partObject.part.footPrintFlag Then
 
@@ -44,31 +44,31 @@ Partial Module GerberWriter
                     ' written and the counter is unchanged.
                     For i = 0 To partObject.multipleDevice.padArray.padArrayList.Count - 1
 
-                        mppp = partObject.multipleDevice.padArray.padArrayList(i)
+                        devicePad = partObject.multipleDevice.padArray.padArrayList(i)
 
-                        If mppp.drawtype = Frmmain.DrawTypeEnum.rectangle Then
+                        If devicePad.drawtype = Frmmain.DrawTypeEnum.rectangle Then
 
                             ' The pour aperture is widened by copperPourGap on each side: a width
                             ' of 1.0 with a gap of 0.2 gives 1.4.
-                            Dim width As String = CStr(mppp.rectangle.Width + 2 * Frmmain.copperPourGap)
-                            Dim width2 As String = CStr(mppp.rectangle.Width)
-                            Dim height As String = CStr(mppp.rectangle.Height)
+                            Dim width As String = CStr(devicePad.rectangle.Width + 2 * Frmmain.copperPourGap)
+                            Dim width2 As String = CStr(devicePad.rectangle.Width)
+                            Dim height As String = CStr(devicePad.rectangle.Height)
 
                             sw.WriteLine(ResourceStrings.GetString(58030) & appertureHoleCount & ResourceStrings.GetString(58039) & width & ResourceStrings.GetString(57813))
 
 
                             'yengi genislik isleyib
 
-                            mppp.appertureCopperPour = appertureHoleCount
+                            devicePad.appertureCopperPour = appertureHoleCount
                             ' The pour and pad apertures get consecutive numbers, for example 10
                             ' then 11.
                             appertureHoleCount = appertureHoleCount + 1
                             sw.WriteLine(ResourceStrings.GetString(58030) & appertureHoleCount & ResourceStrings.GetString(58039) & width2 & ResourceStrings.GetString(15730) & height & ResourceStrings.GetString(57813))
 
-                            mppp.apperture = appertureHoleCount
+                            devicePad.apperture = appertureHoleCount
                             appertureHoleCount = appertureHoleCount + 1
 
-                            partObject.multipleDevice.padArray.padArrayList(i) = mppp
+                            partObject.multipleDevice.padArray.padArrayList(i) = devicePad
                         End If
 
 

@@ -185,9 +185,9 @@ Partial Module GerberWriter
             Next i
         End If
         ' The devices of this part come only after all of its nested parts.
-        Dim nnnn = br.ReadInt32() 'read the number of devices in partObject
-        If nnnn > 0 Then
-            For ii = 1 To nnnn
+        Dim deviceCount = br.ReadInt32() 'read the number of devices in partObject
+        If deviceCount > 0 Then
+            For ii = 1 To deviceCount
                 Dim deviceTemp As New DeviceClass(0, 0)
                 deviceTemp.noOfPoints = br.ReadInt32()
                 deviceTemp.noOfSParameters = br.ReadInt32()

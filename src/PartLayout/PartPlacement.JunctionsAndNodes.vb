@@ -21,58 +21,58 @@ Partial Module PartPlacement
     ''' </summary>
     Public Sub AddMirroredPart(ByVal sourcePart As partObjectClass)
 
-        Dim debug1 As partObjectClass
-        Dim debug2 As partObjectClass
+        Dim topCopy As partObjectClass
+        Dim bottomCopy As partObjectClass
 
-        debug1 = sourcePart.Clone
+        topCopy = sourcePart.Clone
 
 
         Dim temp As Single
-        BoardOperations.FillPartsRecursive(debug1, True)
+        BoardOperations.FillPartsRecursive(topCopy, True)
 
 
-        UpdateDrawPositions(debug1.part)
+        UpdateDrawPositions(topCopy.part)
 
         ' Node positions are ten times the unit of circuitBoardWidth, so the reflection is 10 * W
         ' - X. Nodes 1 and 2 also swap, keeping node 1 on the left: W = 50, X1 = 100, X2 = 200
         ' gives X1 = 300, X2 = 400. temp keeps the old X1 because it is overwritten first.
-        temp = debug1.part.nodePosition1.X
+        temp = topCopy.part.nodePosition1.X
 
-        debug1.part.nodePosition1.X = (circuitBoardWidth - (debug1.part.nodePosition2.X / 10)) * 10
-        debug1.part.nodePosition2.X = (circuitBoardWidth - (temp / 10)) * 10
+        topCopy.part.nodePosition1.X = (circuitBoardWidth - (topCopy.part.nodePosition2.X / 10)) * 10
+        topCopy.part.nodePosition2.X = (circuitBoardWidth - (temp / 10)) * 10
 
 
 
         If viasFlag Then
 
-            copperPourTop.viasArraylist.Add(debug1)
+            copperPourTop.viasArraylist.Add(topCopy)
 
-            debug2 = sourcePart.Clone
+            bottomCopy = sourcePart.Clone
 
-            BoardOperations.FillPartsRecursive(debug2, True)
+            BoardOperations.FillPartsRecursive(bottomCopy, True)
 
-            UpdateDrawPositions(debug2.part)
+            UpdateDrawPositions(bottomCopy.part)
             ' The bottom via copy starts with no node numbers; the top copy keeps those cloned
             ' from sourcePart.
-            debug2.part.node1 = 0
-            debug2.part.node2 = 0
-            debug2.part.node3 = 0
-            debug2.part.node4 = 0
+            bottomCopy.part.node1 = 0
+            bottomCopy.part.node2 = 0
+            bottomCopy.part.node3 = 0
+            bottomCopy.part.node4 = 0
 
             'reflects the node positions in a vertical line through the centre of the pcb
-            temp = debug2.part.nodePosition1.X
+            temp = bottomCopy.part.nodePosition1.X
 
-            debug2.part.nodePosition1.X = (circuitBoardWidth - (debug2.part.nodePosition2.X / 10)) * 10
-            debug2.part.nodePosition2.X = (circuitBoardWidth - (temp / 10)) * 10
+            bottomCopy.part.nodePosition1.X = (circuitBoardWidth - (bottomCopy.part.nodePosition2.X / 10)) * 10
+            bottomCopy.part.nodePosition2.X = (circuitBoardWidth - (temp / 10)) * 10
 
-            copperPourBottom.viasArraylist.Add(debug2)
+            copperPourBottom.viasArraylist.Add(bottomCopy)
 
         Else
             MainForm.FindNextNumber()
-            debug1.part.partNumber = partNumber
+            topCopy.part.partNumber = partNumber
 
             sourcePart.part.partNumber = partNumber
-            boardComponentsTop.Add(debug1)
+            boardComponentsTop.Add(topCopy)
         End If
 
 
@@ -353,8 +353,8 @@ Partial Module PartPlacement
     Public Function InitializeJunction(ByRef junction As partObjectClass, ByVal junctionWidth As Single, ByVal junctionLength As Single, ByVal posX As Single, ByVal posY As Single) As String
 
         'make sure that a junction is not trying to be added twice to the same pair of lines
-        Dim debug As String
-        Dim debug2 As String
+        Dim entryText As String
+        Dim matchedText As String
         Dim part1 As New partClass
         Dim value As String
         Dim char1 As String
@@ -387,8 +387,8 @@ Partial Module PartPlacement
         junction.part.copperPourNode4Flag = True
 
 
-        debug = ""
-        debug2 = ""
+        entryText = ""
+        matchedText = ""
         ' Sizes are multiplied by 1000 and rounded to three decimals so equal sizes give identical
         ' text, e.g. a width of 0.00123456 gives 1.235.
         value = ResourceStrings.GetString(14912) & RoundToThousandth(junctionWidth * 1000) & ResourceStrings.GetString(14931) & RoundToThousandth(junctionLength * 1000) & ResourceStrings.GetString(14940)
@@ -396,23 +396,23 @@ Partial Module PartPlacement
 
         MainForm.junctionExistFlag = False
 
-        For Each debug In MainForm.partsListBox.Items
+        For Each entryText In MainForm.partsListBox.Items
 
-            debug2 = debug
+            matchedText = entryText
             'locate where in the string reference the separator appears 
             len1 = 1
-            char1 = Mid$(debug, len1, 1)
+            char1 = Mid$(entryText, len1, 1)
             ' Stops with len1 on the separator, or one past the end if there is none; Mid$ gives
             ' an empty string past the end.
-            Do While len1 <= debug.Length And char1 <> ResourceStrings.GetString(7947)
+            Do While len1 <= entryText.Length And char1 <> ResourceStrings.GetString(7947)
 
                 len1 += 1
-                char1 = Mid$(debug, len1, 1)
+                char1 = Mid$(entryText, len1, 1)
 
             Loop
 
             'the text after the separator
-            char1 = Strings.Right$(debug, debug.Length - len1)
+            char1 = Strings.Right$(entryText, entryText.Length - len1)
 
             ' Option Compare Text makes this comparison ignore case.
             If char1 = value Then
@@ -426,13 +426,13 @@ Partial Module PartPlacement
         If MainForm.junctionExistFlag = False Then
             MainForm.partsFrm.FindNextpartNumber()
             Dim newTypeNumber As Integer = Selrorio.Frmmain.pNumber
-            debug = newTypeNumber & ResourceStrings.GetString(7947) & value
+            entryText = newTypeNumber & ResourceStrings.GetString(7947) & value
             junction.part.partTypeNumber = newTypeNumber
         Else
-            ' Exit For leaves debug2 and len1 on the matching entry, so the reused type number is
+            ' Exit For leaves matchedText and len1 on the matching entry, so the reused type number is
             ' the text before that entry's separator.
-            debug = debug2
-            junction.part.partTypeNumber = CInt(Strings.Left$(debug, len1 - 1))
+            entryText = matchedText
+            junction.part.partTypeNumber = CInt(Strings.Left$(entryText, len1 - 1))
         End If
 
 
@@ -450,7 +450,7 @@ Partial Module PartPlacement
         junction.part.orientationVertical = False
         junction.part.discontinuityModelFlag = False
 
-        Return debug
+        Return entryText
     End Function
 
     Public Sub AddPartToLists(ByVal partName As String, ByVal newPart As partObjectClass)

@@ -21,26 +21,26 @@ Partial Public Class PlotWindow
         Dim d As Frmmain.dPoints
 
         ' A partScale of 10 gives a factor of 1, so the offsets grow in proportion to partScale.
-        Dim convertror As Single = Frmmain.partScale / 10
+        Dim scaleFactor As Single = Frmmain.partScale / 10
         ' Only rotations 1, 3, 5 and 7 set an offset. Any other value leaves both at 0, so the
         ' node sits on the part position.
         Select Case part.rotation
             Case 1
                 ' Example: width 20, xScale 2, partScale 10 gives xOffset -5.
-                xOffset = ((-part.width / 2) / Frmmain.xScale) * convertror
+                xOffset = ((-part.width / 2) / Frmmain.xScale) * scaleFactor
                 yOffset = 0
             Case 3
-                xOffset = ((-part.width) / Frmmain.xScale) * convertror
-                yOffset = ((-part.length / 2) / Frmmain.xScale) * convertror
+                xOffset = ((-part.width) / Frmmain.xScale) * scaleFactor
+                yOffset = ((-part.length / 2) / Frmmain.xScale) * scaleFactor
             Case 5
-                xOffset = ((-part.width / 2) / Frmmain.xScale) * convertror
-                yOffset = ((-part.length) / Frmmain.xScale) * convertror
+                xOffset = ((-part.width / 2) / Frmmain.xScale) * scaleFactor
+                yOffset = ((-part.length) / Frmmain.xScale) * scaleFactor
             Case 7
                 xOffset = 0
-                yOffset = ((-part.length / 2) / Frmmain.xScale) * convertror
+                yOffset = ((-part.length / 2) / Frmmain.xScale) * scaleFactor
         End Select
-        width = (part.width / Frmmain.xScale) * convertror
-        length = (part.length / Frmmain.yScale) * convertror
+        width = (part.width / Frmmain.xScale) * scaleFactor
+        length = (part.length / Frmmain.yScale) * scaleFactor
 
         drawx1 = convertBoardToMouseX(part.positionX) - width
         drawy1 = convertBoardToMouseY(part.positionY) - length
