@@ -4,28 +4,28 @@ Partial Public Class FDTDClass
     ''' <summary>
     ''' This is the only method here that writes partsGrid. It leaves ErX, ErY and ErZ unchanged and
     ''' rewrites the Ez coefficients on every layer from metalLayerBottom to metalLayer. The
-    ''' vertical case fills row jstart across i, and the horizontal case fills column istatr across
+    ''' vertical case fills row jstart across i, and the horizontal case fills column istart across
     ''' j.
     ''' </summary>
     Sub AddVoltageSourceZ2(ByRef rect As RectangleF, ByRef resistance As Single, ByRef orientationVertical As Boolean, ByVal layer As Integer, ByVal type As Frmmain.ElementType)
 
         ' The bounds stay Single and are rounded to whole cell indices when assigned to the
         ' Integer loop variables, with halves going to the even number (2.5 gives 2).
-        Dim iend, jend, istatr, jstart As Single
+        Dim iend, jend, istart, jstart As Single
         Dim i, j, k As Integer
         Dim X As Single
 
         iend = rect.X + rect.Width
         jend = rect.Y + rect.Height
 
-        istatr = rect.X
+        istart = rect.X
         jstart = rect.Y
 
         Dim Lz, surfacearea, Rcomponent As Single
         Lz = (metalLayer - metalLayerBottom)
         ' Both ends are counted. A rect at X = 10 with Width = 2 and Height = 0 covers 3 x 1 = 3
         ' cells.
-        surfacearea = (iend - istatr + 1) * (jend - jstart + 1)
+        surfacearea = (iend - istart + 1) * (jend - jstart + 1)
 
         ' Parallel cells multiply the total resistance and stacked layers divide it. Example: 50
         ' over 3 cells with Lz = 4 gives 37.5 per cell. If metalLayer equals metalLayerBottom, Lz
@@ -35,7 +35,7 @@ Partial Public Class FDTDClass
         If orientationVertical Then 'Vertical -y oriented
             j = jstart
             For k = metalLayerBottom To metalLayer
-                For i = istatr To iend
+                For i = istart To iend
                     partsGrid(i, j, k) = type
                     ' X is the shared denominator: twice the permittivity, plus the conduction
                     ' loss, plus the resistor's per-cell conductance term, each scaled by the
@@ -51,7 +51,7 @@ Partial Public Class FDTDClass
                 Next i
             Next k
         Else ' horizontal in x direction
-            i = istatr
+            i = istart
             For k = metalLayerBottom To metalLayer
                 For j = jstart To jend
                     partsGrid(i, j, k) = type
@@ -72,18 +72,18 @@ Partial Public Class FDTDClass
     ''' </summary>
     Sub AddDeviceCurrentSourceZCapacitor(ByRef rect As RectangleF, ByRef resistance As Single, ByRef capacitance As Single, ByRef orientationVertical As Boolean, ByVal layer As Integer)
 
-        Dim iend, jend, istatr, jstart, i, j, k As Integer
+        Dim iend, jend, istart, jstart, i, j, k As Integer
         Dim X As Single
 
         iend = CInt(rect.X + rect.Width)
         jend = CInt(rect.Y + rect.Height)
 
-        istatr = CInt(rect.X)
+        istart = CInt(rect.X)
         jstart = CInt(rect.Y)
 
         Dim Lz, surfacearea, Rcomponent, Zcapacitor As Single
         Lz = (metalLayer - metalLayerBottom)
-        surfacearea = (iend - istatr + 1) * (jend - jstart + 1)
+        surfacearea = (iend - istart + 1) * (jend - jstart + 1)
         Rcomponent = resistance * surfacearea / Lz
         ' Per-cell capacitance scales the opposite way to resistance: stacked layers multiply it
         ' and parallel cells divide it. Example: 1e-12 with Lz = 4 over 3 cells gives about
@@ -93,7 +93,7 @@ Partial Public Class FDTDClass
         If orientationVertical Then 'Vertical -y oriented
             j = jstart
             k = layer
-            For i = istatr To iend
+            For i = istart To iend
                 ErX(i, j, k) = RelativePermittivity * VacuumPermittivity
                 ErY(i, j, k) = RelativePermittivity * VacuumPermittivity
                 ErZ(i, j, k) = RelativePermittivity * VacuumPermittivity
@@ -101,7 +101,7 @@ Partial Public Class FDTDClass
 
 
             For k = metalLayerBottom To metalLayer
-                For i = istatr To iend
+                For i = istart To iend
                     ' TimeStep / Zcapacitor is the capacitor's per-step impedance, added in series
                     ' with Rcomponent.
                     X = 2 * ErZ(i, j, k) + Frmmain.TimeStep * ConductivityZ(i, j, k) + Frmmain.TimeStep * Frmmain.CellSizeZ / ((Rcomponent + Frmmain.TimeStep / Zcapacitor) * Frmmain.CellSizeX * Frmmain.CellSizeY)
@@ -113,7 +113,7 @@ Partial Public Class FDTDClass
 
             Next k
         Else ' horizontal in x direction
-            i = istatr
+            i = istart
             k = layer
             For j = jstart To jend
                 ErX(i, j, k) = RelativePermittivity * VacuumPermittivity
@@ -133,24 +133,24 @@ Partial Public Class FDTDClass
     End Sub
     Sub AddDeviceCurrentSourceZ(ByRef rect As RectangleF, ByRef resistance As Single, ByRef orientationVertical As Boolean, ByVal layer As Integer)
 
-        Dim iend, jend, istatr, jstart, i, j, k As Integer
+        Dim iend, jend, istart, jstart, i, j, k As Integer
         Dim X As Single
 
         iend = CInt(rect.X + rect.Width)
         jend = CInt(rect.Y + rect.Height)
 
-        istatr = CInt(rect.X)
+        istart = CInt(rect.X)
         jstart = CInt(rect.Y)
 
         Dim Lz, surfacearea, Rcomponent As Single
         Lz = (metalLayer - metalLayerBottom)
-        surfacearea = (iend - istatr + 1) * (jend - jstart + 1)
+        surfacearea = (iend - istart + 1) * (jend - jstart + 1)
         Rcomponent = resistance * surfacearea / Lz
 
         If orientationVertical Then 'Vertical -y oriented
             j = jstart
             k = layer
-            For i = istatr To iend
+            For i = istart To iend
                 ErX(i, j, k) = RelativePermittivity * VacuumPermittivity
                 ErY(i, j, k) = RelativePermittivity * VacuumPermittivity
                 ErZ(i, j, k) = RelativePermittivity * VacuumPermittivity
@@ -158,7 +158,7 @@ Partial Public Class FDTDClass
 
 
             For k = metalLayerBottom To metalLayer
-                For i = istatr To iend
+                For i = istart To iend
                     X = 2 * ErZ(i, j, k) + Frmmain.TimeStep * ConductivityZ(i, j, k) + Frmmain.TimeStep * Frmmain.CellSizeZ / (Rcomponent * Frmmain.CellSizeX * Frmmain.CellSizeY)
                     Ceze(i, j, k) = (2 * ErZ(i, j, k) - Frmmain.TimeStep * ConductivityZ(i, j, k) - Frmmain.TimeStep * Frmmain.CellSizeZ / (Rcomponent * Frmmain.CellSizeX * Frmmain.CellSizeY)) / X
                     Cezhy(i, j, k) = 2 * Frmmain.TimeStep / (X * Frmmain.CellSizeX)
@@ -168,7 +168,7 @@ Partial Public Class FDTDClass
 
             Next k
         Else ' horizontal in x direction
-            i = istatr
+            i = istart
             k = layer
             For j = jstart To jend
                 ErX(i, j, k) = RelativePermittivity * VacuumPermittivity
@@ -193,12 +193,12 @@ Partial Public Class FDTDClass
     ''' </summary>
     Sub AddDeviceCurrentSource(ByRef rect As RectangleF, ByRef metalLayer As Single, ByRef orientationVertical As Boolean, ByVal layer As Integer)
 
-        Dim iend, jend, istatr, jstart, i, j, k As Integer
+        Dim iend, jend, istart, jstart, i, j, k As Integer
         Dim X As Single
         iend = CInt(rect.X + rect.Width)
         jend = CInt(rect.Y + rect.Height)
 
-        istatr = CInt(rect.X)
+        istart = CInt(rect.X)
         jstart = CInt(rect.Y)
 
         Dim upperMetalLayer As Integer
@@ -211,7 +211,7 @@ Partial Public Class FDTDClass
         If orientationVertical Then 'Vertical -y oriented
             j = jstart
             k = layer
-            For i = istatr To iend
+            For i = istart To iend
                 ErX(i, j, k) = VacuumPermittivity
                 ErY(i, j, k) = VacuumPermittivity
                 ErZ(i, j, k) = VacuumPermittivity
@@ -219,7 +219,7 @@ Partial Public Class FDTDClass
 
 
             For k = LowerMetalLayer To upperMetalLayer
-                For i = istatr To iend
+                For i = istart To iend
                     ' With no lumped term, X and Ceze keep the plain lossy-medium form.
                     X = 2 * ErZ(i, j, k) + Frmmain.TimeStep * ConductivityZ(i, j, k)
                     Ceze(i, j, k) = (2 * ErZ(i, j, k) - Frmmain.TimeStep * ConductivityZ(i, j, k)) / X
@@ -230,7 +230,7 @@ Partial Public Class FDTDClass
 
             Next k
         Else ' horizontal in x direction
-            i = istatr
+            i = istart
             k = layer
             For j = jstart To jend
                 ErX(i, j, k) = VacuumPermittivity
@@ -250,17 +250,17 @@ Partial Public Class FDTDClass
     End Sub
     Sub AddDeviceVoltageSourceZInductor(ByRef rect As RectangleF, ByRef resistance As Single, ByRef inductance As Single, ByRef orientationVertical As Boolean, ByVal layer As Integer)
 
-        Dim iend, jend, istatr, jstart, i, j, k As Integer
+        Dim iend, jend, istart, jstart, i, j, k As Integer
         Dim X As Single
         iend = CInt(rect.X + rect.Width)
         jend = CInt(rect.Y + rect.Height)
 
-        istatr = CInt(rect.X)
+        istart = CInt(rect.X)
         jstart = CInt(rect.Y)
 
         Dim Lz, surfacearea, Rcomponent, Lcomponent As Single
         Lz = (metalLayer - metalLayerBottom)
-        surfacearea = (iend - istatr + 1) * (jend - jstart + 1)
+        surfacearea = (iend - istart + 1) * (jend - jstart + 1)
         Rcomponent = resistance * surfacearea / Lz
         ' Inductance is split across cells the same way as resistance. Example: 10e-9 over 3 cells
         ' with Lz = 4 gives 7.5e-9 per cell.
@@ -268,7 +268,7 @@ Partial Public Class FDTDClass
         If orientationVertical Then 'Vertical -y oriented
             j = jstart
             k = layer
-            For i = istatr To iend
+            For i = istart To iend
                 ErX(i, j, k) = RelativePermittivity * VacuumPermittivity
                 ErY(i, j, k) = RelativePermittivity * VacuumPermittivity
                 ErZ(i, j, k) = RelativePermittivity * VacuumPermittivity
@@ -276,7 +276,7 @@ Partial Public Class FDTDClass
 
 
             For k = metalLayerBottom To metalLayer
-                For i = istatr To iend
+                For i = istart To iend
                     ' Lcomponent / TimeStep + Rcomponent is the per-step impedance of the inductor
                     ' in series with the resistor.
                     X = 2 * ErZ(i, j, k) + Frmmain.TimeStep * ConductivityZ(i, j, k) + Frmmain.TimeStep * Frmmain.CellSizeZ / ((Lcomponent / Frmmain.TimeStep + Rcomponent) * Frmmain.CellSizeX * Frmmain.CellSizeY)
@@ -293,7 +293,7 @@ Partial Public Class FDTDClass
 
             Next k
         Else ' horizontal in x direction
-            i = istatr
+            i = istart
             k = layer
             For j = jstart To jend
                 ErX(i, j, k) = RelativePermittivity * VacuumPermittivity
@@ -320,7 +320,7 @@ Partial Public Class FDTDClass
         Dim inductor As New InductorPosition
         inductor.IsPrime = Lcomponent
         inductor.orientationVertical = orientationVertical
-        inductor.viStart = istatr
+        inductor.viStart = istart
         inductor.viEnd = iend
         inductor.vjStart = jstart
         inductor.vjEnd = jend
@@ -336,30 +336,30 @@ Partial Public Class FDTDClass
     ''' </summary>
     Sub AddDeviceVoltageSourceZCapacitor(ByRef rect As RectangleF, ByRef resistance As Single, ByRef capacitance As Single, ByRef orientationVertical As Boolean)
 
-        Dim iend, jend, istatr, jstart, i, j, k As Integer
+        Dim iend, jend, istart, jstart, i, j, k As Integer
         Dim X As Single
         iend = CInt(rect.X + rect.Width)
         jend = CInt(rect.Y + rect.Height)
 
-        istatr = CInt(rect.X)
+        istart = CInt(rect.X)
         jstart = CInt(rect.Y)
 
         Dim Lz, surfacearea, Rcomponent, Zcapacitor As Single
         Lz = _sizeOfSubstrate
-        surfacearea = (iend - istatr + 1) * (jend - jstart + 1)
+        surfacearea = (iend - istart + 1) * (jend - jstart + 1)
         Rcomponent = resistance * surfacearea / Lz
         Zcapacitor = (capacitance * (_sizeOfSubstrate - 0) / surfacearea)
         If orientationVertical Then 'Vertical -y oriented
             j = jstart
             k = metalLayer
-            For i = istatr To iend
+            For i = istart To iend
                 ErX(i, j, k) = RelativePermittivity * VacuumPermittivity
                 ErY(i, j, k) = RelativePermittivity * VacuumPermittivity
                 ErZ(i, j, k) = RelativePermittivity * VacuumPermittivity
             Next i
 
             For k = 0 To _sizeOfSubstrate
-                For i = istatr To iend
+                For i = istart To iend
                     ' This uses the same series R and C as the capacitor current source,
                     ' multiplied through by Zcapacitor: Zcapacitor / (TimeStep + Rcomponent *
                     ' Zcapacitor) equals 1 / (Rcomponent + TimeStep / Zcapacitor). A capacitance
@@ -373,7 +373,7 @@ Partial Public Class FDTDClass
 
             Next k
         Else ' horizontal in x direction
-            i = istatr
+            i = istart
             k = metalLayer
             For j = jstart To jend
                 ErX(i, j, k) = RelativePermittivity * VacuumPermittivity

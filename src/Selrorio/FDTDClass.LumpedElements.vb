@@ -8,7 +8,7 @@ Partial Public Class FDTDClass
         Dim y1 As Integer
         Dim y2 As Integer
 
-        Dim dt1 As Single
+        Dim cellCapacitance As Single
         Dim beta As Single
 
         Dim capacitance As Single
@@ -55,18 +55,18 @@ Partial Public Class FDTDClass
 
             ' Spreads the total capacitance over the body as per-cell capacitors. The y cells sit
             ' in series and the x cells in parallel, so each cell gets C times (y cells) over (x
-            ' cells). Example: C = 1e-12 F over 3 x cells and 5 y cells gives dt1 = 1e-12 * 5 / 3,
+            ' cells). Example: C = 1e-12 F over 3 x cells and 5 y cells gives cellCapacitance = 1e-12 * 5 / 3,
             ' about 1.67e-12 F per cell. The loops below cover x1 To x2 inclusive, which is why 1
             ' is added to each count.
-            dt1 = capacitance * (y2 - y1 + 1) / (x2 - x1 + 1)
+            cellCapacitance = capacitance * (y2 - y1 + 1) / (x2 - x1 + 1)
             For i = x1 To x2
                 For j = y1 To y2
                     ' The lumped capacitor enters the Ey update as an extra 2*C*dy/(dx*dz) term.
                     ' It is added in both beta and the numerator, so Ceye stays close to 1 for a
                     ' large C. The Ey current term is zeroed because a capacitor adds no separate
                     ' current.
-                    beta = 2 * ErY(i, j, layerP) + Frmmain.TimeStep * sigmaey(i, j, layerP) + 2 * dt1 * Frmmain.CellSizeY / (Frmmain.CellSizeX * Frmmain.CellSizeZ)
-                    Ceye(i, j, layerP) = (2 * ErY(i, j, layerP) - Frmmain.TimeStep * sigmaey(i, j, layerP) + 2 * dt1 * Frmmain.CellSizeY / (Frmmain.CellSizeX * Frmmain.CellSizeZ)) / beta
+                    beta = 2 * ErY(i, j, layerP) + Frmmain.TimeStep * sigmaey(i, j, layerP) + 2 * cellCapacitance * Frmmain.CellSizeY / (Frmmain.CellSizeX * Frmmain.CellSizeZ)
+                    Ceye(i, j, layerP) = (2 * ErY(i, j, layerP) - Frmmain.TimeStep * sigmaey(i, j, layerP) + 2 * cellCapacitance * Frmmain.CellSizeY / (Frmmain.CellSizeX * Frmmain.CellSizeZ)) / beta
                     CoeffEyFromHx(i, j, layerP) = 2 * Frmmain.TimeStep / (beta * Frmmain.CellSizeZ)
                     CoeffEyFromHz(i, j, layerP) = -2 * Frmmain.TimeStep / (beta * Frmmain.CellSizeX)
                     ElectricYCurrentCoef(i, j, layerP) = 0
@@ -104,12 +104,12 @@ Partial Public Class FDTDClass
 
             ' For the horizontal body the field runs along x, so the roles swap: x cells are in
             ' series and y cells in parallel.
-            dt1 = capacitance * (x2 - x1 + 1) / (y2 - y1 + 1)
+            cellCapacitance = capacitance * (x2 - x1 + 1) / (y2 - y1 + 1)
             For i = x1 To x2
                 For j = y1 To y2
 
-                    beta = 2 * ErX(i, j, layerP) + Frmmain.TimeStep * sigmaex(i, j, layerP) + 2 * dt1 * Frmmain.CellSizeX / (Frmmain.CellSizeZ * Frmmain.CellSizeY)
-                    Cexe(i, j, layerP) = (2 * ErX(i, j, layerP) - Frmmain.TimeStep * sigmaex(i, j, layerP) + 2 * dt1 * Frmmain.CellSizeX / (Frmmain.CellSizeZ * Frmmain.CellSizeY)) / beta
+                    beta = 2 * ErX(i, j, layerP) + Frmmain.TimeStep * sigmaex(i, j, layerP) + 2 * cellCapacitance * Frmmain.CellSizeX / (Frmmain.CellSizeZ * Frmmain.CellSizeY)
+                    Cexe(i, j, layerP) = (2 * ErX(i, j, layerP) - Frmmain.TimeStep * sigmaex(i, j, layerP) + 2 * cellCapacitance * Frmmain.CellSizeX / (Frmmain.CellSizeZ * Frmmain.CellSizeY)) / beta
                     CoeffExFromHz(i, j, layerP) = 2 * Frmmain.TimeStep / (beta * Frmmain.CellSizeY)
                     Cexhy(i, j, layerP) = -2 * Frmmain.TimeStep / (beta * Frmmain.CellSizeZ)
                     Cexj(i, j, layerP) = 0
@@ -125,7 +125,7 @@ Partial Public Class FDTDClass
         Dim y1 As Integer
         Dim y2 As Integer
 
-        Dim dt1 As Single
+        Dim cellInductance As Single
         Dim beta As Single
 
         Dim inductance As Single
@@ -164,7 +164,7 @@ Partial Public Class FDTDClass
 
             ' Per-cell inductance scales like resistance: L times (parallel x cells) over (series
             ' y cells).
-            dt1 = inductance * (x2 - x1 + 1) / (y2 - y1 + 1)
+            cellInductance = inductance * (x2 - x1 + 1) / (y2 - y1 + 1)
             For i = x1 To x2
                 For j = y1 To y2
 
@@ -206,7 +206,7 @@ Partial Public Class FDTDClass
             y2 = rectF1.Y + rectF1.Height
             y1 = rectF1.Y
 
-            dt1 = inductance * (y2 - y1 + 1) / (x2 - x1 + 1)
+            cellInductance = inductance * (y2 - y1 + 1) / (x2 - x1 + 1)
             For i = x1 To x2
                 For j = y1 To y2
 
@@ -221,10 +221,10 @@ Partial Public Class FDTDClass
 
         End If
 
-        ' Only the rectangle and dt1 of the branch that ran are stored. UpdateInductors needs both
+        ' Only the rectangle and cellInductance of the branch that ran are stored. UpdateInductors needs both
         ' to find the cells and to compute its gain. IsPrime receives the per-cell inductance.
         Dim ip1 As New InductorPosition
-        ip1.IsPrime = dt1
+        ip1.IsPrime = cellInductance
         ip1.orientationVertical = part.part.orientationVertical
         ip1.viStart = x1
         ip1.viEnd = x2
@@ -475,7 +475,7 @@ Partial Public Class FDTDClass
         Dim y1 As Single
         Dim y2 As Single
 
-        Dim dt1 As Single
+        Dim cellResistance As Single
         Dim beta As Single
 
         Dim resistance As Single
@@ -514,15 +514,15 @@ Partial Public Class FDTDClass
 
             ' Per-cell resistance is R times (parallel cells) over (series cells), which is the
             ' inverse of the capacitor's scaling. Example: R = 50 over x1 = 10..11 (2 cells) and
-            ' y1 = 20..23 (4 cells) gives dt1 = 50 * 2 / 4 = 25.
-            dt1 = resistance * (x2 - x1 + 1) / (y2 - y1 + 1)
+            ' y1 = 20..23 (4 cells) gives cellResistance = 50 * 2 / 4 = 25.
+            cellResistance = resistance * (x2 - x1 + 1) / (y2 - y1 + 1)
             For i = x1 To x2
                 For j = y1 To y2
                     ' The resistor acts as an added conductance dt*dy/(R*dx*dz). It is added to
                     ' beta and subtracted in the numerator, the same way sigmaey is, so it damps
                     ' Ey.
-                    beta = 2 * ErY(i, j, layerP) + Frmmain.TimeStep * sigmaey(i, j, layerP) + ((Frmmain.TimeStep * Frmmain.CellSizeY) / (dt1 * Frmmain.CellSizeX * Frmmain.CellSizeZ))
-                    Ceye(i, j, layerP) = ((2 * ErY(i, j, layerP) - Frmmain.TimeStep * sigmaey(i, j, layerP) - (Frmmain.TimeStep * Frmmain.CellSizeY) / (dt1 * Frmmain.CellSizeX * Frmmain.CellSizeZ)) / beta)
+                    beta = 2 * ErY(i, j, layerP) + Frmmain.TimeStep * sigmaey(i, j, layerP) + ((Frmmain.TimeStep * Frmmain.CellSizeY) / (cellResistance * Frmmain.CellSizeX * Frmmain.CellSizeZ))
+                    Ceye(i, j, layerP) = ((2 * ErY(i, j, layerP) - Frmmain.TimeStep * sigmaey(i, j, layerP) - (Frmmain.TimeStep * Frmmain.CellSizeY) / (cellResistance * Frmmain.CellSizeX * Frmmain.CellSizeZ)) / beta)
 
                     CoeffEyFromHx(i, j, layerP) = 2 * Frmmain.TimeStep / (beta * Frmmain.CellSizeZ)
                     CoeffEyFromHz(i, j, layerP) = -2 * Frmmain.TimeStep / (beta * Frmmain.CellSizeX)
@@ -557,11 +557,11 @@ Partial Public Class FDTDClass
             y2 = rectF1.Y + rectF1.Height
             y1 = rectF1.Y
 
-            dt1 = resistance * (y2 - y1 + 1) / (x2 - x1 + 1)
+            cellResistance = resistance * (y2 - y1 + 1) / (x2 - x1 + 1)
             For i = x1 To x2
                 For j = y1 To y2
-                    beta = 2 * ErX(i, j, layerP) + Frmmain.TimeStep * sigmaex(i, j, layerP) + ((Frmmain.TimeStep * Frmmain.CellSizeX) / (dt1 * Frmmain.CellSizeZ * Frmmain.CellSizeY))
-                    Cexe(i, j, layerP) = ((2 * ErX(i, j, layerP) - Frmmain.TimeStep * sigmaex(i, j, layerP) - (Frmmain.TimeStep * Frmmain.CellSizeX) / (dt1 * Frmmain.CellSizeZ * Frmmain.CellSizeY)) / beta)
+                    beta = 2 * ErX(i, j, layerP) + Frmmain.TimeStep * sigmaex(i, j, layerP) + ((Frmmain.TimeStep * Frmmain.CellSizeX) / (cellResistance * Frmmain.CellSizeZ * Frmmain.CellSizeY))
+                    Cexe(i, j, layerP) = ((2 * ErX(i, j, layerP) - Frmmain.TimeStep * sigmaex(i, j, layerP) - (Frmmain.TimeStep * Frmmain.CellSizeX) / (cellResistance * Frmmain.CellSizeZ * Frmmain.CellSizeY)) / beta)
 
                     CoeffExFromHz(i, j, layerP) = 2 * Frmmain.TimeStep / (beta * Frmmain.CellSizeY)
                     Cexhy(i, j, layerP) = -2 * Frmmain.TimeStep / (beta * Frmmain.CellSizeZ)
@@ -587,7 +587,7 @@ Partial Public Class FDTDClass
         ' Example: R = 100, 3 by 1 cells, z from 4 to 8 gives 100 * 3 * 1 / 5 = 60. When height +
         ' 1 equals _sizeOfSubstrate a single series cell is counted.
         Dim resistance2 As Single = resistance * (x2 - x1 + 1) * (y2 - y1 + 1) / (Z2 - z1 + 1)
-        Dim i1 As Single
+        Dim beta As Single
 
         If orientationVertical Then
 
@@ -608,11 +608,11 @@ Partial Public Class FDTDClass
 
                 For i = x1 To x2
 
-                    i1 = 2 * ErZ(CInt(i), CInt(j), CInt(k)) + Frmmain.TimeStep * ConductivityZ(CInt(i), CInt(j), CInt(k)) + (Frmmain.TimeStep * Frmmain.CellSizeZ) / (resistance2 * Frmmain.CellSizeX * Frmmain.CellSizeY)
-                    Ceze(CInt(i), CInt(j), CInt(k)) = (2 * ErZ(CInt(i), CInt(j), CInt(k)) - Frmmain.TimeStep * ConductivityZ(CInt(i), CInt(j), CInt(k)) - (Frmmain.TimeStep * Frmmain.CellSizeZ) / (resistance2 * Frmmain.CellSizeX * Frmmain.CellSizeY)) / i1
-                    Cezhy(CInt(i), CInt(j), CInt(k)) = 2 * Frmmain.TimeStep / (i1 * Frmmain.CellSizeX)
+                    beta = 2 * ErZ(CInt(i), CInt(j), CInt(k)) + Frmmain.TimeStep * ConductivityZ(CInt(i), CInt(j), CInt(k)) + (Frmmain.TimeStep * Frmmain.CellSizeZ) / (resistance2 * Frmmain.CellSizeX * Frmmain.CellSizeY)
+                    Ceze(CInt(i), CInt(j), CInt(k)) = (2 * ErZ(CInt(i), CInt(j), CInt(k)) - Frmmain.TimeStep * ConductivityZ(CInt(i), CInt(j), CInt(k)) - (Frmmain.TimeStep * Frmmain.CellSizeZ) / (resistance2 * Frmmain.CellSizeX * Frmmain.CellSizeY)) / beta
+                    Cezhy(CInt(i), CInt(j), CInt(k)) = 2 * Frmmain.TimeStep / (beta * Frmmain.CellSizeX)
 
-                    CezhxCoefficient(CInt(i), CInt(j), CInt(k)) = -2 * Frmmain.TimeStep / (i1 * Frmmain.CellSizeY)
+                    CezhxCoefficient(CInt(i), CInt(j), CInt(k)) = -2 * Frmmain.TimeStep / (beta * Frmmain.CellSizeY)
 
                 Next i
             Next k
@@ -630,11 +630,11 @@ Partial Public Class FDTDClass
 
                 For j = y1 To y2
 
-                    i1 = 2 * ErZ(CInt(i), CInt(j), CInt(k)) + Frmmain.TimeStep * ConductivityZ(CInt(i), CInt(j), CInt(k)) + (Frmmain.TimeStep * Frmmain.CellSizeZ) / (resistance2 * Frmmain.CellSizeX * Frmmain.CellSizeY)
-                    Ceze(CInt(i), CInt(j), CInt(k)) = (2 * ErZ(CInt(i), CInt(j), CInt(k)) - Frmmain.TimeStep * ConductivityZ(CInt(i), CInt(j), CInt(k)) - (Frmmain.TimeStep * Frmmain.CellSizeZ) / (resistance2 * Frmmain.CellSizeX * Frmmain.CellSizeY)) / i1
-                    Cezhy(CInt(i), CInt(j), CInt(k)) = 2 * Frmmain.TimeStep / (i1 * Frmmain.CellSizeX)
+                    beta = 2 * ErZ(CInt(i), CInt(j), CInt(k)) + Frmmain.TimeStep * ConductivityZ(CInt(i), CInt(j), CInt(k)) + (Frmmain.TimeStep * Frmmain.CellSizeZ) / (resistance2 * Frmmain.CellSizeX * Frmmain.CellSizeY)
+                    Ceze(CInt(i), CInt(j), CInt(k)) = (2 * ErZ(CInt(i), CInt(j), CInt(k)) - Frmmain.TimeStep * ConductivityZ(CInt(i), CInt(j), CInt(k)) - (Frmmain.TimeStep * Frmmain.CellSizeZ) / (resistance2 * Frmmain.CellSizeX * Frmmain.CellSizeY)) / beta
+                    Cezhy(CInt(i), CInt(j), CInt(k)) = 2 * Frmmain.TimeStep / (beta * Frmmain.CellSizeX)
 
-                    CezhxCoefficient(CInt(i), CInt(j), CInt(k)) = -2 * Frmmain.TimeStep / (i1 * Frmmain.CellSizeY)
+                    CezhxCoefficient(CInt(i), CInt(j), CInt(k)) = -2 * Frmmain.TimeStep / (beta * Frmmain.CellSizeY)
 
                 Next j
             Next k

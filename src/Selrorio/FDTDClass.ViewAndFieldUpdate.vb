@@ -23,7 +23,7 @@ Partial Public Class FDTDClass
                 ' When emptyFlag is set, only the optional axis is drawn.
                 If emptyFlag = False Then
                     Dim yFDTD As Single
-                    Dim yoll As Single
+                    Dim hue As Single
                     Dim coll As Frmmain.Col
                     Dim x As Integer
                     Dim y As Integer
@@ -185,8 +185,8 @@ Partial Public Class FDTDClass
                     For y = 0 To 80
                         pRectangle.X = xOffset
                         pRectangle.Y = yOffset + pRectangle.Height * y
-                        yoll = y * 2
-                        coll = Frmmain.partsFrm.GetColour(yoll, 0.5, 0.5)
+                        hue = y * 2
+                        coll = Frmmain.partsFrm.GetColour(hue, 0.5, 0.5)
                         MeshBrush.Color = Color.FromArgb(CInt(coll.R), CInt(coll.G), CInt(coll.B))
                         e.Graphics.FillRectangle(MeshBrush, pRectangle)
                     Next
