@@ -205,7 +205,7 @@ Namespace PartLayout
             '              axis and the constant reactance arcs, then labels them.
 
             Dim smallX As Single, y As Single
-            Dim Yellow As New Pen(Brushes.Black, 2)
+            Dim labelPen As New Pen(Brushes.Black, 2)
 
             ' The labels are collected while the grid is drawn. The label loops below depend on
             ' the order of the Add calls.
@@ -429,7 +429,7 @@ Namespace PartLayout
                     ' decimal separator.
                     ArcNumber = CStr(arc1WindowValues(index))
                     ArcPointF = CType(arc1WindowValues(index + 1), PointF)
-                    e.Graphics.DrawString(ArcNumber, Frmmain.font1, Yellow.Brush, ArcPointF)
+                    e.Graphics.DrawString(ArcNumber, Frmmain.font1, labelPen.Brush, ArcPointF)
                 Next 'for the arcnumber printing on the smith chart
 
                 'this prints the reactance labels above and below the real axis
@@ -441,18 +441,18 @@ Namespace PartLayout
                     yPtFLocation = CType(arc1WindowValues(index + 1), PointF)
                     ' The first label sits 12 px above the crossing.
                     yPtFLocation.Y = yPtFLocation.Y - 12
-                    e.Graphics.DrawString(imagString, Frmmain.font1, Yellow.Brush, yPtFLocation)
+                    e.Graphics.DrawString(imagString, Frmmain.font1, labelPen.Brush, yPtFLocation)
                     ' 2·yCenter - (Y - 12) - 12 equals 2·yCenter - Y, so the second label lands on
                     ' the exact mirror point of the crossing. Example: Y = 400 and yCenter = 200
                     ' draw the first label at 388 and this one at 0.
                     yPtFLocation.Y = 2 * yCenter - yPtFLocation.Y - 12
-                    e.Graphics.DrawString(textNumber, Frmmain.font1, Yellow.Brush, yPtFLocation)
+                    e.Graphics.DrawString(textNumber, Frmmain.font1, labelPen.Brush, yPtFLocation)
                 Next
 
             Catch ex As Exception
                 ShowErrorMessage(ResourceStrings.GetString(56023), ex)
             Finally
-                Yellow.Dispose()
+                labelPen.Dispose()
             End Try
         End Sub
 
@@ -471,7 +471,7 @@ Namespace PartLayout
 
             Dim smallX As Single, y As Single
 
-            Dim Yellow As New Pen(Brushes.Black, 2)
+            Dim labelPen As New Pen(Brushes.Black, 2)
 
             Dim arc1WindowValues As New System.Collections.ArrayList
 
@@ -683,7 +683,7 @@ Namespace PartLayout
                     For index As Integer = 0 To 10 Step 2
                         textNumber = CStr(arc1WindowValues(index))
                         yPtFLocation = CType(arc1WindowValues(index + 1), PointF)
-                        e.Graphics.DrawString(textNumber, Frmmain.font1, Yellow.Brush, yPtFLocation)
+                        e.Graphics.DrawString(textNumber, Frmmain.font1, labelPen.Brush, yPtFLocation)
                     Next 'for the arcnumber printing on the smith chart
 
                     'this prints the susceptance labels above and below the real axis
@@ -694,16 +694,16 @@ Namespace PartLayout
                         yPtFLocation.Y = yPtFLocation.Y - 12
                         ' This is the opposite of the impedance chart: the plain number goes above
                         ' the crossing and the prefixed text goes to the mirror point.
-                        e.Graphics.DrawString(textNumber, Frmmain.font1, Yellow.Brush, yPtFLocation)
+                        e.Graphics.DrawString(textNumber, Frmmain.font1, labelPen.Brush, yPtFLocation)
                         yPtFLocation.Y = 2 * yCenter - yPtFLocation.Y - 12
-                        e.Graphics.DrawString(imagString, Frmmain.font1, Yellow.Brush, yPtFLocation)
+                        e.Graphics.DrawString(imagString, Frmmain.font1, labelPen.Brush, yPtFLocation)
                     Next
                 End If
 
             Catch ex As Exception
                 ShowErrorMessage(ResourceStrings.GetString(56032), ex)
             Finally
-                Yellow.Dispose()
+                labelPen.Dispose()
             End Try
 
         End Sub

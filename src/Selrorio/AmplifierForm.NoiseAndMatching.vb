@@ -126,11 +126,11 @@ Partial Public Class AmplifierForm
     Private Sub ComputeSourceGamma(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CalaculateConjGammaSToolStripMenuItem.Click
         Dim s21Complex As ComplexNumber
         Dim s12Complex As ComplexNumber
-        Dim tempD As ComplexNumber
-        ' tempD is the constant 1 + j0 in the 1 − S22·ΓL term. It must be set before ComplexSub
+        Dim complexOne As ComplexNumber
+        ' complexOne is the constant 1 + j0 in the 1 − S22·ΓL term. It must be set before ComplexSub
         ' uses it.
-        tempD.re = 1
-        tempD.im = 0
+        complexOne.re = 1
+        complexOne.im = 0
         Dim gammaSComplex As ComplexNumber
         Dim gammaLComplex As ComplexNumber
         Dim gammaS1 As ComplexNumber
@@ -152,7 +152,7 @@ Partial Public Class AmplifierForm
         gammaS1 = ComplexMult(s12Complex, s21Complex)
         gammaS1 = ComplexMult(gammaS1, gammaLComplex)
         tempDelta = ComplexMult(s22Complex, gammaLComplex)
-        tempDelta = ComplexSub(tempD, tempDelta)
+        tempDelta = ComplexSub(complexOne, tempDelta)
         gammaS1 = ComplexDiv(gammaS1, tempDelta)
         gammaSComplex = ComplexAdd(s11Complex, gammaS1)
         ' Negating the imaginary part gives the conjugate, which is the matched source. For
@@ -180,13 +180,13 @@ Partial Public Class AmplifierForm
         Dim s11Complex As ComplexNumber
         Dim s21Complex As ComplexNumber
         Dim s12Complex As ComplexNumber
-        Dim tempD As ComplexNumber
-        tempD.re = 1
-        tempD.im = 0
+        Dim complexOne As ComplexNumber
+        complexOne.re = 1
+        complexOne.im = 0
         Dim gammaSComplex As ComplexNumber
         Dim gammaLComplex As ComplexNumber
         Dim tempDelta As ComplexNumber
-        Dim temp1001 As ComplexNumber
+        Dim denominator As ComplexNumber
         Dim zOutComplex As ComplexNumber
         Dim string1 = S11TextBox.Text
         s11Complex = GetComplexNumberFromStringRe_Im(string1)
@@ -204,9 +204,9 @@ Partial Public Class AmplifierForm
         ' taken from GammaSTextBox.
         tempDelta = ComplexMult(s12Complex, s21Complex)
         tempDelta = ComplexMult(tempDelta, gammaSComplex)
-        temp1001 = ComplexMult(s11Complex, gammaSComplex)
-        temp1001 = ComplexSub(tempD, temp1001)
-        tempDelta = ComplexDiv(tempDelta, temp1001)
+        denominator = ComplexMult(s11Complex, gammaSComplex)
+        denominator = ComplexSub(complexOne, denominator)
+        tempDelta = ComplexDiv(tempDelta, denominator)
         gammaLComplex = ComplexAdd(s22Complex, tempDelta)
         ' Conjugating Γout gives the load that matches the output.
         gammaLComplex.im = -gammaLComplex.im

@@ -57,9 +57,9 @@ Partial Public Class AmplifierForm
                 Dim gsrange As String
                 Dim gs As Single
                 Dim n As Single
-                Dim guzn As Single
-                Dim caz As Single
-                Dim raz As Single
+                Dim arcRadius As Single
+                Dim circleRadius As Single
+                Dim arcOffset As Single
                 Dim GammaS As ComplexNumber
                 Dim GammaL As ComplexNumber
                 Dim numerator As ComplexNumber
@@ -102,14 +102,14 @@ Partial Public Class AmplifierForm
                     GammaS.im = Frmmain.Cs.im
                     GammaL.re = Frmmain.Cf.re
                     GammaL.im = Frmmain.Cf.im
-                    caz = ChartUtilities.ComputeCircleRadius(GammaL.re, GammaL.im, GammaS.re, GammaS.im)
-                    raz = ChartUtilities.ComputeArcOffset(GammaL.re, GammaL.im, GammaS.re, GammaS.im, Frmmain.Rf, Frmmain.Rs)
-                    guzn = ChartUtilities.ComputeArcRadius(GammaL.re, GammaL.im, GammaS.re, GammaS.im, Frmmain.Rf, Frmmain.Rs)
+                    circleRadius = ChartUtilities.ComputeCircleRadius(GammaL.re, GammaL.im, GammaS.re, GammaS.im)
+                    arcOffset = ChartUtilities.ComputeArcOffset(GammaL.re, GammaL.im, GammaS.re, GammaS.im, Frmmain.Rf, Frmmain.Rs)
+                    arcRadius = ChartUtilities.ComputeArcRadius(GammaL.re, GammaL.im, GammaS.re, GammaS.im, Frmmain.Rf, Frmmain.Rs)
                     ' The plus and minus roots from the same coefficients give the imaginary parts
                     ' of the two points. numerator and denominator are reused here as those two
                     ' points, not as a fraction.
-                    numerator.im = ChartUtilities.SolveQuadraticPlus(caz, raz, guzn)
-                    denominator.im = ChartUtilities.SolveQuadraticMinus(caz, raz, guzn)
+                    numerator.im = ChartUtilities.SolveQuadraticPlus(circleRadius, arcOffset, arcRadius)
+                    denominator.im = ChartUtilities.SolveQuadraticMinus(circleRadius, arcOffset, arcRadius)
                     ' The real part is the positive square root on the circle of radius Rf centred
                     ' on Cf, so only the right-hand point of that circle is used. If (im -
                     ' Cf.im)^2 exceeds Rf^2, Math.Sqrt returns NaN and that NaN is shown in the

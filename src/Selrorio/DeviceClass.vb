@@ -485,7 +485,7 @@ Namespace Selrorio
     ''' does nothing.
     ''' </summary>
     Public Sub CalculateYParameters()
-        Dim one, oneNeg, twoNeg, four As ComplexNumbersModule.ComplexNumber
+        Dim one, minusTwo, twoNeg, inverseZ0 As ComplexNumbersModule.ComplexNumber
         Dim temp1, temp2, temp3 As ComplexNumbersModule.ComplexNumber
 
         Select Case noOfPorts
@@ -499,12 +499,12 @@ Namespace Selrorio
 
                 one.re = 1
                 one.im = 0
-                ' oneNeg holds -2 for the Y12 and Y21 numerators. four holds 1/Z0, which turns the
+                ' minusTwo holds -2 for the Y12 and Y21 numerators. inverseZ0 holds 1/Z0, which turns the
                 ' normalised results into siemens.
-                oneNeg.re = -2
-                oneNeg.im = 0
-                four.re = 1 / Frmmain.CharacteristicImpedance
-                four.im = 0
+                minusTwo.re = -2
+                minusTwo.im = 0
+                inverseZ0.re = 1 / Frmmain.CharacteristicImpedance
+                inverseZ0.im = 0
 
                 'Y11 = [(1 - S11)(1 + S22) + S21*S12] / [(1 + S11)(1 + S22) - S21*S12]
                 'Y12 = -2S12 / [(1 + S11)(1 + S22) - S21*S12]
@@ -525,10 +525,10 @@ Namespace Selrorio
 
                 YParameters(1, 1) = ComplexNumbersModule.ComplexDiv(temp3, temp2)
 
-                temp3 = ComplexNumbersModule.ComplexMult(oneNeg, scattering(1, 2))
+                temp3 = ComplexNumbersModule.ComplexMult(minusTwo, scattering(1, 2))
                 YParameters(1, 2) = ComplexNumbersModule.ComplexDiv(temp3, temp2)
 
-                temp3 = ComplexNumbersModule.ComplexMult(oneNeg, scattering(2, 1))
+                temp3 = ComplexNumbersModule.ComplexMult(minusTwo, scattering(2, 1))
                 YParameters(2, 1) = ComplexNumbersModule.ComplexDiv(temp3, temp2)
 
                 temp3 = ComplexNumbersModule.ComplexAdd(one, scattering(1, 1))
@@ -541,10 +541,10 @@ Namespace Selrorio
 
                 ' Example: S all zero and Z0 = 50 give Y11 = Y22 = 1 x 0.02 = 0.02 S, a 50 ohm
                 ' load at each port, and Y12 = Y21 = 0.
-                YParameters(1, 1) = ComplexNumbersModule.ComplexMult(YParameters(1, 1), four)
-                YParameters(1, 2) = ComplexNumbersModule.ComplexMult(YParameters(1, 2), four)
-                YParameters(2, 1) = ComplexNumbersModule.ComplexMult(YParameters(2, 1), four)
-                YParameters(2, 2) = ComplexNumbersModule.ComplexMult(YParameters(2, 2), four)
+                YParameters(1, 1) = ComplexNumbersModule.ComplexMult(YParameters(1, 1), inverseZ0)
+                YParameters(1, 2) = ComplexNumbersModule.ComplexMult(YParameters(1, 2), inverseZ0)
+                YParameters(2, 1) = ComplexNumbersModule.ComplexMult(YParameters(2, 1), inverseZ0)
+                YParameters(2, 2) = ComplexNumbersModule.ComplexMult(YParameters(2, 2), inverseZ0)
 
 
             Case NumberOfPorts.ThreePort, NumberOfPorts.FourPort
@@ -719,14 +719,14 @@ Namespace Selrorio
                 Dim Zpnorm(noOfPorts2, noOfPorts2) As ComplexNumbersModule.ComplexNumber
                 Dim temp11(noOfPorts2, noOfPorts2) As ComplexNumbersModule.ComplexNumber
                 Dim temp33(noOfPorts2, noOfPorts2) As ComplexNumbersModule.ComplexNumber
-                Dim temp44(noOfPorts2, noOfPorts2) As ComplexNumbersModule.ComplexNumber
+                Dim sMatrix(noOfPorts2, noOfPorts2) As ComplexNumbersModule.ComplexNumber
 
                 ' Only the first ports x ports block of _Scattering is copied. Any larger area
                 ' left by Redimension is ignored.
                 For z = 0 To noOfPorts2
                     For y = 0 To noOfPorts2
 
-                        temp44(y, z) = _Scattering(y, z)
+                        sMatrix(y, z) = _Scattering(y, z)
 
                     Next
                 Next
@@ -737,10 +737,10 @@ Namespace Selrorio
 
                 'Z = Fzo^-1 * (ones - scattering)^-1 * (scattering*Zpnorm + Zpnorm) * Fzo
                 temp33 = ComplexMatrixModule.InvertMatrix(Fzo)
-                temp11 = ComplexMatrixModule.MatrixSubtract(ones, temp44)
+                temp11 = ComplexMatrixModule.MatrixSubtract(ones, sMatrix)
                 temp11 = ComplexMatrixModule.InvertMatrix(temp11)
                 temp11 = ComplexMatrixModule.MatrixMultiply(temp33, temp11)
-                temp33 = ComplexMatrixModule.MatrixMultiply(temp44, Zpnorm)
+                temp33 = ComplexMatrixModule.MatrixMultiply(sMatrix, Zpnorm)
                 temp33 = ComplexMatrixModule.MatrixAdd(temp33, Zpnorm)
                 temp11 = ComplexMatrixModule.MatrixMultiply(temp11, temp33)
                 temp11 = ComplexMatrixModule.MatrixMultiply(temp11, Fzo)
@@ -751,12 +751,12 @@ Namespace Selrorio
 
             Case NumberOfPorts.TwoPort
 
-                Dim S21S12, one2, twoNeg2, temp3 As ComplexNumbersModule.ComplexNumber
+                Dim S21S12, one2, two, temp3 As ComplexNumbersModule.ComplexNumber
                 one2.re = 1
                 one2.im = 0
-                ' twoNeg2 holds +2, the numerator factor for Z12 and Z21.
-                twoNeg2.re = 2
-                twoNeg2.im = 0
+                ' two holds +2, the numerator factor for Z12 and Z21.
+                two.re = 2
+                two.im = 0
 
                 temp3.re = Frmmain.CharacteristicImpedance
                 temp3.im = 0
@@ -779,10 +779,10 @@ Namespace Selrorio
                 ' the scaling by Z0 comes at the end.
                 _ZParameters(0, 0) = ComplexNumbersModule.ComplexDiv(temp2, temp1)
 
-                temp2 = ComplexNumbersModule.ComplexMult(twoNeg2, _Scattering(0, 1))
+                temp2 = ComplexNumbersModule.ComplexMult(two, _Scattering(0, 1))
                 _ZParameters(0, 1) = ComplexNumbersModule.ComplexDiv(temp2, temp1)
 
-                temp2 = ComplexNumbersModule.ComplexMult(twoNeg2, _Scattering(1, 0))
+                temp2 = ComplexNumbersModule.ComplexMult(two, _Scattering(1, 0))
                 _ZParameters(1, 0) = ComplexNumbersModule.ComplexDiv(temp2, temp1)
 
                 temp2 = ComplexNumbersModule.ComplexSub(one2, _Scattering(0, 0))

@@ -280,7 +280,7 @@ Public Class RadialStubClass
             Dim ypos As Single
 
             _err = False
-            Dim S_above_Of_UXO As Single
+            Dim log10Ro As Single
 
             ' Only an exact zero is caught here. Input rejected at this point or the next check
             ' leaves the outline arrays untouched.
@@ -301,14 +301,14 @@ Public Class RadialStubClass
                 ' InnerRadius, hence InnerRadius/1000 going in and ×1000 coming out. A zero
                 ' Distance or InnerRadius makes Log10 return negative infinity, so _Ro comes out 0
                 ' without an exception.
-                S_above_Of_UXO = (-0.8232 * Math.Log10(Math.Sqrt(RelativePermittivity) * frequency) + 0.0572 * Math.Log10(Distance) + 0.1169 * Math.Log10(InnerRadius / 1000) - 0.8082)
-                _Ro = ((10 ^ S_above_Of_UXO) * 1000)
+                log10Ro = (-0.8232 * Math.Log10(Math.Sqrt(RelativePermittivity) * frequency) + 0.0572 * Math.Log10(Distance) + 0.1169 * Math.Log10(InnerRadius / 1000) - 0.8082)
+                _Ro = ((10 ^ log10Ro) * 1000)
                 ' 2π·θ/360 is θ in radians. Example: θ = 60 and InnerRadius = 2 give 2·2·sin
                 ' 60°/1000 ≈ 0.00346. For θ = 90 the sine is 1, giving 2·InnerRadius/1000.
                 _width = ((2 * _Ri * Math.Sin(2 * Math.PI * _Theta / 360)) / 1000)
             ElseIf theta = 90 Then
-                S_above_Of_UXO = (-0.851 * Math.Log10(Math.Sqrt(RelativePermittivity) * frequency) + 0.0614 * Math.Log10(Distance) + 0.0877 * Math.Log10(InnerRadius / 1000) - 0.8695)
-                _Ro = (((10 ^ S_above_Of_UXO) * 1000))
+                log10Ro = (-0.851 * Math.Log10(Math.Sqrt(RelativePermittivity) * frequency) + 0.0614 * Math.Log10(Distance) + 0.0877 * Math.Log10(InnerRadius / 1000) - 0.8695)
+                _Ro = (((10 ^ log10Ro) * 1000))
                 _width = ((2 * _Ri * Math.Sin(2 * Math.PI * _Theta / 360)) / 1000)
             Else
                 _Ro = 0
