@@ -149,28 +149,23 @@ Partial Public Class Frmmain
     End Sub
 
     Private Sub ZoomInClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ZoomPlusToolStripButton.Click
-        Dim Ratio As Point
-        Dim Pot As Point
+        Dim scrollMaximum As Point
         Dim ScrollVal As PointF
 
         Try
 
-            ' calculate ratio before the zoom operation is performed
-            Ratio.X = Math.Abs(Panel1.AutoScrollPosition.X) * 1.5
-            Ratio.Y = Math.Abs(Panel1.AutoScrollPosition.Y) * 1.5
-
             ' calculate percent of the scroll bars
-            Pot.Y = Panel1.VerticalScroll.Maximum
-            Pot.X = Panel1.HorizontalScroll.Maximum
+            scrollMaximum.Y = Panel1.VerticalScroll.Maximum
+            scrollMaximum.X = Panel1.HorizontalScroll.Maximum
 
             ' The scroll position is kept as a fraction of the maximum, read before the zoom
             ' changes that maximum. Position 300 of 1000 is 0.3, so if the maximum becomes 1500
             ' the view is put back at 450. AutoScrollPosition reads negative, hence Abs, but it is
             ' set with positive values.
-            ScrollVal.X = Math.Abs(Panel1.AutoScrollPosition.X) / Pot.X
+            ScrollVal.X = Math.Abs(Panel1.AutoScrollPosition.X) / scrollMaximum.X
             ' If a maximum is 0 the division gives NaN, and the CInt below throws into the error
             ' message.
-            ScrollVal.Y = Math.Abs(Panel1.AutoScrollPosition.Y) / Pot.Y
+            ScrollVal.Y = Math.Abs(Panel1.AutoScrollPosition.Y) / scrollMaximum.Y
 
             ' Zoom and board size scale together by 1.5, and zoom out divides by the same factor,
             ' so one step in and one out return close to the start.
@@ -193,22 +188,17 @@ Partial Public Class Frmmain
     End Sub
 
     Private Sub ZoomOutClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ZoomMinusToolStripButton.Click
-        Dim Ratio As Point
-        Dim Pot As Point
+        Dim scrollMaximum As Point
         Dim ScrollVal As PointF
 
         Try
 
-            ' calculate ratio before the zoom operation is performed
-            Ratio.X = Math.Abs(Panel1.AutoScrollPosition.X) / 1.5
-            Ratio.Y = Math.Abs(Panel1.AutoScrollPosition.Y) / 1.5
-
             ' calculate percent of the scroll bars
-            Pot.Y = Panel1.VerticalScroll.Maximum
-            Pot.X = Panel1.HorizontalScroll.Maximum
+            scrollMaximum.Y = Panel1.VerticalScroll.Maximum
+            scrollMaximum.X = Panel1.HorizontalScroll.Maximum
 
-            ScrollVal.X = Math.Abs(Panel1.AutoScrollPosition.X) / Pot.X
-            ScrollVal.Y = Math.Abs(Panel1.AutoScrollPosition.Y) / Pot.Y
+            ScrollVal.X = Math.Abs(Panel1.AutoScrollPosition.X) / scrollMaximum.X
+            ScrollVal.Y = Math.Abs(Panel1.AutoScrollPosition.Y) / scrollMaximum.Y
 
             LayoutBoxMain.zoom /= 1.5
             LayoutBoxMain.CBHeight /= 1.5
