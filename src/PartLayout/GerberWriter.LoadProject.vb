@@ -19,14 +19,11 @@ Partial Module GerberWriter
     Public Function LoadProjectFile(ByRef reader As BinaryReader, ByRef componentsTop As ArrayList, ByRef componentsBottom As ArrayList, ByRef sParameterData As SParameterDataClass, fileHeader As Object) As Boolean
         Try
             Dim part As New partObjectClass
-            Dim aaa As Integer
             Dim xstring As String
             Dim number As Integer
             Dim ii As Integer
             Dim readFailed As Boolean
             Dim oldData As Frmmain.ListItemData
-            Dim pen_blue As New System.Drawing.Pen(Brushes.Aqua)
-            pen_blue.Dispose()
             readFailed = False
             ' Any other header skips every read below. The method still synthesizes and redraws
             ' with the existing globals, and returns True.
@@ -202,7 +199,7 @@ Partial Module GerberWriter
                 number = reader.ReadInt32
                 For ii = 1 To number
                     part = ReadPartObject(reader)
-                    aaa = Frmmain.boardComponentsTop.Add(part)
+                    Frmmain.boardComponentsTop.Add(part)
                 Next
 
                 fileHeader = reader.ReadString
@@ -213,7 +210,7 @@ Partial Module GerberWriter
                 number = reader.ReadInt32
                 For ii = 1 To number
                     part = ReadPartObject(reader)
-                    aaa = componentsBottom.Add(part)
+                    componentsBottom.Add(part)
                 Next
 
                 xstring = reader.ReadString
@@ -231,7 +228,7 @@ Partial Module GerberWriter
                     ' disposed.
                     If Not IsNothing(My.Forms.MainForm.partsFrm) Then
                         If Not My.Forms.MainForm.partsFrm.IsDisposed Then
-                            aaa = My.Forms.MainForm.partsFrm.partsListBox.Items.Add(xstring)
+                            My.Forms.MainForm.partsFrm.partsListBox.Items.Add(xstring)
                         End If
                     End If
                 Next
@@ -282,13 +279,13 @@ Partial Module GerberWriter
                 Frmmain.unUsedNodeNo.Clear()
                 number = reader.ReadInt32
                 For ii = 0 To number - 1
-                    aaa = Frmmain.unUsedNodeNo.Add(reader.ReadInt32)
+                    Frmmain.unUsedNodeNo.Add(reader.ReadInt32)
                 Next
 
                 Frmmain.unusedNumber.Clear()
                 number = reader.ReadInt32
                 For ii = 0 To number - 1
-                    aaa = Frmmain.unusedNumber.Add(reader.ReadInt32)
+                    Frmmain.unusedNumber.Add(reader.ReadInt32)
                 Next
 
                 My.Forms.MainForm.portNodeCounter = reader.ReadInt32
@@ -324,7 +321,7 @@ Partial Module GerberWriter
                 Frmmain.portArrayList.Clear()
                 number = reader.ReadInt32
                 For ii = 0 To number - 1
-                    aaa = Frmmain.portArrayList.Add(reader.ReadInt32)
+                    Frmmain.portArrayList.Add(reader.ReadInt32)
                 Next
 
                 fileHeader = reader.ReadString
@@ -367,7 +364,7 @@ Partial Module GerberWriter
                     oldData.listViewPosition = reader.ReadInt32
                     oldData.listViewDisplayedPort = reader.ReadInt32
                     oldData.brush = ReadSolidBrush(reader)
-                    aaa = Frmmain.textArray.Add(oldData)
+                    Frmmain.textArray.Add(oldData)
                 Next
 
                 xstring = reader.ReadString
@@ -396,7 +393,7 @@ Partial Module GerberWriter
                     Dim tmp As New Frmmain.PortNumbers1
                     tmp.FirstPortNumber = reader.ReadInt32
                     tmp.SecondPortNumber = reader.ReadInt32
-                    aaa = Frmmain.portNumbersArrayList.Add(tmp)
+                    Frmmain.portNumbersArrayList.Add(tmp)
                 Next
 
                 Frmmain.loadedFlag = True

@@ -189,7 +189,7 @@ Partial Module GerberWriter
 
                 'do not load the layout if changes were made - user must close and reopen the design
                 If tempResult = False Then
-                    Dim prottt = reader.ReadString()
+                    reader.ReadString()
                     Dim wireCount = reader.ReadInt32()
                     ' The open design's current object is marked as clipboard-sourced before the
                     ' pasted parts are added to it.
@@ -239,7 +239,7 @@ Partial Module GerberWriter
 
                             'add the actual partObject
                             currentpartObject.part.partTypeNumber = Frmmain.pNumber
-                            Dim var = Frmmain.parts.Add(currentpartObject)
+                            Frmmain.parts.Add(currentpartObject)
                             ' partNumber keeps the new numbers in junction order, which the name
                             ' loop below relies on.
                             partNumber.Add(Frmmain.pNumber)

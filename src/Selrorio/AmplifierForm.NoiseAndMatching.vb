@@ -115,7 +115,7 @@ Partial Public Class AmplifierForm
             ' The same text is added to both list boxes, so the main window and the parts window
             ' list the new entry identically.
             Dim item1 As Integer = Frmmain.partsListBox.Items.Add(lvi)
-            Dim ita As Integer = Frmmain.partsFrm.partsListBox.Items.Add(lvi)
+            Frmmain.partsFrm.partsListBox.Items.Add(lvi)
 
         Catch ex As Exception
             ChartUtilities.ShowErrorMessage(My.Resources.strRCLComponent, ex)

@@ -231,7 +231,7 @@ Partial Public Class FDTDClass
         ip1.vjStart = y1
         ip1.vjEnd = y2
         ip1.layer = layer
-        Dim aloc As Integer = inductorArrayList.Add(ip1)
+        inductorArrayList.Add(ip1)
 
     End Sub
     Public Sub UpdateInductorSources()

@@ -104,7 +104,7 @@ Partial Public Class FootPrintForm
                 ' For an added footprint, the node whose text equals the pad array name is
                 ' selected and its name is shown.
                 If addedFlag Then
-                    Dim sure As Boolean = SearchTreeView(TreeView1.Nodes(0))
+                    SearchTreeView(TreeView1.Nodes(0))
                 End If
             ElseIf Not _isCursorVisible Then
                 Dim dr As DialogResult = MessageBox.Show(ResourceStrings.GetString(30297))

@@ -86,7 +86,7 @@ Partial Public Class FootPrintForm
                 pad.portName = _clipBoardPad.portName
                 partObj.multipleDevice.padArray.origin.X = Frmmain.origin.X
                 partObj.multipleDevice.padArray.origin.Y = Frmmain.origin.Y
-                partObj.multipleDevice.padArray.padArrayList.Item(_previousY) = CType(pad, PadClass)
+                partObj.multipleDevice.padArray.padArrayList.Item(_previousY) = pad
             Else
                 gotoSub = False '6.left mouse button clicked but not on a onnection point
                 If e.Button = Windows.Forms.MouseButtons.Left And _cursorMode = Frmmain.cursorEnum.[On] Then
@@ -216,7 +216,7 @@ Partial Public Class FootPrintForm
 
                             padInstance.selectedPadFlag = True
                             _drawPending = True
-                            partObj.multipleDevice.padArray.padArrayList.Item(ij) = CType(padInstance, PadClass)
+                            partObj.multipleDevice.padArray.padArrayList.Item(ij) = padInstance
                             ' The drag branch uses this remembered index to find the pad again.
                             _previousY = ij
                             _clipBoardPad = CType(padInstance.Clone, PadClass)

@@ -205,7 +205,7 @@ Partial Public Class Frmmain
                 Next
                 ' Suppressing the key stops Enter from reaching the text box as a keystroke.
                 e.SuppressKeyPress = True
-                Dim j As Boolean = partsListBox.Focus
+                partsListBox.Focus()
             End If
         Catch ex As Exception
             ChartUtilities.ShowErrorMessage(globalStrings.a381, ex)

@@ -562,14 +562,14 @@ Partial Public Class PlotWindow
                                         ' Check if it is a subcircuit
                                         If referencePart.multipleDevice.partArray.Count <> 0 Then
                                             ' Set the subcircuit array back to the main circuit array
-                                            referencePart.multipleDevice.partArray.Item(subcircuitIndex) = CType(currentPart, partObjectClass)
+                                            referencePart.multipleDevice.partArray.Item(subcircuitIndex) = currentPart
 
                                         End If
                                     ElseIf referencePart.part.partType = Frmmain.Subcircuitt Then
                                         ' Check if it is a subcircuit
                                         If referencePart.multipleDevice.partArray.Count <> 0 Then
                                             ' Set the subcircuit array back to the main circuit array
-                                            referencePart.multipleDevice.partArray.Item(Frmmain.PasteCounter) = CType(currentPart, partObjectClass)
+                                            referencePart.multipleDevice.partArray.Item(Frmmain.PasteCounter) = currentPart
                                         End If
                                     End If
                                 Next
@@ -672,7 +672,7 @@ Partial Public Class PlotWindow
                 p.part.nodeColour2 = Frmmain.connectingCrossesInactive
                 p.part.nodeColour3 = Frmmain.connectingCrossesInactive
                 p.part.nodeColour4 = Frmmain.connectingCrossesInactive
-                gridSubCircuit.multipleDevice.partArray.Item(subcircuitPartNumber) = CType(p, partObjectClass)
+                gridSubCircuit.multipleDevice.partArray.Item(subcircuitPartNumber) = p
             Else
                 p.part.nodeColour1 = Frmmain.connectingCrossesInactive
                 p.part.nodeColour2 = Frmmain.connectingCrossesInactive
@@ -778,7 +778,7 @@ Partial Public Class PlotWindow
             Next
             ' If it is a subcircuit then write teh values back to the main array
             If part.part.partType = Frmmain.Subcircuitt Then
-                part.multipleDevice.partArray.Item(NumberOfSubCircuitsInt) = CType(packageSubcircuit, partObjectClass)
+                part.multipleDevice.partArray.Item(NumberOfSubCircuitsInt) = packageSubcircuit
             End If
         Next
 

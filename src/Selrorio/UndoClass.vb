@@ -47,22 +47,22 @@ Public Class UndoClass
         ' Copies the list box's display entries. UnFillUndoClass puts them back in this same
         ' order.
         For Each item In PartLayout.AppAccessors.Forms.MainForm.partsListBox.Items
-            Dim thing = partsListBox.Add(item)
+            partsListBox.Add(item)
 
         Next
 
         For Each item In Frmmain.portNumbersArrayList
-            Dim thing = portNumbersArraylist.Add(item)
+            portNumbersArraylist.Add(item)
         Next
 
         For Each item In Frmmain.portArrayList
-            Dim thing = portArrayList.Add(item)
+            portArrayList.Add(item)
         Next
         For Each item In PartLayout.AppAccessors.Forms.MainForm.collisionList
             collisionList.Add(item)
         Next
         For Each item In PartLayout.AppAccessors.Forms.MainForm.lumpedResistorArray
-            Dim thing = lumpedResistorArray.Add(item)
+            lumpedResistorArray.Add(item)
         Next
         For Each item In PartLayout.AppAccessors.Forms.MainForm.lumpedCapacitorArray
             lumpedCapacitorArray.Add(item)
@@ -71,7 +71,7 @@ Public Class UndoClass
             lumpedInductorArray.Add(item)
         Next
         For Each item In PartLayout.AppAccessors.Forms.MainForm.microStripLArray
-            Dim thing = microStripLArray.Add(item)
+            microStripLArray.Add(item)
         Next
         For Each item In PartLayout.AppAccessors.Forms.MainForm.microCoupArray
             microCoupArray.Add(item)
@@ -80,28 +80,28 @@ Public Class UndoClass
             boardComponents.Add(item)
         Next
         For Each item In PartLayout.AppAccessors.Forms.MainForm.newComponents
-            Dim thing = newComponents.Add(item)
+            newComponents.Add(item)
         Next
         For Each item In PartLayout.AppAccessors.Forms.MainForm.nodeAnalysisComponents
-            Dim thing = nodeAnalysisComponents.Add(item)
+            nodeAnalysisComponents.Add(item)
         Next
         For Each item In PartLayout.AppAccessors.Forms.MainForm.partsArray
-            Dim thing = partsArray.Add(item)
+            partsArray.Add(item)
         Next
         For Each item In PartLayout.AppAccessors.Forms.MainForm.plotBrush
-            Dim thing = plotBrush.Add(item)
+            plotBrush.Add(item)
         Next
         For Each item In Frmmain.textArray
-            Dim thing = textArray.Add(item)
+            textArray.Add(item)
         Next
         For Each item In Frmmain.deviceList
-            Dim thing = deviceList.Add(item)
+            deviceList.Add(item)
         Next
         For Each item In Frmmain.parts
-            Dim thing = parts.Add(item)
+            parts.Add(item)
         Next
         For Each item In Frmmain.portNodeData
-            Dim thing = portNodeData.Add(item)
+            portNodeData.Add(item)
         Next
         For Each item In Frmmain.unUsedNodeNo
             unUsedNodeNo.Add(item)
@@ -132,47 +132,47 @@ Public Class UndoClass
     ''' </summary>
     Sub UnFillUndoClass()
         For Each item In partsListBox
-            Dim thing = PartLayout.AppAccessors.Forms.MainForm.partsListBox.Items.Add(item)
+            PartLayout.AppAccessors.Forms.MainForm.partsListBox.Items.Add(item)
         Next
 
         For Each item In Me.portNumbersArraylist
-            Dim thing = Frmmain.portNumbersArrayList.Add(item)
+            Frmmain.portNumbersArrayList.Add(item)
         Next
         For Each item In Me.portArrayList
-            Dim thing = Frmmain.portArrayList.Add(item)
+            Frmmain.portArrayList.Add(item)
         Next
         For Each item In Me.collisionList
-            Dim thing = PartLayout.AppAccessors.Forms.MainForm.collisionList.Add(item)
+            PartLayout.AppAccessors.Forms.MainForm.collisionList.Add(item)
         Next
         For Each item In Me.lumpedResistorArray
-            Dim thing = PartLayout.AppAccessors.Forms.MainForm.lumpedResistorArray.Add(item)
+            PartLayout.AppAccessors.Forms.MainForm.lumpedResistorArray.Add(item)
         Next
         For Each item In Me.lumpedCapacitorArray
-            Dim thing = PartLayout.AppAccessors.Forms.MainForm.lumpedCapacitorArray.Add(item)
+            PartLayout.AppAccessors.Forms.MainForm.lumpedCapacitorArray.Add(item)
         Next
         For Each item In Me.lumpedInductorArray
-            Dim thing = PartLayout.AppAccessors.Forms.MainForm.lumpedInductorArray.Add(item)
+            PartLayout.AppAccessors.Forms.MainForm.lumpedInductorArray.Add(item)
         Next
         For Each item In Me.microStripLArray
-            Dim thing = PartLayout.AppAccessors.Forms.MainForm.microStripLArray.Add(item)
+            PartLayout.AppAccessors.Forms.MainForm.microStripLArray.Add(item)
         Next
         For Each item In Me.microCoupArray
-            Dim thing = PartLayout.AppAccessors.Forms.MainForm.microCoupArray.Add(item)
+            PartLayout.AppAccessors.Forms.MainForm.microCoupArray.Add(item)
         Next
         For Each item In boardComponents
-            Dim thing = Frmmain.boardComponentsTop.Add(item)
+            Frmmain.boardComponentsTop.Add(item)
         Next
         For Each item In Me.newComponents
             PartLayout.AppAccessors.Forms.MainForm.newComponents.Add(item)
         Next
         For Each item In Me.nodeAnalysisComponents
-            Dim thing = PartLayout.AppAccessors.Forms.MainForm.nodeAnalysisComponents.Add(item)
+            PartLayout.AppAccessors.Forms.MainForm.nodeAnalysisComponents.Add(item)
         Next
         For Each item In Me.partsArray
-            Dim thing = PartLayout.AppAccessors.Forms.MainForm.partsArray.Add(item)
+            PartLayout.AppAccessors.Forms.MainForm.partsArray.Add(item)
         Next
         For Each item In Me.plotBrush
-            Dim thing = PartLayout.AppAccessors.Forms.MainForm.plotBrush.Add(item)
+            PartLayout.AppAccessors.Forms.MainForm.plotBrush.Add(item)
         Next
         For Each item In Me.textArray
             Frmmain.textArray.Add(item)
@@ -181,7 +181,7 @@ Public Class UndoClass
             Frmmain.deviceList.Add(item)
         Next
         For Each item In Me.parts
-            Dim thing = Frmmain.parts.Add(item)
+            Frmmain.parts.Add(item)
         Next
         For Each item In Me.portNodeData
             Frmmain.portNodeData.Add(item)
@@ -190,7 +190,7 @@ Public Class UndoClass
             Frmmain.unUsedNodeNo.Add(item)
         Next
         For Each item In unusedNumber
-            Dim thing = Frmmain.unusedNumber.Add(item)
+            Frmmain.unusedNumber.Add(item)
         Next
 
         ' Resets the counters so numbering carries on from the snapshot. For example, if

@@ -85,7 +85,7 @@ Partial Public Class partsForm
         Dim item As String
         partsListBox.Items.Clear()
         For Each item In AppAccessors.Forms.MainForm.partsListBox.Items
-            Dim int As Integer = partsListBox.Items.Add(item)
+            partsListBox.Items.Add(item)
         Next
 
         LengthTextBox.Text = ResourceStrings.GetString(12046)
