@@ -51,7 +51,7 @@ Module MathFunctions
         Dim count As Integer = 0
         Dim comparison As Double = 0
         Dim lastComparison As Double = 0
-        XoverAa = Math.Pow((299792458 * newN) / (360 * atanh * startingValue), 2)
+        XoverAa = Math.Pow((Selrorio.Frmmain.SpeedOfLight * newN) / (360 * atanh * startingValue), 2)
         current = guess
 
         ' lastComparison is set equal to comparison just before each test, so the second condition

@@ -77,7 +77,7 @@ Partial Module PartPlacement
                 ' Length for a phase of theta degrees at designFrequency, with 299792458 as the
                 ' speed of light in m/s. For example, theta 90, frequency 1e9 and Ereff 4 give
                 ' 299792458*90/(360*1e9*2), about 0.0375.
-                Dim effectiveT As Single = (299792458 * tempPartObject.part.theta / (360 * tempPartObject.part.designFrequency * Math.Sqrt(tempPartObject.part.Ereff)))
+                Dim effectiveT As Single = (Frmmain.SpeedOfLight * tempPartObject.part.theta / (360 * tempPartObject.part.designFrequency * Math.Sqrt(tempPartObject.part.Ereff)))
                 
                 Dim index As Integer
                 Dim temp As Single

@@ -260,9 +260,9 @@ Partial Public Class FDTDClass
                         ErX(ix, iy, iz) = VacuumPermittivity
                         ErY(ix, iy, iz) = VacuumPermittivity
                         ErZ(ix, iy, iz) = VacuumPermittivity
-                        FluxX(ix, iy, iz) = 1.256637E-06F
-                        FluxY(ix, iy, iz) = 1.256637E-06F
-                        FluxZ(ix, iy, iz) = 1.256637E-06F
+                        FluxX(ix, iy, iz) = Frmmain.u0
+                        FluxY(ix, iy, iz) = Frmmain.u0
+                        FluxZ(ix, iy, iz) = Frmmain.u0
                     Next
                 Next
             Next

@@ -97,7 +97,7 @@ Partial Public Class FDTDClass
 
                 'Define the maximum wavelength for the simulation
                 'Nyquist critieria
-                x = 299792458.0F / (maxFrequency * z) * z / (2 * 299792458.0F)  'lambda over 2
+                x = Frmmain.SpeedOfLight / (maxFrequency * z) * z / (2 * Frmmain.SpeedOfLight)  'lambda over 2
 
                 ' The pulse peak is delayed 4.5 widths so the source starts almost at zero. Gauss
                 ' at simTime = 0 is exp(-4.5^2) = exp(-20.25), about 1.6e-9, which avoids a step

@@ -111,7 +111,7 @@ Public Class PatchAntennaCalculator
                 ' Width in metres from c/(2f)·sqrt(2/(Er+1)). For 2.4 GHz and Er 4.4 that is
                 ' 0.06246 × 0.6086 ≈ 0.0380. A zero frequency gives Infinity here rather than an
                 ' exception, because Single division does not throw.
-                widthA = (299792458.0F / (2 * frequency)) * System.Math.Sqrt(2 / (Frmmain.Permittivity + 1)) 'Part "A" in the book
+                widthA = (Frmmain.SpeedOfLight / (2 * frequency)) * System.Math.Sqrt(2 / (Frmmain.Permittivity + 1)) 'Part "A" in the book
 
                 Dim u As Single = widthA / h_m
 
@@ -121,7 +121,7 @@ Public Class PatchAntennaCalculator
                 ' radiating edge.
                 dL = h_m * 0.412 * (Ereff + 0.3) * (u + 0.264) / (Ereff - 0.258) / (u + 0.8)
 
-                length = 299792458.0F / (2 * frequency * System.Math.Sqrt(Ereff)) - 2 * dL
+                length = Frmmain.SpeedOfLight / (2 * frequency * System.Math.Sqrt(Ereff)) - 2 * dL
 
                 '' The length, width, dL, unit conversion to mil
                 EreffTextBox.Text = Ereff.ToString("0.00")
@@ -135,7 +135,7 @@ Public Class PatchAntennaCalculator
                 dL *= 1000
                 dLTextBox.Text = dL.ToString("0.00")
 
-                Dim lambda0 As Single = 299792458.0F / frequency
+                Dim lambda0 As Single = Frmmain.SpeedOfLight / frequency
                 Dim k0 As Single = 2 * Math.PI / lambda0
 
                 ' widthA / 1000 undoes the scaling applied above.
