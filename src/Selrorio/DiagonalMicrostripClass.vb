@@ -987,8 +987,8 @@ Public Class DiagonalMicrostripClass
         temp.pointA.Y = diagonalNode.Y
         temp.pointB.Y = diagonalNode.Y
 
-        temp.pointA.X = diagonalNode.X - ((width * 10000) / 2)
-        temp.pointB.X = diagonalNode.X + ((width * 10000) / 2)
+        temp.pointA.X = diagonalNode.X - ((width * Frmmain.partScale) / 2)
+        temp.pointB.X = diagonalNode.X + ((width * Frmmain.partScale) / 2)
 
         Return temp
 
@@ -1001,8 +1001,8 @@ Public Class DiagonalMicrostripClass
 
         Dim temp As dPoints
 
-        temp.pointA.Y = diagonalNode.Y - ((width * 10000) / 2)
-        temp.pointB.Y = diagonalNode.Y + ((width * 10000) / 2)
+        temp.pointA.Y = diagonalNode.Y - ((width * Frmmain.partScale) / 2)
+        temp.pointB.Y = diagonalNode.Y + ((width * Frmmain.partScale) / 2)
         temp.pointA.X = diagonalNode.X
         temp.pointB.X = diagonalNode.X
 
@@ -1142,7 +1142,7 @@ Public Class DiagonalMicrostripClass
             ' length here is this class's length property, so this sets _length, not a local.
             length = Math.Abs(currentPartObj.part.point1.X - currentPartObj.part.point4.X) / 10
             currentPartObj.part.length = length
-            currentPartObj.part.width = Math.Abs(currentPartObj.part.point1.Y - currentPartObj.part.point4.Y) / 10000
+            currentPartObj.part.width = Math.Abs(currentPartObj.part.point1.Y - currentPartObj.part.point4.Y) / Frmmain.partScale
             ans = ids(DIAGONAL_MICROSTRIPLINE)
 
         Else
@@ -1262,8 +1262,8 @@ Public Class DiagonalMicrostripClass
 
             ' A vertical line takes its width across X and its length along Y, and
             ' AdjustHorizontal swaps them. Dividing by 10000 converts from board units.
-            currentPartObj.part.width = Math.Abs(currentPartObj.part.point4.X - currentPartObj.part.point1.X) / 10000
-            currentPartObj.part.length = Math.Abs(currentPartObj.part.point1.Y - currentPartObj.part.point4.Y) / 10000
+            currentPartObj.part.width = Math.Abs(currentPartObj.part.point4.X - currentPartObj.part.point1.X) / Frmmain.partScale
+            currentPartObj.part.length = Math.Abs(currentPartObj.part.point1.Y - currentPartObj.part.point4.Y) / Frmmain.partScale
 
 
         End If
@@ -1285,8 +1285,8 @@ Public Class DiagonalMicrostripClass
 
         If creatFlag Then
 
-            currentPartObj.part.width = Math.Abs(currentPartObj.part.point1.Y - currentPartObj.part.point4.Y) / 10000
-            currentPartObj.part.length = Math.Abs(currentPartObj.part.point4.X - currentPartObj.part.point1.X) / 10000
+            currentPartObj.part.width = Math.Abs(currentPartObj.part.point1.Y - currentPartObj.part.point4.Y) / Frmmain.partScale
+            currentPartObj.part.length = Math.Abs(currentPartObj.part.point4.X - currentPartObj.part.point1.X) / Frmmain.partScale
 
 
         End If

@@ -546,20 +546,20 @@ Public Class Microstrip
         If currentpart.orientationVertical Then
             Select Case nodeNumber
                 Case 1
-                    currentpart.positionX = node.X - currentpart.length * 10000
-                    currentpart.positionY = node.Y + currentpart.width / 2 * 10000
+                    currentpart.positionX = node.X - currentpart.length * Frmmain.partScale
+                    currentpart.positionY = node.Y + currentpart.width / 2 * Frmmain.partScale
                 Case 2
                     currentpart.positionX = node.X
-                    currentpart.positionY = node.Y + currentpart.width / 2 * 10000
+                    currentpart.positionY = node.Y + currentpart.width / 2 * Frmmain.partScale
 
             End Select
         Else
             Select Case nodeNumber
                 Case 1
-                    currentpart.positionX = node.X - currentpart.width / 2 * 10000
-                    currentpart.positionY = node.Y + currentpart.length * 10000
+                    currentpart.positionX = node.X - currentpart.width / 2 * Frmmain.partScale
+                    currentpart.positionY = node.Y + currentpart.length * Frmmain.partScale
                 Case 2
-                    currentpart.positionX = node.X - currentpart.width / 2 * 10000
+                    currentpart.positionX = node.X - currentpart.width / 2 * Frmmain.partScale
                     currentpart.positionY = node.Y
 
             End Select

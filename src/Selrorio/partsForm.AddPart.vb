@@ -582,7 +582,7 @@ Partial Public Class partsForm
                         h1 = Math.Abs(partTempForm.part.point2.y - partTempForm.part.point4.y) / 10
                         w1 = Math.Abs(partTempForm.part.point1.x - partTempForm.part.point4.x) / 10
                         partTempForm.part.length = w1 / 1000.0F
-                        partTempForm.part.width = Math.Abs(partTempForm.part.point1.y - partTempForm.part.point4.y) / 10000
+                        partTempForm.part.width = Math.Abs(partTempForm.part.point1.y - partTempForm.part.point4.y) / Frmmain.partScale
                         DiagonalMicrostriplineOffset(partTempForm)
                     End If
                     partTempForm.part.diagonalOrTaperFlag = True
@@ -648,7 +648,7 @@ Partial Public Class partsForm
                     End Select
                     ' Length comes from w1 in text units, so Length 5 is stored as 0.005.
                     partTempForm.part.length = w1 / 1000.0F
-                    partTempForm.part.width = Math.Abs(partTempForm.part.point2.y - partTempForm.part.point4.y) / 10000
+                    partTempForm.part.width = Math.Abs(partTempForm.part.point2.y - partTempForm.part.point4.y) / Frmmain.partScale
                     ' A taper clears diagonalOrTaperFlag, while the diagonal line in case 11 sets
                     ' it.
                     partTempForm.part.diagonalOrTaperFlag = False
