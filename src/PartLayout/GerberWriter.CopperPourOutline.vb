@@ -124,11 +124,11 @@ Partial Module GerberWriter
                                 ' as 287. Only the first vertex ends with 57937; every later
                                 ' vertex, including the closing repeat of corner 0, ends with
                                 ' 57946.
-                                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(0).Y)) & ResourceStrings.GetString(57937))
-                                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(1).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(1).Y)) & ResourceStrings.GetString(57946))
-                                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(2).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(2).Y)) & ResourceStrings.GetString(57946))
-                                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(3).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(3).Y)) & ResourceStrings.GetString(57946))
-                                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(0).Y)) & ResourceStrings.GetString(57946))
+                                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(0).Y)) & ResourceStrings.GetString(57937))
+                                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(1).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(1).Y)) & ResourceStrings.GetString(57946))
+                                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(2).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(2).Y)) & ResourceStrings.GetString(57946))
+                                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(3).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(3).Y)) & ResourceStrings.GetString(57946))
+                                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(0).Y)) & ResourceStrings.GetString(57946))
                                 writer.WriteLine(ResourceStrings.GetString(58012))
                             End If
                         Else
@@ -136,11 +136,11 @@ Partial Module GerberWriter
                             ' bottomCopperPourFlag.
                             If Not CType(partObject.part.bottomCopperPourFlag, Boolean) Then
                                 writer.WriteLine(ResourceStrings.GetString(58003))
-                                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(0).Y)) & ResourceStrings.GetString(57937))
-                                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(1).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(1).Y)) & ResourceStrings.GetString(57946))
-                                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(2).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(2).Y)) & ResourceStrings.GetString(57946))
-                                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(3).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(3).Y)) & ResourceStrings.GetString(57946))
-                                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(0).Y)) & ResourceStrings.GetString(57946))
+                                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(0).Y)) & ResourceStrings.GetString(57937))
+                                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(1).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(1).Y)) & ResourceStrings.GetString(57946))
+                                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(2).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(2).Y)) & ResourceStrings.GetString(57946))
+                                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(3).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(3).Y)) & ResourceStrings.GetString(57946))
+                                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(0).Y)) & ResourceStrings.GetString(57946))
                                 writer.WriteLine(ResourceStrings.GetString(58012))
                             End If
                         End If
@@ -148,11 +148,11 @@ Partial Module GerberWriter
                         ' Lines, and lumped parts while pouring, always write the rectangle, with
                         ' no per-layer flag check.
                         writer.WriteLine(ResourceStrings.GetString(58003))
-                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(0).Y)) & ResourceStrings.GetString(57937))
-                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(1).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(1).Y)) & ResourceStrings.GetString(57946))
-                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(2).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(2).Y)) & ResourceStrings.GetString(57946))
-                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(3).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(3).Y)) & ResourceStrings.GetString(57946))
-                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(0).Y)) & ResourceStrings.GetString(57946))
+                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(0).Y)) & ResourceStrings.GetString(57937))
+                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(1).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(1).Y)) & ResourceStrings.GetString(57946))
+                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(2).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(2).Y)) & ResourceStrings.GetString(57946))
+                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(3).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(3).Y)) & ResourceStrings.GetString(57946))
+                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(0).Y)) & ResourceStrings.GetString(57946))
                         writer.WriteLine(ResourceStrings.GetString(58012))
                     End If
                 Else
@@ -208,20 +208,20 @@ Partial Module GerberWriter
                         ' Pad 1 outline: the first vertex uses the 57937 suffix, and the outline
                         ' closes back on its own corner 0.
                         writer.WriteLine(ResourceStrings.GetString(58003))
-                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + copperPourPointArray1(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourPointArray1(0).Y)) & ResourceStrings.GetString(57937))
-                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + copperPourPointArray1(1).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourPointArray1(1).Y)) & ResourceStrings.GetString(57946))
-                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + copperPourPointArray1(2).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourPointArray1(2).Y)) & ResourceStrings.GetString(57946))
-                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + copperPourPointArray1(3).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourPointArray1(3).Y)) & ResourceStrings.GetString(57946))
-                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + copperPourPointArray1(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourPointArray1(0).Y)) & ResourceStrings.GetString(57946))
+                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + copperPourPointArray1(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourPointArray1(0).Y)) & ResourceStrings.GetString(57937))
+                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + copperPourPointArray1(1).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourPointArray1(1).Y)) & ResourceStrings.GetString(57946))
+                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + copperPourPointArray1(2).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourPointArray1(2).Y)) & ResourceStrings.GetString(57946))
+                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + copperPourPointArray1(3).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourPointArray1(3).Y)) & ResourceStrings.GetString(57946))
+                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + copperPourPointArray1(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourPointArray1(0).Y)) & ResourceStrings.GetString(57946))
                         writer.WriteLine(ResourceStrings.GetString(58012))
 
                         ' Pad 2 is a separate closed outline with its own 58003/58012 pair.
                         writer.WriteLine(ResourceStrings.GetString(58003))
-                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + copperPourPointArray2(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourPointArray2(0).Y)) & ResourceStrings.GetString(57937))
-                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + copperPourPointArray2(1).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourPointArray2(1).Y)) & ResourceStrings.GetString(57946))
-                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + copperPourPointArray2(2).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourPointArray2(2).Y)) & ResourceStrings.GetString(57946))
-                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + copperPourPointArray2(3).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourPointArray2(3).Y)) & ResourceStrings.GetString(57946))
-                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + copperPourPointArray2(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourPointArray2(0).Y)) & ResourceStrings.GetString(57946))
+                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + copperPourPointArray2(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourPointArray2(0).Y)) & ResourceStrings.GetString(57937))
+                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + copperPourPointArray2(1).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourPointArray2(1).Y)) & ResourceStrings.GetString(57946))
+                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + copperPourPointArray2(2).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourPointArray2(2).Y)) & ResourceStrings.GetString(57946))
+                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + copperPourPointArray2(3).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourPointArray2(3).Y)) & ResourceStrings.GetString(57946))
+                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + copperPourPointArray2(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourPointArray2(0).Y)) & ResourceStrings.GetString(57946))
                         writer.WriteLine(ResourceStrings.GetString(58012))
                     End If
                 End If
@@ -283,11 +283,11 @@ Partial Module GerberWriter
                     End If
 
                     writer.WriteLine(ResourceStrings.GetString(58003))
-                    writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(0).Y)) & ResourceStrings.GetString(57937))
-                    writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(1).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(1).Y)) & ResourceStrings.GetString(57946))
-                    writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(2).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(2).Y)) & ResourceStrings.GetString(57946))
-                    writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(3).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(3).Y)) & ResourceStrings.GetString(57946))
-                    writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(0).Y)) & ResourceStrings.GetString(57946))
+                    writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(0).Y)) & ResourceStrings.GetString(57937))
+                    writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(1).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(1).Y)) & ResourceStrings.GetString(57946))
+                    writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(2).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(2).Y)) & ResourceStrings.GetString(57946))
+                    writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(3).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(3).Y)) & ResourceStrings.GetString(57946))
+                    writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(0).Y)) & ResourceStrings.GetString(57946))
                     writer.WriteLine(ResourceStrings.GetString(58012))
                 Else
                     ' Only circle and rectangle pads are handled. Pads of any other draw type
@@ -313,7 +313,7 @@ Partial Module GerberWriter
                                 End If
                                 ' The flash position is already origin-offset; only the 297 Y
                                 ' inversion is applied here.
-                                writer.WriteLine(ResourceStrings.GetString(57928) & FormatMicrons(copperPourRectangle.X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - copperPourRectangle.Y) & ResourceStrings.GetString(57967)) 'flash
+                                writer.WriteLine(ResourceStrings.GetString(57928) & FormatMicrons(copperPourRectangle.X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - copperPourRectangle.Y) & ResourceStrings.GetString(57967)) 'flash
 
                             Case Is = Selrorio.Frmmain.DrawTypeEnum.rectangle
                                 ' Both branches build the same rectangle. The pour branch widens
@@ -329,15 +329,15 @@ Partial Module GerberWriter
                                     ' Vertex order: (min X, min Y), (max X, min Y), (max X, max
                                     ' Y), (min X, max Y), then back to the start.
                                     writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + copperPourRectangle.X - Selrorio.Frmmain.copperPourGap) & ResourceStrings.GetString(15897) _
-                                    & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourRectangle.Y - Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57937)) 'start position
+                                    & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourRectangle.Y - Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57937)) 'start position
                                     writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + copperPourRectangle.X + copperPourRectangle.Width + Selrorio.Frmmain.copperPourGap) & ResourceStrings.GetString(15897) _
-                                    & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourRectangle.Y - Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont
+                                    & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourRectangle.Y - Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont
                                     writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + copperPourRectangle.X + copperPourRectangle.Width + Selrorio.Frmmain.copperPourGap) & ResourceStrings.GetString(15897) _
-                                    & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourRectangle.Y + copperPourRectangle.Height + Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont
+                                    & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourRectangle.Y + copperPourRectangle.Height + Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont
                                     writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + copperPourRectangle.X - Selrorio.Frmmain.copperPourGap) & ResourceStrings.GetString(15897) _
-                                     & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourRectangle.Y + copperPourRectangle.Height + Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont
+                                     & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourRectangle.Y + copperPourRectangle.Height + Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont
                                     writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + copperPourRectangle.X - Selrorio.Frmmain.copperPourGap) & ResourceStrings.GetString(15897) _
-                                    & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourRectangle.Y - Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont to end
+                                    & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourRectangle.Y - Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont to end
                                     writer.WriteLine(ResourceStrings.GetString(58012))
                                 Else
                                     copperPourRectangle.Width = copperPad.rectangle.Width
@@ -347,15 +347,15 @@ Partial Module GerberWriter
 
                                     writer.WriteLine(ResourceStrings.GetString(58003)) 'select start as begin outline
                                     writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + copperPourRectangle.X) & ResourceStrings.GetString(15897) _
-                                     & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourRectangle.Y)) & ResourceStrings.GetString(57937)) 'start position
+                                     & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourRectangle.Y)) & ResourceStrings.GetString(57937)) 'start position
                                     writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + copperPourRectangle.X + copperPourRectangle.Width) & ResourceStrings.GetString(15897) _
-                                     & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourRectangle.Y)) & ResourceStrings.GetString(57946)) 'cont
+                                     & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourRectangle.Y)) & ResourceStrings.GetString(57946)) 'cont
                                     writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + copperPourRectangle.X + copperPourRectangle.Width) & ResourceStrings.GetString(15897) _
-                                    & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourRectangle.Y + copperPourRectangle.Height)) & ResourceStrings.GetString(57946)) 'cont
+                                    & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourRectangle.Y + copperPourRectangle.Height)) & ResourceStrings.GetString(57946)) 'cont
                                     writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + copperPourRectangle.X) & ResourceStrings.GetString(15897) _
-                                     & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourRectangle.Y + copperPourRectangle.Height)) & ResourceStrings.GetString(57946)) 'cont
+                                     & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourRectangle.Y + copperPourRectangle.Height)) & ResourceStrings.GetString(57946)) 'cont
                                     writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + copperPourRectangle.X) & ResourceStrings.GetString(15897) _
-                                     & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourRectangle.Y)) & ResourceStrings.GetString(57946)) 'cont to end
+                                     & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + copperPourRectangle.Y)) & ResourceStrings.GetString(57946)) 'cont to end
                                     writer.WriteLine(ResourceStrings.GetString(58012))
                                 End If
                         End Select
@@ -418,11 +418,11 @@ Partial Module GerberWriter
                 ' First strip's outline. The second strip is computed into the same pourPoints
                 ' afterwards, so this write must come first.
                 writer.WriteLine(ResourceStrings.GetString(58003))
-                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(0).Y)) & ResourceStrings.GetString(57937))
-                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(1).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(1).Y)) & ResourceStrings.GetString(57946))
-                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(2).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(2).Y)) & ResourceStrings.GetString(57946))
-                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(3).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(3).Y)) & ResourceStrings.GetString(57946))
-                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(0).Y)) & ResourceStrings.GetString(57946))
+                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(0).Y)) & ResourceStrings.GetString(57937))
+                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(1).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(1).Y)) & ResourceStrings.GetString(57946))
+                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(2).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(2).Y)) & ResourceStrings.GetString(57946))
+                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(3).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(3).Y)) & ResourceStrings.GetString(57946))
+                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(0).Y)) & ResourceStrings.GetString(57946))
                 writer.WriteLine(ResourceStrings.GetString(58012))
 
                 ' Second strip, offset across the pair by (separation + 2 * width) * 1000 from the
@@ -486,11 +486,11 @@ Partial Module GerberWriter
                 ' Second strip's outline, written with the same vertex order and suffixes as the
                 ' first.
                 writer.WriteLine(ResourceStrings.GetString(58003))
-                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(0).Y)) & ResourceStrings.GetString(57937))
-                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(1).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(1).Y)) & ResourceStrings.GetString(57946))
-                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(2).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(2).Y)) & ResourceStrings.GetString(57946))
-                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(3).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(3).Y)) & ResourceStrings.GetString(57946))
-                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(0).Y)) & ResourceStrings.GetString(57946))
+                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(0).Y)) & ResourceStrings.GetString(57937))
+                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(1).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(1).Y)) & ResourceStrings.GetString(57946))
+                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(2).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(2).Y)) & ResourceStrings.GetString(57946))
+                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(3).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(3).Y)) & ResourceStrings.GetString(57946))
+                writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + pourPoints(0).X) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + pourPoints(0).Y)) & ResourceStrings.GetString(57946))
                 writer.WriteLine(ResourceStrings.GetString(58012))
 
             ' Junctions: when pouring, one rectangle from ReturnJunctionRectangle, widened by the
@@ -511,15 +511,15 @@ Partial Module GerberWriter
                     ' Height*1000 - gap .. Y/10 + gap. It starts at (min X, max Y) and runs
                     ' clockwise in layout space, so its winding differs from pourPoints.
                     writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (copperPourRectangle.X / 10) - (copperPourRectangle.Width * 1000) - Selrorio.Frmmain.copperPourGap) & ResourceStrings.GetString(15897) _
-                    & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (copperPourRectangle.Y / 10) + Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57937)) 'start position
+                    & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (copperPourRectangle.Y / 10) + Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57937)) 'start position
                     writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (copperPourRectangle.X / 10) + Selrorio.Frmmain.copperPourGap) & ResourceStrings.GetString(15897) _
-                    & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (copperPourRectangle.Y / 10) + Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont
+                    & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (copperPourRectangle.Y / 10) + Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont
                     writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (copperPourRectangle.X / 10) + Selrorio.Frmmain.copperPourGap) & ResourceStrings.GetString(15897) _
-                    & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (copperPourRectangle.Y / 10) - (copperPourRectangle.Height * 1000) - Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont
+                    & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (copperPourRectangle.Y / 10) - (copperPourRectangle.Height * 1000) - Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont
                     writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (copperPourRectangle.X / 10) - (copperPourRectangle.Width * 1000) - Selrorio.Frmmain.copperPourGap) & ResourceStrings.GetString(15897) _
-                    & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (copperPourRectangle.Y / 10) - (copperPourRectangle.Height * 1000) - Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont
+                    & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (copperPourRectangle.Y / 10) - (copperPourRectangle.Height * 1000) - Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont
                     writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (copperPourRectangle.X / 10) - (copperPourRectangle.Width * 1000) - Selrorio.Frmmain.copperPourGap) & ResourceStrings.GetString(15897) _
-                    & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (copperPourRectangle.Y / 10) + Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont to end
+                    & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (copperPourRectangle.Y / 10) + Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont to end
                     writer.WriteLine(ResourceStrings.GetString(58012))
                 Else
                     ' Joint counts other than 2, 3 and 4 write nothing for an unpoured junction.
@@ -544,13 +544,13 @@ Partial Module GerberWriter
                             ' insidePoint and the two outside points are written with the origin
                             ' offset and 297 inversion, like the rectangle corners.
                             writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + insidePoint.X) & ResourceStrings.GetString(15897) _
-                            & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + insidePoint.Y)) & ResourceStrings.GetString(57937)) 'start position
+                            & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + insidePoint.Y)) & ResourceStrings.GetString(57937)) 'start position
                             writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + outsidePoint1.X) & ResourceStrings.GetString(15897) _
-                            & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + outsidePoint1.Y)) & ResourceStrings.GetString(57946)) 'cont
+                            & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + outsidePoint1.Y)) & ResourceStrings.GetString(57946)) 'cont
                             writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + outsidePoint2.X) & ResourceStrings.GetString(15897) _
-                            & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + outsidePoint2.Y)) & ResourceStrings.GetString(57946)) 'cont
+                            & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + outsidePoint2.Y)) & ResourceStrings.GetString(57946)) 'cont
                             writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + insidePoint.X) & ResourceStrings.GetString(15897) _
-                            & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + insidePoint.Y)) & ResourceStrings.GetString(57946)) 'cont to end
+                            & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + insidePoint.Y)) & ResourceStrings.GetString(57946)) 'cont to end
                             writer.WriteLine(ResourceStrings.GetString(58012))
                         ' Three joints: same rectangle and vertex order as the pour case. Because
                         ' the gap is zero here, the outline lies on the junction rectangle.
@@ -563,15 +563,15 @@ Partial Module GerberWriter
 
                             writer.WriteLine(ResourceStrings.GetString(58003))
                             writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (copperPourRectangle.X / 10) - (copperPourRectangle.Width * 1000) - Selrorio.Frmmain.copperPourGap) & ResourceStrings.GetString(15897) _
-                                                                & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (copperPourRectangle.Y / 10) + Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57937)) 'start position
+                                                                & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (copperPourRectangle.Y / 10) + Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57937)) 'start position
                             writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (copperPourRectangle.X / 10) + Selrorio.Frmmain.copperPourGap) & ResourceStrings.GetString(15897) _
-                                                                & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (copperPourRectangle.Y / 10) + Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont
+                                                                & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (copperPourRectangle.Y / 10) + Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont
                             writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (copperPourRectangle.X / 10) + Selrorio.Frmmain.copperPourGap) & ResourceStrings.GetString(15897) _
-                                                                & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (copperPourRectangle.Y / 10) - (copperPourRectangle.Height * 1000) - Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont
+                                                                & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (copperPourRectangle.Y / 10) - (copperPourRectangle.Height * 1000) - Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont
                             writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (copperPourRectangle.X / 10) - (copperPourRectangle.Width * 1000) - Selrorio.Frmmain.copperPourGap) & ResourceStrings.GetString(15897) _
-                                                                & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (copperPourRectangle.Y / 10) - (copperPourRectangle.Height * 1000) - Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont
+                                                                & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (copperPourRectangle.Y / 10) - (copperPourRectangle.Height * 1000) - Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont
                             writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (copperPourRectangle.X / 10) - (copperPourRectangle.Width * 1000) - Selrorio.Frmmain.copperPourGap) & ResourceStrings.GetString(15897) _
-                                                                & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (copperPourRectangle.Y / 10) + Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont to end
+                                                                & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (copperPourRectangle.Y / 10) + Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont to end
                             writer.WriteLine(ResourceStrings.GetString(58012))
                         ' Four joints: ReturnJunctionRectangle is not called. The rectangle comes
                         ' straight from the part's position, width and length.
@@ -583,15 +583,15 @@ Partial Module GerberWriter
 
                             writer.WriteLine(ResourceStrings.GetString(58003)) 'select start as begin outline
                             writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (copperPourRectangle.X / 10) - (copperPourRectangle.Width * 1000) - Selrorio.Frmmain.copperPourGap) & ResourceStrings.GetString(15897) _
-                                  & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (copperPourRectangle.Y / 10) + Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57937)) 'start position
+                                  & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (copperPourRectangle.Y / 10) + Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57937)) 'start position
                             writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (copperPourRectangle.X / 10) + Selrorio.Frmmain.copperPourGap) & ResourceStrings.GetString(15897) _
-                                  & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (copperPourRectangle.Y / 10) + Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont
+                                  & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (copperPourRectangle.Y / 10) + Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont
                             writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (copperPourRectangle.X / 10) + Selrorio.Frmmain.copperPourGap) & ResourceStrings.GetString(15897) _
-                                  & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (copperPourRectangle.Y / 10) - (copperPourRectangle.Height * 1000) - Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont
+                                  & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (copperPourRectangle.Y / 10) - (copperPourRectangle.Height * 1000) - Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont
                             writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (copperPourRectangle.X / 10) - (copperPourRectangle.Width * 1000) - Selrorio.Frmmain.copperPourGap) & ResourceStrings.GetString(15897) _
-                                  & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (copperPourRectangle.Y / 10) - (copperPourRectangle.Height * 1000) - Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont
+                                  & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (copperPourRectangle.Y / 10) - (copperPourRectangle.Height * 1000) - Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont
                             writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (copperPourRectangle.X / 10) - (copperPourRectangle.Width * 1000) - Selrorio.Frmmain.copperPourGap) & ResourceStrings.GetString(15897) _
-                                  & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (copperPourRectangle.Y / 10) + Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont to end
+                                  & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (copperPourRectangle.Y / 10) + Selrorio.Frmmain.copperPourGap)) & ResourceStrings.GetString(57946)) 'cont to end
                             writer.WriteLine(ResourceStrings.GetString(58012))
                     End Select
                 End If
@@ -618,15 +618,15 @@ Partial Module GerberWriter
                 writer.WriteLine(ResourceStrings.GetString(58003)) 'select start as begin outline
                 ' Four corners in array order, then a repeat of corner 0 to close the outline.
                 writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(cpPointArray(0).X) & ResourceStrings.GetString(15897) _
-                 & FormatMicrons(297 - cpPointArray(0).Y) & ResourceStrings.GetString(57937)) 'start position
+                 & FormatMicrons(Selrorio.Frmmain.A4PaperY - cpPointArray(0).Y) & ResourceStrings.GetString(57937)) 'start position
                 writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(cpPointArray(1).X) & ResourceStrings.GetString(15897) _
-                 & FormatMicrons(297 - cpPointArray(1).Y) & ResourceStrings.GetString(57946)) 'cont
+                 & FormatMicrons(Selrorio.Frmmain.A4PaperY - cpPointArray(1).Y) & ResourceStrings.GetString(57946)) 'cont
                 writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(cpPointArray(2).X) & ResourceStrings.GetString(15897) _
-                 & FormatMicrons(297 - cpPointArray(2).Y) & ResourceStrings.GetString(57946)) 'cont
+                 & FormatMicrons(Selrorio.Frmmain.A4PaperY - cpPointArray(2).Y) & ResourceStrings.GetString(57946)) 'cont
                 writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(cpPointArray(3).X) & ResourceStrings.GetString(15897) _
-                  & FormatMicrons(297 - cpPointArray(3).Y) & ResourceStrings.GetString(57946)) 'cont to end
+                  & FormatMicrons(Selrorio.Frmmain.A4PaperY - cpPointArray(3).Y) & ResourceStrings.GetString(57946)) 'cont to end
                 writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(cpPointArray(0).X) & ResourceStrings.GetString(15897) _
-                 & FormatMicrons(297 - cpPointArray(0).Y) & ResourceStrings.GetString(57946)) 'cont to start
+                 & FormatMicrons(Selrorio.Frmmain.A4PaperY - cpPointArray(0).Y) & ResourceStrings.GetString(57946)) 'cont to start
                 writer.WriteLine(ResourceStrings.GetString(58012))
 
             ' Radial stubs: when pouring, the outline comes from copperPourPointArray; otherwise
@@ -641,15 +641,15 @@ Partial Module GerberWriter
                     ' Stub points are subtracted from the scaled position. For example, positionX
                     ' 500 and point X 30 give 50 - 3 = 47 before the origin offset. The first
                     ' vertex uses the 57928 prefix instead of 15730.
-                    writer.WriteLine(ResourceStrings.GetString(57928) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (partObject.part.positionX / 10) - partObject.radialStub.copperPourPointArray(0).X / 10) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (partObject.part.positionY / 10) - partObject.radialStub.copperPourPointArray(0).Y / 10)) & ResourceStrings.GetString(57937))
-                    writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (partObject.part.positionX / 10) - partObject.radialStub.copperPourPointArray(1).X / 10) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (partObject.part.positionY / 10) - partObject.radialStub.copperPourPointArray(1).Y / 10)) & ResourceStrings.GetString(57946))
+                    writer.WriteLine(ResourceStrings.GetString(57928) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (partObject.part.positionX / 10) - partObject.radialStub.copperPourPointArray(0).X / 10) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (partObject.part.positionY / 10) - partObject.radialStub.copperPourPointArray(0).Y / 10)) & ResourceStrings.GetString(57937))
+                    writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (partObject.part.positionX / 10) - partObject.radialStub.copperPourPointArray(1).X / 10) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (partObject.part.positionY / 10) - partObject.radialStub.copperPourPointArray(1).Y / 10)) & ResourceStrings.GetString(57946))
 
                     ' Points 2..14 follow in array order; the outline closes on point 0 below.
                     For counter As Integer = 2 To 14
-                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (partObject.part.positionX / 10) - partObject.radialStub.copperPourPointArray(counter).X / 10) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (partObject.part.positionY / 10) - partObject.radialStub.copperPourPointArray(counter).Y / 10)) & ResourceStrings.GetString(57946))
+                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (partObject.part.positionX / 10) - partObject.radialStub.copperPourPointArray(counter).X / 10) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (partObject.part.positionY / 10) - partObject.radialStub.copperPourPointArray(counter).Y / 10)) & ResourceStrings.GetString(57946))
                     Next
 
-                    writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (partObject.part.positionX / 10) - partObject.radialStub.copperPourPointArray(0).X / 10) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (partObject.part.positionY / 10) - partObject.radialStub.copperPourPointArray(0).Y / 10)) & ResourceStrings.GetString(57946))
+                    writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (partObject.part.positionX / 10) - partObject.radialStub.copperPourPointArray(0).X / 10) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (partObject.part.positionY / 10) - partObject.radialStub.copperPourPointArray(0).Y / 10)) & ResourceStrings.GetString(57946))
                     writer.WriteLine(ResourceStrings.GetString(58012))
                 Else
                     writer.WriteLine(ResourceStrings.GetString(58003)) 'select start as begin outline
@@ -657,14 +657,14 @@ Partial Module GerberWriter
 
                     ' Same layout as the pour branch, reading pointArray instead of
                     ' copperPourPointArray.
-                    writer.WriteLine(ResourceStrings.GetString(57928) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (partObject.part.positionX / 10) - partObject.radialStub.pointArray(0).X / 10) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (partObject.part.positionY / 10) - partObject.radialStub.pointArray(0).Y / 10)) & ResourceStrings.GetString(57937))
-                    writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (partObject.part.positionX / 10) - partObject.radialStub.pointArray(1).X / 10) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (partObject.part.positionY / 10) - partObject.radialStub.pointArray(1).Y / 10)) & ResourceStrings.GetString(57946))
+                    writer.WriteLine(ResourceStrings.GetString(57928) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (partObject.part.positionX / 10) - partObject.radialStub.pointArray(0).X / 10) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (partObject.part.positionY / 10) - partObject.radialStub.pointArray(0).Y / 10)) & ResourceStrings.GetString(57937))
+                    writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (partObject.part.positionX / 10) - partObject.radialStub.pointArray(1).X / 10) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (partObject.part.positionY / 10) - partObject.radialStub.pointArray(1).Y / 10)) & ResourceStrings.GetString(57946))
 
                     For counter As Integer = 2 To 14
-                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (partObject.part.positionX / 10) - partObject.radialStub.pointArray(counter).X / 10) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (partObject.part.positionY / 10) - partObject.radialStub.pointArray(counter).Y / 10)) & ResourceStrings.GetString(57946))
+                        writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (partObject.part.positionX / 10) - partObject.radialStub.pointArray(counter).X / 10) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (partObject.part.positionY / 10) - partObject.radialStub.pointArray(counter).Y / 10)) & ResourceStrings.GetString(57946))
                     Next
 
-                    writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (partObject.part.positionX / 10) - partObject.radialStub.pointArray(0).X / 10) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (partObject.part.positionY / 10) - partObject.radialStub.pointArray(0).Y / 10)) & ResourceStrings.GetString(57946))
+                    writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Selrorio.Frmmain.printingOriginOffsetTop.X + (partObject.part.positionX / 10) - partObject.radialStub.pointArray(0).X / 10) & ResourceStrings.GetString(15897) & FormatMicrons(Selrorio.Frmmain.A4PaperY - (Selrorio.Frmmain.printingOriginOffsetTop.Y + (partObject.part.positionY / 10) - partObject.radialStub.pointArray(0).Y / 10)) & ResourceStrings.GetString(57946))
                     writer.WriteLine(ResourceStrings.GetString(58012))
                 End If
         End Select

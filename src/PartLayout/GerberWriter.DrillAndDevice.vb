@@ -42,13 +42,13 @@ Partial Module GerberWriter
         writer.WriteLine(ResourceStrings.GetString(57913))
         ' Subtracting from 297 flips the Y axis, so a larger Y gives a smaller output value. For
         ' example, a Y offset of 20 is written as 277.
-        writer.WriteLine(ResourceStrings.GetString(57928) & FormatMicrons(Frmmain.printingOriginOffsetTop.X) & ResourceStrings.GetString(15897) & FormatMicrons(297 - Frmmain.printingOriginOffsetTop.Y) & ResourceStrings.GetString(57937))
+        writer.WriteLine(ResourceStrings.GetString(57928) & FormatMicrons(Frmmain.printingOriginOffsetTop.X) & ResourceStrings.GetString(15897) & FormatMicrons(Frmmain.A4PaperY - Frmmain.printingOriginOffsetTop.Y) & ResourceStrings.GetString(57937))
         ' Each of these four lines changes one coordinate, tracing the board outline and ending
         ' back at the first corner.
         writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Frmmain.printingOriginOffsetTop.X + Frmmain.circuitBoardWidth) & ResourceStrings.GetString(57946))
-        writer.WriteLine(ResourceStrings.GetString(15897) & FormatMicrons(297 - (Frmmain.printingOriginOffsetTop.Y + Frmmain.circuitBoardHeight)) & ResourceStrings.GetString(57955))
+        writer.WriteLine(ResourceStrings.GetString(15897) & FormatMicrons(Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + Frmmain.circuitBoardHeight)) & ResourceStrings.GetString(57955))
         writer.WriteLine(ResourceStrings.GetString(15730) & FormatMicrons(Frmmain.printingOriginOffsetTop.X) & ResourceStrings.GetString(57955))
-        writer.WriteLine(ResourceStrings.GetString(15897) & FormatMicrons(297 - Frmmain.printingOriginOffsetTop.Y) & ResourceStrings.GetString(57955))
+        writer.WriteLine(ResourceStrings.GetString(15897) & FormatMicrons(Frmmain.A4PaperY - Frmmain.printingOriginOffsetTop.Y) & ResourceStrings.GetString(57955))
         For Each vias In placedParts
             If vias.part.partType = Frmmain.Viass Then
                 ' partTypeNumber is 1-based. A value of 0 or past the end of partTypes throws.
@@ -57,9 +57,9 @@ Partial Module GerberWriter
 
                 If vias.part.orientationVertical Then
                     ' The part's length and width swap axes depending on its orientation.
-                    writer.WriteLine(ResourceStrings.GetString(57928) & FormatMicrons(Frmmain.printingOriginOffsetTop.X + vias.part.positionX / 10 - vias.part.width * 500) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Frmmain.printingOriginOffsetTop.Y + vias.part.positionY / 10 - vias.part.length * 500)) & ResourceStrings.GetString(57967))
+                    writer.WriteLine(ResourceStrings.GetString(57928) & FormatMicrons(Frmmain.printingOriginOffsetTop.X + vias.part.positionX / 10 - vias.part.width * 500) & ResourceStrings.GetString(15897) & FormatMicrons(Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + vias.part.positionY / 10 - vias.part.length * 500)) & ResourceStrings.GetString(57967))
                 Else
-                    writer.WriteLine(ResourceStrings.GetString(57928) & FormatMicrons(Frmmain.printingOriginOffsetTop.X + vias.part.positionX / 10 - vias.part.length * 500) & ResourceStrings.GetString(15897) & FormatMicrons(297 - (Frmmain.printingOriginOffsetTop.Y + vias.part.positionY / 10 - vias.part.width * 500)) & ResourceStrings.GetString(57967))
+                    writer.WriteLine(ResourceStrings.GetString(57928) & FormatMicrons(Frmmain.printingOriginOffsetTop.X + vias.part.positionX / 10 - vias.part.length * 500) & ResourceStrings.GetString(15897) & FormatMicrons(Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + vias.part.positionY / 10 - vias.part.width * 500)) & ResourceStrings.GetString(57967))
 
                 End If
             End If

@@ -146,12 +146,12 @@ Partial Module GerberWriter
         ' Y is mirrored against 297, so a larger design Y gives a smaller plotter Y. For example,
         ' an offset Y of 20 gives 277. The outline starts and ends at the same corner so the
         ' rectangle is closed.
-        writer.WriteLine(ResourceStrings.GetString(57928) + FormatMicrons(Frmmain.printingOriginOffsetTop.X) + ResourceStrings.GetString(15897) + FormatMicrons(297 - Frmmain.printingOriginOffsetTop.Y) + ResourceStrings.GetString(57937))
+        writer.WriteLine(ResourceStrings.GetString(57928) + FormatMicrons(Frmmain.printingOriginOffsetTop.X) + ResourceStrings.GetString(15897) + FormatMicrons(Frmmain.A4PaperY - Frmmain.printingOriginOffsetTop.Y) + ResourceStrings.GetString(57937))
         writer.WriteLine(ResourceStrings.GetString(15730) + FormatMicrons(Frmmain.printingOriginOffsetTop.X + Frmmain.circuitBoardWidth) + ResourceStrings.GetString(57946))
-        writer.WriteLine(ResourceStrings.GetString(15897) + FormatMicrons(297 - (Frmmain.printingOriginOffsetTop.Y + Frmmain.circuitBoardHeight)) + ResourceStrings.GetString(57946))
+        writer.WriteLine(ResourceStrings.GetString(15897) + FormatMicrons(Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + Frmmain.circuitBoardHeight)) + ResourceStrings.GetString(57946))
         writer.WriteLine(ResourceStrings.GetString(15730) + FormatMicrons(Frmmain.printingOriginOffsetTop.X) + ResourceStrings.GetString(57946))
-        writer.WriteLine(ResourceStrings.GetString(15897) + FormatMicrons(297 - (Frmmain.printingOriginOffsetTop.Y + Frmmain.circuitBoardHeight)) + ResourceStrings.GetString(57946))
-        writer.WriteLine(ResourceStrings.GetString(15730) + FormatMicrons(Frmmain.printingOriginOffsetTop.X) + ResourceStrings.GetString(15897) + FormatMicrons(297 - Frmmain.printingOriginOffsetTop.Y) + ResourceStrings.GetString(57946))
+        writer.WriteLine(ResourceStrings.GetString(15897) + FormatMicrons(Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + Frmmain.circuitBoardHeight)) + ResourceStrings.GetString(57946))
+        writer.WriteLine(ResourceStrings.GetString(15730) + FormatMicrons(Frmmain.printingOriginOffsetTop.X) + ResourceStrings.GetString(15897) + FormatMicrons(Frmmain.A4PaperY - Frmmain.printingOriginOffsetTop.Y) + ResourceStrings.GetString(57946))
         writer.WriteLine(ResourceStrings.GetString(58044))
         writer.WriteLine(ResourceStrings.GetString(58073))
         ' Each outline uses only corners 0 to 3 and repeats corner 0 to close the shape. Design
@@ -159,11 +159,11 @@ Partial Module GerberWriter
         ' gives 155.
         For Each outline In pour.copperArrayList
             writer.WriteLine(ResourceStrings.GetString(58003))
-            writer.WriteLine(ResourceStrings.GetString(15730) + FormatMicrons(Frmmain.printingOriginOffsetTop.X + outline(0).X / 10) + ResourceStrings.GetString(15897) + FormatMicrons(297 - (Frmmain.printingOriginOffsetTop.Y + outline(0).Y / 10)) + ResourceStrings.GetString(57937))
-            writer.WriteLine(ResourceStrings.GetString(15730) + FormatMicrons(Frmmain.printingOriginOffsetTop.X + outline(1).X / 10) + ResourceStrings.GetString(15897) + FormatMicrons(297 - (Frmmain.printingOriginOffsetTop.Y + outline(1).Y / 10)) + ResourceStrings.GetString(57946))
-            writer.WriteLine(ResourceStrings.GetString(15730) + FormatMicrons(Frmmain.printingOriginOffsetTop.X + outline(2).X / 10) + ResourceStrings.GetString(15897) + FormatMicrons(297 - (Frmmain.printingOriginOffsetTop.Y + outline(2).Y / 10)) + ResourceStrings.GetString(57946))
-            writer.WriteLine(ResourceStrings.GetString(15730) + FormatMicrons(Frmmain.printingOriginOffsetTop.X + outline(3).X / 10) + ResourceStrings.GetString(15897) + FormatMicrons(297 - (Frmmain.printingOriginOffsetTop.Y + outline(3).Y / 10)) + ResourceStrings.GetString(57946))
-            writer.WriteLine(ResourceStrings.GetString(15730) + FormatMicrons(Frmmain.printingOriginOffsetTop.X + outline(0).X / 10) + ResourceStrings.GetString(15897) + FormatMicrons(297 - (Frmmain.printingOriginOffsetTop.Y + outline(0).Y / 10)) + ResourceStrings.GetString(57946))
+            writer.WriteLine(ResourceStrings.GetString(15730) + FormatMicrons(Frmmain.printingOriginOffsetTop.X + outline(0).X / 10) + ResourceStrings.GetString(15897) + FormatMicrons(Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + outline(0).Y / 10)) + ResourceStrings.GetString(57937))
+            writer.WriteLine(ResourceStrings.GetString(15730) + FormatMicrons(Frmmain.printingOriginOffsetTop.X + outline(1).X / 10) + ResourceStrings.GetString(15897) + FormatMicrons(Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + outline(1).Y / 10)) + ResourceStrings.GetString(57946))
+            writer.WriteLine(ResourceStrings.GetString(15730) + FormatMicrons(Frmmain.printingOriginOffsetTop.X + outline(2).X / 10) + ResourceStrings.GetString(15897) + FormatMicrons(Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + outline(2).Y / 10)) + ResourceStrings.GetString(57946))
+            writer.WriteLine(ResourceStrings.GetString(15730) + FormatMicrons(Frmmain.printingOriginOffsetTop.X + outline(3).X / 10) + ResourceStrings.GetString(15897) + FormatMicrons(Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + outline(3).Y / 10)) + ResourceStrings.GetString(57946))
+            writer.WriteLine(ResourceStrings.GetString(15730) + FormatMicrons(Frmmain.printingOriginOffsetTop.X + outline(0).X / 10) + ResourceStrings.GetString(15897) + FormatMicrons(Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + outline(0).Y / 10)) + ResourceStrings.GetString(57946))
             writer.WriteLine(ResourceStrings.GetString(58012))
         Next
         writer.WriteLine(ResourceStrings.GetString(58086))
@@ -171,11 +171,11 @@ Partial Module GerberWriter
         writer.WriteLine(ResourceStrings.GetString(58086))
         For Each outline In pour.boardArrayList
             writer.WriteLine(ResourceStrings.GetString(58003))
-            writer.WriteLine(ResourceStrings.GetString(15730) + FormatMicrons(Frmmain.printingOriginOffsetTop.X + outline(0).X / 10) + ResourceStrings.GetString(15897) + FormatMicrons(297 - (Frmmain.printingOriginOffsetTop.Y + outline(0).Y / 10)) + ResourceStrings.GetString(57937))
-            writer.WriteLine(ResourceStrings.GetString(15730) + FormatMicrons(Frmmain.printingOriginOffsetTop.X + outline(1).X / 10) + ResourceStrings.GetString(15897) + FormatMicrons(297 - (Frmmain.printingOriginOffsetTop.Y + outline(1).Y / 10)) + ResourceStrings.GetString(57946))
-            writer.WriteLine(ResourceStrings.GetString(15730) + FormatMicrons(Frmmain.printingOriginOffsetTop.X + outline(2).X / 10) + ResourceStrings.GetString(15897) + FormatMicrons(297 - (Frmmain.printingOriginOffsetTop.Y + outline(2).Y / 10)) + ResourceStrings.GetString(57946))
-            writer.WriteLine(ResourceStrings.GetString(15730) + FormatMicrons(Frmmain.printingOriginOffsetTop.X + outline(3).X / 10) + ResourceStrings.GetString(15897) + FormatMicrons(297 - (Frmmain.printingOriginOffsetTop.Y + outline(3).Y / 10)) + ResourceStrings.GetString(57946))
-            writer.WriteLine(ResourceStrings.GetString(15730) + FormatMicrons(Frmmain.printingOriginOffsetTop.X + outline(0).X / 10) + ResourceStrings.GetString(15897) + FormatMicrons(297 - (Frmmain.printingOriginOffsetTop.Y + outline(0).Y / 10)) + ResourceStrings.GetString(57946))
+            writer.WriteLine(ResourceStrings.GetString(15730) + FormatMicrons(Frmmain.printingOriginOffsetTop.X + outline(0).X / 10) + ResourceStrings.GetString(15897) + FormatMicrons(Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + outline(0).Y / 10)) + ResourceStrings.GetString(57937))
+            writer.WriteLine(ResourceStrings.GetString(15730) + FormatMicrons(Frmmain.printingOriginOffsetTop.X + outline(1).X / 10) + ResourceStrings.GetString(15897) + FormatMicrons(Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + outline(1).Y / 10)) + ResourceStrings.GetString(57946))
+            writer.WriteLine(ResourceStrings.GetString(15730) + FormatMicrons(Frmmain.printingOriginOffsetTop.X + outline(2).X / 10) + ResourceStrings.GetString(15897) + FormatMicrons(Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + outline(2).Y / 10)) + ResourceStrings.GetString(57946))
+            writer.WriteLine(ResourceStrings.GetString(15730) + FormatMicrons(Frmmain.printingOriginOffsetTop.X + outline(3).X / 10) + ResourceStrings.GetString(15897) + FormatMicrons(Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + outline(3).Y / 10)) + ResourceStrings.GetString(57946))
+            writer.WriteLine(ResourceStrings.GetString(15730) + FormatMicrons(Frmmain.printingOriginOffsetTop.X + outline(0).X / 10) + ResourceStrings.GetString(15897) + FormatMicrons(Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + outline(0).Y / 10)) + ResourceStrings.GetString(57946))
             writer.WriteLine(ResourceStrings.GetString(58012))
         Next
 
@@ -183,7 +183,7 @@ Partial Module GerberWriter
             writer.WriteLine(ResourceStrings.GetString(58021) + CStr(item.vias.apperture) + ResourceStrings.GetString(57955))
             ' The flash point is shifted back by half-size terms, width * 500 in X and length *
             ' 500 in Y. For example, a width of 0.01 moves it by 5.
-            writer.WriteLine(ResourceStrings.GetString(57928) + FormatMicrons(Frmmain.printingOriginOffsetTop.X + item.part.positionX / 10 - item.part.width * 500) + ResourceStrings.GetString(15897) + FormatMicrons(297 - (Frmmain.printingOriginOffsetTop.Y + item.part.positionY / 10 - item.part.length * 500)) + ResourceStrings.GetString(57967))
+            writer.WriteLine(ResourceStrings.GetString(57928) + FormatMicrons(Frmmain.printingOriginOffsetTop.X + item.part.positionX / 10 - item.part.width * 500) + ResourceStrings.GetString(15897) + FormatMicrons(Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + item.part.positionY / 10 - item.part.length * 500)) + ResourceStrings.GetString(57967))
         Next
 
         ' Part copper is written in two passes, first with True and then, after the next header
@@ -229,9 +229,9 @@ Partial Module GerberWriter
                 ' Width and length swap roles between the two orientations, matching a part turned
                 ' by 90 degrees.
                 If (item.part.orientationVertical) Then
-                    writer.WriteLine(ResourceStrings.GetString(57928) + FormatMicrons(Frmmain.printingOriginOffsetTop.X + item.part.positionX / 10 - item.part.width * 500) + ResourceStrings.GetString(15897) + FormatMicrons(297 - (Frmmain.printingOriginOffsetTop.Y + item.part.positionY / 10 - item.part.length * 500)) + ResourceStrings.GetString(57967))
+                    writer.WriteLine(ResourceStrings.GetString(57928) + FormatMicrons(Frmmain.printingOriginOffsetTop.X + item.part.positionX / 10 - item.part.width * 500) + ResourceStrings.GetString(15897) + FormatMicrons(Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + item.part.positionY / 10 - item.part.length * 500)) + ResourceStrings.GetString(57967))
                 Else
-                    writer.WriteLine(ResourceStrings.GetString(57928) + FormatMicrons(Frmmain.printingOriginOffsetTop.X + item.part.positionX / 10 - item.part.length * 500) + ResourceStrings.GetString(15897) + FormatMicrons(297 - (Frmmain.printingOriginOffsetTop.Y + item.part.positionY / 10 - item.part.width * 500)) + ResourceStrings.GetString(57967))
+                    writer.WriteLine(ResourceStrings.GetString(57928) + FormatMicrons(Frmmain.printingOriginOffsetTop.X + item.part.positionX / 10 - item.part.length * 500) + ResourceStrings.GetString(15897) + FormatMicrons(Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + item.part.positionY / 10 - item.part.width * 500)) + ResourceStrings.GetString(57967))
                 End If
             End If
         Next

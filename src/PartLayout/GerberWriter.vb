@@ -59,7 +59,7 @@ Partial Module GerberWriter
         writer.WriteLine(
             ResourceStrings.GetString(57928) & FormatMicrons(
                                  Frmmain.printingOriginOffsetTop.X) & ResourceStrings.GetString(15897) &
-            FormatMicrons(297 - Frmmain.printingOriginOffsetTop.Y) & ResourceStrings.GetString(57937))
+            FormatMicrons(Frmmain.A4PaperY - Frmmain.printingOriginOffsetTop.Y) & ResourceStrings.GetString(57937))
 
         ' The outline path runs top-left, top-right, bottom-right, bottom-left, then back to
         ' top-left. Lines that give only X or only Y rely on the other coordinate carrying over
@@ -70,14 +70,14 @@ Partial Module GerberWriter
 
         writer.WriteLine(
             ResourceStrings.GetString(15897) &
-            FormatMicrons(297 - (Frmmain.printingOriginOffsetTop.Y + Frmmain.circuitBoardHeight)) & ResourceStrings.GetString(57955))
+            FormatMicrons(Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + Frmmain.circuitBoardHeight)) & ResourceStrings.GetString(57955))
 
         writer.WriteLine(
             ResourceStrings.GetString(15730) & FormatMicrons(Frmmain.printingOriginOffsetTop.X) & ResourceStrings.GetString(57955))
 
         writer.WriteLine(
             ResourceStrings.GetString(15897) &
-            FormatMicrons(297 - Frmmain.printingOriginOffsetTop.Y) & ResourceStrings.GetString(57955))
+            FormatMicrons(Frmmain.A4PaperY - Frmmain.printingOriginOffsetTop.Y) & ResourceStrings.GetString(57955))
 
         ' write all the device silkscreen rectangles 
         For Each partObject In partsList
@@ -204,7 +204,7 @@ Partial Module GerberWriter
                             FormatMicrons(
                                 Frmmain.printingOriginOffsetTop.X + x + 2 * thickness) & ResourceStrings.GetString(15897) &
                             FormatMicrons(
-                                297 - (Frmmain.printingOriginOffsetTop.Y + y + 5 * thickness)) & ResourceStrings.GetString(57967))
+                                Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + y + 5 * thickness)) & ResourceStrings.GetString(57967))
 
                     End If
                     ' Vertical text rotates the glyph: the glyph's second column drives X and its
@@ -213,14 +213,14 @@ Partial Module GerberWriter
                                     FormatMicrons(Frmmain.printingOriginOffsetTop.X + x + (10 - glyph(0, 1)) * thickness) &
                                     ResourceStrings.GetString(15897) &
                                     FormatMicrons(
-                                        297 - (Frmmain.printingOriginOffsetTop.Y + y + (10 - glyph(0, 0)) * thickness)) &
+                                        Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + y + (10 - glyph(0, 0)) * thickness)) &
                                     ResourceStrings.GetString(57937))
 
 
                     writer.WriteLine(
                         ResourceStrings.GetString(15730) & FormatMicrons(Frmmain.printingOriginOffsetTop.X + x + (10 - glyph(1, 1)) * thickness) &
                         ResourceStrings.GetString(15897) &
-                        FormatMicrons(297 - (Frmmain.printingOriginOffsetTop.Y + y + (10 - glyph(1, 0)) * thickness)) &
+                        FormatMicrons(Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + y + (10 - glyph(1, 0)) * thickness)) &
                         ResourceStrings.GetString(57946))
 
                     ' Rows 0 and 1 are written above. The late-bound call gives the last row
@@ -231,13 +231,13 @@ Partial Module GerberWriter
                             FormatMicrons(Frmmain.printingOriginOffsetTop.X + x + (10 - glyph(q, 1)) * thickness) &
                             ResourceStrings.GetString(15897) &
                             FormatMicrons(
-                                297 - (Frmmain.printingOriginOffsetTop.Y + y + (10 - glyph(q, 0)) * thickness)) & ResourceStrings.GetString(57955))
+                                Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + y + (10 - glyph(q, 0)) * thickness)) & ResourceStrings.GetString(57955))
                         writer.WriteLine(
                             ResourceStrings.GetString(15730) &
                             FormatMicrons(Frmmain.printingOriginOffsetTop.X + x + (10 - glyph(q, 1)) * thickness) &
                             ResourceStrings.GetString(15897) &
                             FormatMicrons(
-                                297 - (Frmmain.printingOriginOffsetTop.Y + y + (10 - glyph(q, 0)) * thickness)) & ResourceStrings.GetString(57955))
+                                Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + y + (10 - glyph(q, 0)) * thickness)) & ResourceStrings.GetString(57955))
                     Next q
 
                     ' Vertical text advances downward by one cell.
@@ -252,7 +252,7 @@ Partial Module GerberWriter
                             FormatMicrons(
                                 Frmmain.printingOriginOffsetTop.X + x + 5 * thickness) & ResourceStrings.GetString(15897) &
                             FormatMicrons(
-                                297 - (Frmmain.printingOriginOffsetTop.Y + y + 2 * thickness)) & ResourceStrings.GetString(57967))
+                                Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + y + 2 * thickness)) & ResourceStrings.GetString(57967))
 
                     End If
 
@@ -260,19 +260,19 @@ Partial Module GerberWriter
                     ' column within the cell for Y.
                     writer.WriteLine(
                         ResourceStrings.GetString(57928) & FormatMicrons(Frmmain.printingOriginOffsetTop.X + x + glyph(0, 0) * thickness) & ResourceStrings.GetString(15897) &
-                        FormatMicrons(297 - (Frmmain.printingOriginOffsetTop.Y + y + (10 - glyph(0, 1)) * thickness)) &
+                        FormatMicrons(Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + y + (10 - glyph(0, 1)) * thickness)) &
                         ResourceStrings.GetString(57937))
 
                     writer.WriteLine(
                         ResourceStrings.GetString(15730) & FormatMicrons(Frmmain.printingOriginOffsetTop.X + x + glyph(1, 0) * thickness) & ResourceStrings.GetString(15897) &
-                        FormatMicrons(297 - (Frmmain.printingOriginOffsetTop.Y + y + (10 - glyph(1, 1)) * thickness)) &
+                        FormatMicrons(Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + y + (10 - glyph(1, 1)) * thickness)) &
                         ResourceStrings.GetString(57946))
 
                     For q = 2 To CInt(CallByName(glyph, ResourceStrings.GetString(57976), CallType.Get, 0))
                         writer.WriteLine(
                             ResourceStrings.GetString(15730) &
                             FormatMicrons(Frmmain.printingOriginOffsetTop.X + x + glyph(q, 0) * thickness) & ResourceStrings.GetString(15897) &
-                            FormatMicrons(297 - (Frmmain.printingOriginOffsetTop.Y + y + (10 - glyph(q, 1)) * thickness)) &
+                            FormatMicrons(Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + y + (10 - glyph(q, 1)) * thickness)) &
                             ResourceStrings.GetString(57955))
 
                     Next q
@@ -298,7 +298,7 @@ Partial Module GerberWriter
 
         writer.WriteLine(
             ResourceStrings.GetString(57928) & FormatMicrons(Frmmain.printingOriginOffsetTop.X + posX) &
-            ResourceStrings.GetString(15897) & FormatMicrons(297 - (Frmmain.printingOriginOffsetTop.Y + posY)) &
+            ResourceStrings.GetString(15897) & FormatMicrons(Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + posY)) &
             ResourceStrings.GetString(57937))
 
         writer.WriteLine(
@@ -306,14 +306,14 @@ Partial Module GerberWriter
 
         writer.WriteLine(
             ResourceStrings.GetString(15897) &
-            FormatMicrons(297 - (Frmmain.printingOriginOffsetTop.Y + posY + length)) & ResourceStrings.GetString(57955))
+            FormatMicrons(Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + posY + length)) & ResourceStrings.GetString(57955))
 
         writer.WriteLine(
             ResourceStrings.GetString(15730) & FormatMicrons(Frmmain.printingOriginOffsetTop.X + posX) &
             ResourceStrings.GetString(57955))
 
         writer.WriteLine(
-            ResourceStrings.GetString(15897) & FormatMicrons(297 - (Frmmain.printingOriginOffsetTop.Y + posY)) &
+            ResourceStrings.GetString(15897) & FormatMicrons(Frmmain.A4PaperY - (Frmmain.printingOriginOffsetTop.Y + posY)) &
             ResourceStrings.GetString(57955))
 
     End Sub
