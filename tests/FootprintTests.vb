@@ -525,6 +525,34 @@ Public Class FootprintTests
                End Sub, Answers(fou, fou, fou))
     End Sub
 
+    ''' <summary>
+    ''' A device whose pads are circles, sent and placed on the board, is drawn with copper rings:
+    ''' on a 3 mm pad with a 1 mm hole, 1.2 mm left of the centre is copper.
+    ''' </summary>
+    <Fact>
+    Public Sub CircularPadsOfAPlacedDeviceAreDrawnAsRings()
+        Dim f = Editor()
+        Dim tdp = TwoPort()
+        Ui.Run(Sub()
+                   f.AddDeviceButton.PerformClick()
+                   f.DeviceNumberTextBox.Text = "1"
+                   PlacePad(f, f.CircularPadToolStripButton, "3", "1", 300, 300, "input")
+                   PlacePad(f, f.CircularPadToolStripButton, "3", "1", 600, 300, "output")
+                   f.SendButton.PerformClick()
+                   AppAccessors.Forms.MainForm.partsFrm.AddButton.PerformClick()
+                   AppAccessors.Forms.MainForm.partsFrm.Close()
+                   f.Close()
+               End Sub, Answers(tdp, "123"))
+        Ui.Run(Sub()
+                   Dim main = AppAccessors.Forms.MainForm
+                   BoardSteps.Place(main.partsListBox.Items.Count - 1, 12, 12)
+                   Dim pad = CType(CType(Frmmain.boardComponentsTop(0), partObjectClass).multipleDevice.padArray.padArrayList(0), PadClass)
+                   Dim board = Frmmain.LayoutBoxMain
+                   Dim copper = WindowsSteps.PaintedPixel(main.PictureBox1, CInt(board.convertBoardToMouseX(pad.rectangle.X + 3)), CInt(board.convertBoardToMouseY(pad.rectangle.Y + 15)))
+                   Assert.NotEqual(Frmmain.boardBrush.Color.ToArgb(), copper.ToArgb())
+               End Sub)
+    End Sub
+
     <Fact>
     Public Sub SendGivesThePartsWindowAPartThatIsAdded()
         Dim f = Editor()
