@@ -106,7 +106,7 @@ Partial Module GerberWriter
                 Frmmain.connectingCrosses = reader.ReadInt32
                 Frmmain.boardBrush = ReadSolidBrush(reader)
                 ' This pen is read only to advance past it and is not kept.
-                Dim firstPen As Pen = ReadPen(reader)
+                ReadPen(reader).Dispose()
                 Frmmain.lumpedPen = ReadPen(reader)
                 Frmmain.copperPen = ReadPen(reader)
                 Frmmain.selectedPen = ReadPen(reader)

@@ -105,6 +105,9 @@ Partial Public Class Frmmain
                 BoardOperations.DrawPrintedParts(ev, False, boardComponentsTop, circuitBoardWidth, circuitBoardHeight, bottomFlag, Not mirrorflag, negativeVal)
                 LayoutBoxMain.ReverseDevice(boardComponentsTop, circuitBoardWidth)
             End If
+            paintbrush.Dispose()
+            blacksb.Dispose()
+            graylinesP.Dispose()
 
         Catch ex As Exception
             ' A failure while printing the page shows a message instead of reaching the print

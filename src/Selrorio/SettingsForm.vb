@@ -97,6 +97,7 @@ Public Class SettingsForm
                 CopperPenButton.BackColor = colorPicker.Color
                 Frmmain.PictureBox1.Refresh()
             End If
+            colorPicker.Dispose()
         Catch ex As Exception
             PartLayout.ChartUtilities.ShowErrorMessage("CopperPenButton_Click", ex)
         End Try
@@ -111,6 +112,7 @@ Public Class SettingsForm
                 SelectedPenButton.BackColor = colorPicker.Color
                 Frmmain.PictureBox1.Refresh()
             End If
+            colorPicker.Dispose()
         Catch ex As Exception
             PartLayout.ChartUtilities.ShowErrorMessage("SelectedPenButton_Click", ex)
         End Try
@@ -125,6 +127,7 @@ Public Class SettingsForm
                 CrossesInactiveButton.BackColor = colorPicker.Color
                 Frmmain.PictureBox1.Refresh()
             End If
+            colorPicker.Dispose()
         Catch ex As Exception
             PartLayout.ChartUtilities.ShowErrorMessage("CrossesInactiveButton_Click", ex)
         End Try
@@ -139,6 +142,7 @@ Public Class SettingsForm
                 CrossesActiveButton.BackColor = colorPicker.Color
                 Frmmain.PictureBox1.Refresh()
             End If
+            colorPicker.Dispose()
         Catch ex As Exception
             PartLayout.ChartUtilities.ShowErrorMessage("CrossesActiveButton_Click", ex)
         End Try
