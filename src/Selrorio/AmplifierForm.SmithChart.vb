@@ -359,11 +359,14 @@ Partial Public Class AmplifierForm
                 ' ".csv" is always appended to the chosen name.
                 Dim fs1 As New FileStream(SaveFileDialog1.FileName & ".csv", FileMode.Create, FileAccess.Write)
                 Dim sw1 As New StreamWriter(fs1)
-                ' Sets the separator on the main form, and it stays Tab after this export.
-                Frmmain.exportSeparator = ControlChars.Tab
-                GerberWriter.ExportSParameters(sw1, SParameterData, SaveFileDialog1.FileName, ControlChars.Tab)
-                sw1.Close()
-                fs1.Close()
+                Try
+                    ' Sets the separator on the main form, and it stays Tab after this export.
+                    Frmmain.exportSeparator = ControlChars.Tab
+                    GerberWriter.ExportSParameters(sw1, SParameterData, SaveFileDialog1.FileName, ControlChars.Tab)
+                Finally
+                    sw1.Close()
+                    fs1.Close()
+                End Try
             Catch ex As Exception
                 ChartUtilities.ShowErrorMessage("AdmittanceChartToolStripMenuItem_Click", ex)
             End Try
