@@ -1,7 +1,7 @@
 Imports PartLayout
 Imports Selrorio
 
-''' <summary>Circuit analysis and view jobs (JOBS.md §C jobs 35-50, §G jobs 75-83).</summary>
+''' <summary>Circuit analysis and view jobs.</summary>
 <Collection("UI")>
 Public Class AnalysisTests
     Implements IDisposable
@@ -26,7 +26,7 @@ Public Class AnalysisTests
     End Sub
 
     ''' <summary>
-    ''' Job 35 from a fresh start (frequencyRange as Load sets it): toolbar Start and Run>Start build the
+    ''' From a fresh start (frequencyRange as Load sets it): toolbar Start and Run>Start build the
     ''' netlist of port 1 - 50 ohm line - port 2 and set up the sweep: 0 to 10 GHz in 4 steps, names
     ''' the x-axis label in name slot (0,0). The element rows are then read through CallByName
     ''' with member names that are hidden strings ("55605" for the node count), so every run stops in
@@ -75,7 +75,7 @@ Public Class AnalysisTests
         Assert.Equal(-s11Im, element.scattering(2, 1).im, 4)
     End Sub
 
-    ''' <summary>Job 36: toolbar Stop and Run>Stop set the stop flag that ends the sweep loop.</summary>
+    ''' <summary>Toolbar Stop and Run>Stop set the stop flag that ends the sweep loop.</summary>
     <Fact>
     Public Sub StopSetsTheFlagThatEndsTheSweep()
         For Each stopper As ToolStripItem In Ui.Read(Function() New ToolStripItem() {Main.StopToolStripButton, Main.StopToolStripMenuItem})
@@ -88,7 +88,7 @@ Public Class AnalysisTests
     End Sub
 
     ''' <summary>
-    ''' Jobs 37, 38: component sweep mode swaps the boxes' values with the frequency sweep's and back; the
+    ''' Component sweep mode swaps the boxes' values with the frequency sweep's and back; the
     ''' coil select windows set the coil or coupling to sweep. With the line selected the sweep runs
     ''' over 30 to 90 degrees and names its axis after the line; the library line gets the "number:"
     ''' form the sweep reads (its own texts are hidden strings).
@@ -131,7 +131,7 @@ Public Class AnalysisTests
     End Sub
 
     ''' <summary>
-    ''' Jobs 39, 42 in component sweep: the cursor on the cartesian plot reads a line angle between 30
+    ''' In component sweep: the cursor on the cartesian plot reads a line angle between 30
     ''' and 90 degrees, and a right click gives the line that angle, its length c theta / (360 f sqrt(Ereff)).
     ''' </summary>
     <Fact>
@@ -165,7 +165,7 @@ Public Class AnalysisTests
                End Sub)
     End Sub
 
-    ''' <summary>Job 40: the unit box sets the multiplier the sweep scales by; GHz again at the end.</summary>
+    ''' <summary>The unit box sets the multiplier the sweep scales by; GHz again at the end.</summary>
     <Fact>
     Public Sub UnitBoxSetsTheFrequencyMultiplier()
         Ui.Run(Sub()
@@ -179,7 +179,7 @@ Public Class AnalysisTests
                End Sub)
     End Sub
 
-    ''' <summary>Job 41: the dB boxes set the y limits as typed; text that is no number gives 0.</summary>
+    ''' <summary>The dB boxes set the y limits as typed; text that is no number gives 0.</summary>
     <Fact>
     Public Sub DbBoxesSetTheYLimits()
         Ui.Run(Sub()
@@ -195,7 +195,7 @@ Public Class AnalysisTests
     End Sub
 
     ''' <summary>
-    ''' Jobs 42, 43, 44: with two ports and a sweep result (AnalysisSteps.PutSweepResult) a left click on
+    ''' With two ports and a sweep result (AnalysisSteps.PutSweepResult) a left click on
     ''' the cartesian plot turns the cursor on; moving it reads the frequency and interpolates the
     ''' checked traces (S21 at -90 degrees per 2.5 GHz), which the Smith chart marks. A left click on a
     ''' check list row unchecks its trace, a right click recolours it.
@@ -246,7 +246,7 @@ Public Class AnalysisTests
     End Sub
 
     ''' <summary>
-    ''' Jobs 44, 45: the mouse on the Smith chart reads normalised Z and Y (centre 1 + j0; half way to
+    ''' The mouse on the Smith chart reads normalised Z and Y (centre 1 + j0; half way to
     ''' the right edge gamma 0.5, Z 3, Y 0.333); the toolbar and Run menu turn the grids off and on.
     ''' </summary>
     <Fact>
@@ -271,7 +271,7 @@ Public Class AnalysisTests
     End Sub
 
     ''' <summary>
-    ''' Jobs 46, 47, 50: lossy lines flag and label; the open-end correction of the selected 50 ohm line
+    ''' Lossy lines flag and label; the open-end correction of the selected 50 ohm line
     ''' takes 0.412 h (Ereff + 0.3)(W/h + 0.262) / ((Ereff - 0.258)(W/h + 0.813)) off its length
     ''' (0.62 mm for W 3.14 mm, h 1.6 mm, Ereff 3.46) and a second click gives it back; the junction
     ''' model flag follows the menu on the selected junction.
@@ -309,7 +309,7 @@ Public Class AnalysisTests
     End Sub
 
     ''' <summary>
-    ''' Jobs 48, 49: the step-change and shunt-arm corrections ask for a width or distance in mm and
+    ''' The step-change and shunt-arm corrections ask for a width or distance in mm and
     ''' change the selected line's length; a second click gives it back. An answer that is no number
     ''' ends in the error box and leaves the length. A step from the 3.136 mm line (Ereff 3.46 on
     ''' 1.6 mm) to 0.5 mm shortens it by its open-end term times (1 - 0.5 / 3.136):
@@ -340,7 +340,7 @@ Public Class AnalysisTests
     End Sub
 
     ''' <summary>
-    ''' Jobs 75-78, 82: y axis linear/log, Bode x axis, magnitude/angle or real/imaginary read-out in
+    ''' Y axis linear/log, Bode x axis, magnitude/angle or real/imaginary read-out in
     ''' impedance or admittance, coordinate axes and part numbers switch their flags and menu checks.
     ''' </summary>
     <Fact>
@@ -371,7 +371,7 @@ Public Class AnalysisTests
         Assert.Empty(Ui.Boxes)
     End Sub
 
-    ''' <summary>Jobs 79, 80: gain and stability circles switch on the Smith chart; the Q window sets Q (0 is refused with a beep).</summary>
+    ''' <summary>Gain and stability circles switch on the Smith chart; the Q window sets Q (0 is refused with a beep).</summary>
     <Fact>
     Public Sub CirclesAndConstantQCurveOnTheSmithChart()
         Ui.Run(Sub()
@@ -396,7 +396,7 @@ Public Class AnalysisTests
         Assert.Empty(Ui.Boxes)
     End Sub
 
-    ''' <summary>Job 81: the net list window lists the three parts of the circuit with their nodes.</summary>
+    ''' <summary>The net list window lists the three parts of the circuit with their nodes.</summary>
     <Fact>
     Public Sub NetListShowsThePartsOfTheBoard()
         Ui.Run(Sub() AnalysisSteps.BuildLineBetweenPorts())
@@ -409,7 +409,7 @@ Public Class AnalysisTests
                End Sub)
     End Sub
 
-    ''' <summary>Job 83: S-parameter text with no device line chosen says so.</summary>
+    ''' <summary>S-parameter text with no device line chosen says so.</summary>
     <Fact>
     Public Sub SParameterTextAsksForADevice()
         Ui.Run(Sub()

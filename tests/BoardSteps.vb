@@ -4,7 +4,7 @@ Imports Selrorio
 
 ''' <summary>Builds a board the way a user does: Parts window, library list, clicks on the board. Call inside Ui.Run.</summary>
 Friend Module BoardSteps
-    ''' <summary>Opens the Parts window (toolbar), selects part type <paramref name="partType"/> (JOBS.md §J order), lets <paramref name="fill"/> fill its boxes, presses Add; returns the new line's index in the main partsListBox.</summary>
+    ''' <summary>Opens the Parts window (toolbar), selects part type <paramref name="partType"/> (the order of the Parts window list), lets <paramref name="fill"/> fill its boxes, presses Add; returns the new line's index in the main partsListBox.</summary>
     Friend Function AddPart(ByVal partType As Integer, Optional ByVal fill As Action(Of partsForm) = Nothing) As Integer
         Dim main = AppAccessors.Forms.MainForm
         main.NewpartToolStripButton.PerformClick()
@@ -46,7 +46,7 @@ Friend Module BoardSteps
     ''' <summary>
     ''' Selects library line <paramref name="line"/> in the main window, which puts its part on the cursor.
     ''' The program reads the part's number from the front of the line, where the hidden strings follow it
-    ''' (JOBS.md job 15, "1 Microstrip Line"); the placeholder strings are digits too, so the line first gets that form.
+    ''' ("1 Microstrip Line"); the placeholder strings are digits too, so the line first gets that form.
     ''' </summary>
     Friend Sub SelectLine(ByVal line As Integer)
         Dim main = AppAccessors.Forms.MainForm

@@ -2,7 +2,7 @@ Imports PartLayout
 Imports Selrorio
 
 ''' <summary>
-''' Board editing on the main window (JOBS.md §B, jobs 14-34), driven by menus, toolbar buttons and
+''' Board editing on the main window, driven by menus, toolbar buttons and
 ''' mouse events on PictureBox1. Board positions are in tenths of a mm; one screen pixel is 0.498 of
 ''' them at zoom 1 (25 mm over 502 pixels). Library lines are chosen with BoardSteps.SelectLine,
 ''' which gives the line the "number M name" form the main window reads (job 15).
@@ -17,7 +17,7 @@ Public Class EditingTests
         Ui.Run(Sub() EnterBoard())
     End Sub
 
-    ''' <summary>Job 14: Edit>New circuit empties the board, keeps the library and puts the full-board bottom pour back.</summary>
+    ''' <summary>Edit>New circuit empties the board, keeps the library and puts the full-board bottom pour back.</summary>
     <Fact>
     Public Sub NewCircuitEmptiesTheBoardAndKeepsTheLibrary()
         Ui.Run(Sub()
@@ -35,7 +35,7 @@ Public Class EditingTests
                End Sub)
     End Sub
 
-    ''' <summary>Job 15: choosing a library line puts a copy of that part on the cursor, unconnected.</summary>
+    ''' <summary>Choosing a library line puts a copy of that part on the cursor, unconnected.</summary>
     <Fact>
     Public Sub ChoosingALibraryLinePutsThePartOnTheCursor()
         Ui.Run(Sub()
@@ -54,7 +54,7 @@ Public Class EditingTests
     End Sub
 
     ''' <summary>
-    ''' Job 16: a click places the part on the cursor where the mouse is (the part's corner at the
+    ''' A click places the part on the cursor where the mouse is (the part's corner at the
     ''' click) and records an undo step; a second port 1 is refused with the program's message only.
     ''' </summary>
     <Fact>
@@ -80,7 +80,7 @@ Public Class EditingTests
                End Sub)
     End Sub
 
-    ''' <summary>Job 16: a lumped part gets the name box beside it (horizontal: left by the label offset X, down by offset Y); a line gets none.</summary>
+    ''' <summary>A lumped part gets the name box beside it (horizontal: left by the label offset X, down by offset Y); a line gets none.</summary>
     <Fact>
     Public Sub NameBoxOpensBesideALumpedPartOnly()
         Ui.Run(Sub()
@@ -99,7 +99,7 @@ Public Class EditingTests
         Assert.Empty(Ui.Boxes)
     End Sub
 
-    ''' <summary>Job 17: Enter in the name box names the selected part (the one just placed) and hides the box.</summary>
+    ''' <summary>Enter in the name box names the selected part (the one just placed) and hides the box.</summary>
     <Fact>
     Public Sub EnterInTheNameBoxNamesThePartJustPlaced()
         Ui.Run(Sub()
@@ -112,7 +112,7 @@ Public Class EditingTests
         Assert.Empty(Ui.Boxes)
     End Sub
 
-    ''' <summary>Job 18: with the cursor off a click on a part copies it to the cursor, selects its library line and fills the Properties window (position in mm, Y from the bottom edge).</summary>
+    ''' <summary>With the cursor off a click on a part copies it to the cursor, selects its library line and fills the Properties window (position in mm, Y from the bottom edge).</summary>
     <Fact>
     Public Sub ClickWithCursorOffPicksUpThePartAndFillsTheProperties()
         Ui.Run(Sub()
@@ -132,7 +132,7 @@ Public Class EditingTests
         Assert.Empty(Ui.Boxes)
     End Sub
 
-    ''' <summary>Job 16: a line placed lengthwise (horizontal) gets its two end nodes, a line's length apart, as a vertical one does.</summary>
+    ''' <summary>A line placed lengthwise (horizontal) gets its two end nodes, a line's length apart, as a vertical one does.</summary>
     <Fact>
     Public Sub PlacedHorizontalLineGetsItsEndNodes()
         Ui.Run(Sub()
@@ -148,7 +148,7 @@ Public Class EditingTests
                End Sub)
     End Sub
 
-    ''' <summary>Job 19: a right click turns the part on the cursor: a lumped part flips orientation, a port steps its rotation by a quarter turn.</summary>
+    ''' <summary>A right click turns the part on the cursor: a lumped part flips orientation, a port steps its rotation by a quarter turn.</summary>
     <Fact>
     Public Sub RightClickTurnsThePartOnTheCursor()
         Ui.Run(Sub()
@@ -167,7 +167,7 @@ Public Class EditingTests
         Assert.Empty(Ui.Boxes)
     End Sub
 
-    ''' <summary>Job 20: with the cursor off a right click deletes the part under it and renumbers the rest; on empty board it deletes nothing.</summary>
+    ''' <summary>With the cursor off a right click deletes the part under it and renumbers the rest; on empty board it deletes nothing.</summary>
     <Fact>
     Public Sub RightClickWithCursorOffDeletesThePartUnderIt()
         Ui.Run(Sub()
@@ -186,7 +186,7 @@ Public Class EditingTests
     End Sub
 
     ''' <summary>
-    ''' Job 21 (toolbar): Copy takes the parts touched by the two-click rectangle; Paste puts copies
+    ''' Toolbar: Copy takes the parts touched by the two-click rectangle; Paste puts copies
     ''' at the click, the first part's corner on it and the others at their old offsets (line 70
     ''' units right and down of the port).
     ''' </summary>
@@ -213,7 +213,7 @@ Public Class EditingTests
         Assert.Empty(Ui.Boxes)
     End Sub
 
-    ''' <summary>Job 21 (Edit menu): Cut removes the parts in the rectangle; Paste brings them back at the left click (a right click pastes nothing).</summary>
+    ''' <summary>Edit menu: Cut removes the parts in the rectangle; Paste brings them back at the left click (a right click pastes nothing).</summary>
     <Fact>
     Public Sub CutAndPasteMoveTheRegion()
         Ui.Run(Sub()
@@ -238,7 +238,7 @@ Public Class EditingTests
     End Sub
 
     ''' <summary>
-    ''' Job 22: Undo steps back one placement, Redo forward again; Redo at the newest step stays
+    ''' Undo steps back one placement, Redo forward again; Redo at the newest step stays
     ''' there; Undo goes back to the first placement, then to the empty board.
     ''' </summary>
     <Fact>
@@ -264,7 +264,7 @@ Public Class EditingTests
         Assert.Empty(Ui.Boxes)
     End Sub
 
-    ''' <summary>Job 23: zoom in (toolbar, then menu) scales the board picture by 1.5 each; zoom out (menu, toolbar) returns to 800 pixels and 502.</summary>
+    ''' <summary>Zoom in (toolbar, then menu) scales the board picture by 1.5 each; zoom out (menu, toolbar) returns to 800 pixels and 502.</summary>
     <Fact>
     Public Sub ZoomScalesTheBoardByOneAndAHalf()
         Try
@@ -288,7 +288,7 @@ Public Class EditingTests
         End Try
     End Sub
 
-    ''' <summary>Job 24: cursor on/off from the toolbar and the Edit menu; with it off a click places nothing.</summary>
+    ''' <summary>Cursor on/off from the toolbar and the Edit menu; with it off a click places nothing.</summary>
     <Fact>
     Public Sub CursorOnAndOffFromToolbarAndMenu()
         Ui.Run(Sub()
@@ -309,7 +309,7 @@ Public Class EditingTests
     End Sub
 
     ''' <summary>
-    ''' Job 29: in diagonal mode two clicks on port nodes make a line from node to node: added to
+    ''' In diagonal mode two clicks on port nodes make a line from node to node: added to
     ''' library and board, its ends sharing fresh node numbers with the ports. Its outline runs from
     ''' the first node's edge (port width across) to the second's, relative to point2.
     ''' </summary>
@@ -339,7 +339,7 @@ Public Class EditingTests
         Assert.Empty(Ui.Boxes)
     End Sub
 
-    ''' <summary>Job 29: ends of different orientation (a port turned horizontal) give the program's message.</summary>
+    ''' <summary>Ends of different orientation (a port turned horizontal) give the program's message.</summary>
     <Fact>
     Public Sub DiagonalLineNeedsEndsOfOneOrientation()
         Ui.Run(Sub()
@@ -358,7 +358,7 @@ Public Class EditingTests
     End Sub
 
     ''' <summary>
-    ''' Job 25: Edit>Flip vertical and Flip horizontal mirror the diagonal line picked up from the
+    ''' Edit>Flip vertical and Flip horizontal mirror the diagonal line picked up from the
     ''' board (points relative to point2; h = half the end width, d = node 2 - node 1):
     ''' vertical gives 1 (2h, 0), 3 (-dX, dY), 4 (2h - dX, dY), rotation 5; horizontal then gives
     ''' 1 (-2h, 0), 3 (-dX, -dY), 4 (-2h - dX, -dY), rotation 3. A port on the cursor is left alone.
@@ -393,7 +393,7 @@ Public Class EditingTests
         Assert.Empty(Ui.Boxes)
     End Sub
 
-    ''' <summary>Job 26: in join mode a click on one node and then another gives both one new node number and ends the mode; clicks beside any node hold nothing.</summary>
+    ''' <summary>In join mode a click on one node and then another gives both one new node number and ends the mode; clicks beside any node hold nothing.</summary>
     <Fact>
     Public Sub JoinNodesGivesTwoNodesOneNumber()
         Ui.Run(Sub()
@@ -414,7 +414,7 @@ Public Class EditingTests
         Assert.Empty(Ui.Boxes)
     End Sub
 
-    ''' <summary>Job 27: the stretch button switches line-stretch mode on and off and leaves the other modes off (the node pick itself is blocked, see the report).</summary>
+    ''' <summary>The stretch button switches line-stretch mode on and off and leaves the other modes off (the node pick itself is blocked, see the report).</summary>
     <Fact>
     Public Sub StretchButtonSwitchesLineStretchMode()
         Ui.Run(Sub()
@@ -427,7 +427,7 @@ Public Class EditingTests
         Assert.Empty(Ui.Boxes)
     End Sub
 
-    ''' <summary>Job 28: show connected nodes draws the cross of an unconnected node in the active colour, and back when switched off.</summary>
+    ''' <summary>Show connected nodes draws the cross of an unconnected node in the active colour, and back when switched off.</summary>
     <Fact>
     Public Sub ShowConnectedNodesMarksTheOpenNodes()
         Ui.Run(Sub()
@@ -445,7 +445,7 @@ Public Class EditingTests
     End Sub
 
     ''' <summary>
-    ''' Job 30: copper pour: click, move, click and a click off the pour save a copper rectangle
+    ''' Copper pour: click, move, click and a click off the pour save a copper rectangle
     ''' (5,5)-(10,8) mm; the board-colour pour goes to its own list; a click inside a pour picks it
     ''' up and it moves with the mouse (1 mm right and down); a drag point stretches its right edge.
     ''' </summary>
@@ -487,7 +487,7 @@ Public Class EditingTests
     End Sub
 
     ''' <summary>
-    ''' Job 30: single vias go where clicked; the via grid asks for its spacing ("X,Y" mm, the
+    ''' Single vias go where clicked; the via grid asks for its spacing ("X,Y" mm, the
     ''' offered 1,1 taken) and fills the dragged rectangle (2,10)-(9,15) mm: columns from 1 mm in
     ''' to the far edge (7) by rows (4), each via moved by its diameter (0.4 mm); Cancel keeps the spacing.
     ''' </summary>
@@ -530,7 +530,7 @@ Public Class EditingTests
         Ui.Run(Sub() Main.CopperPourToolStripButton.PerformClick())
     End Sub
 
-    ''' <summary>Job 32: Bottom mirrors parts, pours and vias across the 25 mm board (x to 250 - x) once; Top mirrors them back.</summary>
+    ''' <summary>Bottom mirrors parts, pours and vias across the 25 mm board (x to 250 - x) once; Top mirrors them back.</summary>
     <Fact>
     Public Sub BottomLayerMirrorsPartsPoursAndVias()
         Dim via As Integer
@@ -568,7 +568,7 @@ Public Class EditingTests
         Assert.Empty(Ui.Boxes)
     End Sub
 
-    ''' <summary>Job 33: moving the mouse shows the position under it in mm (Y from the bottom edge) and the zoom; the board is painted in the board colour.</summary>
+    ''' <summary>Moving the mouse shows the position under it in mm (Y from the bottom edge) and the zoom; the board is painted in the board colour.</summary>
     <Fact>
     Public Sub MouseMoveShowsThePositionUnderIt()
         Ui.Run(Sub()
@@ -585,7 +585,7 @@ Public Class EditingTests
         Assert.Empty(Ui.Boxes)
     End Sub
 
-    ''' <summary>Job 33: in pour mode a mouse within 30 pixels of the panel's right edge scrolls the view one pixel right.</summary>
+    ''' <summary>In pour mode a mouse within 30 pixels of the panel's right edge scrolls the view one pixel right.</summary>
     <Fact>
     Public Sub PourDragScrollsAtThePanelEdge()
         Try
@@ -604,7 +604,7 @@ Public Class EditingTests
         End Try
     End Sub
 
-    ''' <summary>Job 34: Enter in each of the sweep and scale boxes moves the focus to the parts list.</summary>
+    ''' <summary>Enter in each of the sweep and scale boxes moves the focus to the parts list.</summary>
     <Theory>
     <InlineData("StartFrequencyTextBox")>
     <InlineData("StopFrequencyTextBox")>

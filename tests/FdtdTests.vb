@@ -3,7 +3,7 @@ Imports Selrorio
 Imports FdtdSteps
 
 ''' <summary>
-''' FDTD simulation and antenna jobs 56, 62-70 and 126-129 (JOBS.md §D, §E, §N), on the
+''' FDTD simulation and antenna jobs, on the
 ''' port-line-port board of FdtdSteps with 1 mm cells so that a run takes seconds.
 ''' </summary>
 <Collection("UI")>
@@ -15,7 +15,7 @@ Public Class FdtdTests
     End Sub
 
     ''' <summary>
-    ''' Job 126: the settings window opens with the start-up values (0.5 mm = 25 mm / 50 points);
+    ''' The settings window opens with the start-up values (0.5 mm = 25 mm / 50 points);
     ''' Enter in dx gives 25 mm / 1 mm = 25 points, Enter in z points raises 2 to the minimum 3 and
     ''' dz to 10 mm / 3, Enter in dz 1 mm gives the 10 mm z height 10 points; Enter in margin and
     ''' port length stores them at once, without Update.
@@ -51,7 +51,7 @@ Public Class FdtdTests
     End Sub
 
     ''' <summary>
-    ''' Job 56: Update stores 1 mm cells (25 x 25 x 10 points for the 25 mm board and 10 mm of
+    ''' Update stores 1 mm cells (25 x 25 x 10 points for the 25 mm board and 10 mm of
     ''' air), 50 steps, PML 4, margins 3 and port length 4, and rebuilds the grid: without CPML
     ''' 25 + 2 x 3 = 31 cells across and (1.6 + 2 x 10) / 1 + 6 = 27.6, stored as 28, up, 26 908
     ''' cells. A Courant factor of 1 is refused with its message.
@@ -75,7 +75,7 @@ Public Class FdtdTests
     End Sub
 
     ''' <summary>
-    ''' Job 64: FDTD mode on builds the grid for the board (29 x 29 x 26 cells, the strip on layer
+    ''' FDTD mode on builds the grid for the board (29 x 29 x 26 cells, the strip on layer
     ''' 15 = 10 air + 2 margin + 2 substrate + 1) and shows the metal instead of the layout; off
     ''' puts the labels back.
     ''' </summary>
@@ -101,7 +101,7 @@ Public Class FdtdTests
         Assert.Empty(Ui.Boxes)
     End Sub
 
-    ''' <summary>Job 65: CPML on adds the 4 PML cells on both sides of every axis (29 to 37), off takes them away.</summary>
+    ''' <summary>CPML on adds the 4 PML cells on both sides of every axis (29 to 37), off takes them away.</summary>
     <Fact>
     Public Sub CpmlAddsThePmlCells()
         Ui.Run(Sub()
@@ -117,7 +117,7 @@ Public Class FdtdTests
         Assert.Empty(Ui.Boxes)
     End Sub
     ''' <summary>
-    ''' Job 66: two more copies of the line stand one 1 mm cell right of the port-line-port line and one
+    ''' Two more copies of the line stand one 1 mm cell right of the port-line-port line and one
     ''' cell below each other, leaving empty metal-layer cells between copper: column 15 (rows 12-16)
     ''' and row 17 (columns 16-18). Join horizontal rebuilds the grid with FDTD mode left on and fills
     ''' the column with metal, the strip's own update coefficient; (15, 11), with copper on one side
@@ -154,7 +154,7 @@ Public Class FdtdTests
     End Sub
 
     ''' <summary>
-    ''' Job 63: Start with FDTD mode on runs port 1 of the 50 ohm line for 300 steps of 1 mm cells
+    ''' Start with FDTD mode on runs port 1 of the 50 ohm line for 300 steps of 1 mm cells
     ''' (0 to 20 GHz, 10 points) and fills Frmmain.FDTDSParameterData. The nodal answer for a matched
     ''' lossless line is S21 = 1, S11 = 0; the FDTD gives at 0 Hz S21 0.94 and S11 0.40, so S21 is
     ''' near 1, S11 below it, |S11|² + |S21|² near 1 at 0 and 2 GHz, and S21 lags about 45 degrees
@@ -189,7 +189,7 @@ Public Class FdtdTests
     End Sub
 
     ''' <summary>
-    ''' Job 63, stopping: Stop during the run asks whether to save the S-parameter data; No goes on,
+    ''' Stopping: Stop during the run asks whether to save the S-parameter data; No goes on,
     ''' the second Stop's Yes ends the run early with the data so far.
     ''' </summary>
     <Fact>
@@ -218,7 +218,7 @@ Public Class FdtdTests
     End Sub
 
     ''' <summary>
-    ''' Issue 3: Escape pressed on the main window while the run's loop pumps messages goes through
+    ''' Escape pressed on the main window while the run's loop pumps messages goes through
     ''' KeyPreview to Frmmain_KeyDown and reaches the run's question; Yes ends the run.
     ''' </summary>
     <Fact>
@@ -243,7 +243,7 @@ Public Class FdtdTests
     End Sub
 
     ''' <summary>
-    ''' Job 67: with S11 and S22 ticked both ports are excited in turn; Simulate next port during
+    ''' With S11 and S22 ticked both ports are excited in turn; Simulate next port during
     ''' port 1 ends it early and port 2 runs its 100 steps.
     ''' </summary>
     <Fact>
@@ -269,7 +269,7 @@ Public Class FdtdTests
     End Sub
 
     ''' <summary>
-    ''' Jobs 68 and 62: antenna mode on builds the grid for radiation and shows the antenna data
+    ''' Antenna mode on builds the grid for radiation and shows the antenna data
     ''' window, which Window>Antenna data brings up again without a second copy; closing the window
     ''' leaves antenna mode.
     ''' </summary>
@@ -294,7 +294,7 @@ Public Class FdtdTests
     End Sub
 
     ''' <summary>
-    ''' Job 128: the antenna frequencies window (antenna data window, Update menu) adds 5 GHz and
+    ''' The antenna frequencies window (antenna data window, Update menu) adds 5 GHz and
     ''' 900 MHz in hertz, keeps them sorted and deletes the selected one.
     ''' </summary>
     <Fact>
@@ -325,7 +325,7 @@ Public Class FdtdTests
     End Sub
 
     ''' <summary>
-    ''' Job 129: the number-of-angles window shows 360; OK with 36 resizes the far-field arrays to
+    ''' The number-of-angles window shows 360; OK with 36 resizes the far-field arrays to
     ''' angles 0..36, writes the summary and closes; Cancel closes without a change.
     ''' </summary>
     <Fact>
@@ -360,7 +360,7 @@ Public Class FdtdTests
     End Sub
 
     ''' <summary>
-    ''' Jobs 63 (antenna run) and 127: with antenna frequencies 2 and 5 GHz and 36 angles, a 60-step
+    ''' With antenna frequencies 2 and 5 GHz and 36 angles, a 60-step
     ''' radiation run fills the far fields for both frequencies. After the angles window clears them,
     ''' Calculate for one frequency fills only the current one and Calculate for all the other; the
     ''' frequency steps stop at the last antenna frequency; the XY, XZ and YZ files of the current
@@ -444,7 +444,7 @@ Public Class FdtdTests
     End Sub
 
     ''' <summary>
-    ''' Job 70: after a 60-step run each of View>Ex..Hz ticks itself alone, and the field view reads
+    ''' After a 60-step run each of View>Ex..Hz ticks itself alone, and the field view reads
     ''' that component under the pointer: at 10.2, 7.2 mm, by port 1, cell (10 + 2, 7 + 2) of the
     ''' margin-2 grid on Z level 14. S-parameters draws the ticked S11 in its colour on the lower plot (with the
     ''' user's 0 to -40 dB limits); Wave switches it to the grid line plot, which draws Ez along the
@@ -520,7 +520,7 @@ Public Class FdtdTests
     End Sub
 
     ''' <summary>
-    ''' Job 69: the view-plane items set the sweep labels and variable; the Z level box keeps the
+    ''' The view-plane items set the sweep labels and variable; the Z level box keeps the
     ''' layer within 0 to 26; Enter in the step box shows that display step; a step that is not a
     ''' number gives the error box. Timer1, which would step the display on its own, stays off.
     ''' </summary>

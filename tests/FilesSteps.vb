@@ -2,7 +2,7 @@ Imports PartLayout
 Imports Selrorio
 
 ''' <summary>
-''' Steps for the file jobs (JOBS.md §A): a board built the way a user does, answers to Mono's file
+''' Steps for the file jobs: a board built the way a user does, answers to Mono's file
 ''' dialogs and the board read back part by part. Call them inside Ui.Run.
 ''' </summary>
 Friend Module FilesSteps

@@ -4,7 +4,7 @@ Imports Selrorio
 Imports FilesSteps
 
 ''' <summary>
-''' File jobs 1-13 (JOBS.md §A): new, open, save, sub-circuits, devices, exports and close, each
+''' File jobs: new, open, save, sub-circuits, devices, exports and close, each
 ''' through the main window's own menu item with Mono's file dialog answered.
 ''' </summary>
 <Collection("UI")>
@@ -37,7 +37,7 @@ Public Class FilesTests
         Assert.Empty(Ui.Boxes)
     End Sub
 
-    ''' <summary>Job 1: an unsaved board asks first; Yes keeps the board, No clears board, library, pour and data.</summary>
+    ''' <summary>An unsaved board asks first; Yes keeps the board, No clears board, library, pour and data.</summary>
     <Fact>
     Public Sub NewAsksFirstThenClearsTheBoardOnNo()
         Build(True)
@@ -63,7 +63,7 @@ Public Class FilesTests
     End Sub
 
     ''' <summary>
-    ''' Jobs 2 and 3: File>Save with "board_Far_Fields" typed writes that file, the suffix not added
+    ''' File>Save with "board_Far_Fields" typed writes that file, the suffix not added
     ''' twice; File>New, then File>Open of that file gives back every part (ports, line, via, label),
     ''' the library, the pour and both data sets.
     ''' </summary>
@@ -95,7 +95,7 @@ Public Class FilesTests
     End Sub
 
     ''' <summary>
-    ''' Job 4: Save without far fields writes name + "_Layout_Fieldsettings", the same bytes as the
+    ''' Save without far fields writes name + "_Layout_Fieldsettings", the same bytes as the
     ''' far-field file up to where that one adds the simulation state (marker 58685, version 1, 4).
     ''' Opening it gives the board back.
     ''' </summary>
@@ -118,7 +118,7 @@ Public Class FilesTests
     End Sub
 
     ''' <summary>
-    ''' Job 5: a saved board of a line and a via opened to the clipboard follows the cursor; a click
+    ''' A saved board of a line and a via opened to the clipboard follows the cursor; a click
     ''' at (150, 150) places both, the line's corner at the click and the via at its old offset
     ''' (-65.2, +75.2); the library takes both types. (With ports the paste stops: their list lines
     ''' lack the hidden port name it skips them by.)
@@ -162,7 +162,7 @@ Public Class FilesTests
     End Sub
 
     ''' <summary>
-    ''' Job 6: a device saved from port-line-port opens as library part 4, a sub-circuit whose one
+    ''' A device saved from port-line-port opens as library part 4, a sub-circuit whose one
     ''' inner part (the line; ports become its two connectors) takes type number 4 and part number 1;
     ''' selecting its line puts it on the cursor to paste.
     ''' </summary>
@@ -189,7 +189,7 @@ Public Class FilesTests
     End Sub
 
     ''' <summary>
-    ''' Job 7: File>Save as device with nodal and with FDTD S-parameters; each device, read back by
+    ''' File>Save as device with nodal and with FDTD S-parameters; each device, read back by
     ''' Open as device, holds its own data: the frequency in column 0 and S11, S12, S21, S22 in 1-4.
     ''' </summary>
     <Fact>
@@ -220,7 +220,7 @@ Public Class FilesTests
     End Sub
 
     ''' <summary>
-    ''' Job 8: File>Export>Gerber writes four files. Top copper: outline 10..35 x 262..287 mm (25 mm
+    ''' File>Export>Gerber writes four files. Top copper: outline 10..35 x 262..287 mm (25 mm
     ''' board, 10 mm offsets, Y from 297), the drawn pour and the upright line 3.136 x 5.371 mm ending
     ''' at (12.5, 12.5): X 19.364..22.5, Y 274.5..279.871. Drill file: tool T11 of 0.8 mm, the via
     ''' flashed at its position less half its 1 mm size. Plot file: header and outline. Fourth: empty.
@@ -252,7 +252,7 @@ Public Class FilesTests
     End Sub
 
     ''' <summary>
-    ''' Jobs 9 and 10: the two S-parameter exports of each kind write every point of their data,
+    ''' The two S-parameter exports of each kind write every point of their data,
     ''' Touchstone-like with tabs to the name as typed, and with separator 7118 to name + 7761.
     ''' Point 3 is at 1.5 GHz with S11 0.4 (nodal) or 0.8 (FDTD) at 15 degrees.
     ''' </summary>
@@ -279,7 +279,7 @@ Public Class FilesTests
     End Sub
 
     ''' <summary>
-    ''' Job 11: each far-field cut writes, for points 0 to 40, a D-theta and a D-phi slice of 361
+    ''' Each far-field cut writes, for points 0 to 40, a D-theta and a D-phi slice of 361
     ''' angles as frequency, angle and value: XY with the phi angles of column 0 (after a title),
     ''' XZ and YZ with the theta angles of columns 1 and 2. The FDTD run that fills the arrays stops
     ''' in its initialisation here, so the test sizes and fills them as it would.
@@ -317,7 +317,7 @@ Public Class FilesTests
     End Sub
 
     ''' <summary>
-    ''' Job 12: with the device saved from the nodal data on the cursor, the three device exports
+    ''' With the device saved from the nodal data on the cursor, the three device exports
     ''' write Z = 50 (I + S)(I - S)^-1, Y = Z^-1 and S itself for every point, as worked by hand for
     ''' point 0: Z11 63.016, Z12 14.289 at -10, Z21 15.588 at 10, Z22 66.913 ohm; Y12 0.003578 S at 170.
     ''' </summary>
@@ -344,7 +344,7 @@ Public Class FilesTests
     End Sub
 
     ''' <summary>
-    ''' Job 13: closing with an unsaved board asks first; Yes keeps the window open and writes no
+    ''' Closing with an unsaved board asks first; Yes keeps the window open and writes no
     ''' settings; No closes it and writes the settings file.
     ''' </summary>
     <Fact>

@@ -1,7 +1,7 @@
 Imports PartLayout
 Imports Selrorio
 
-''' <summary>Parts window (JOBS.md §J, jobs 51, 107-117) and Properties window (jobs 52, 118).</summary>
+''' <summary>Parts window and Properties window.</summary>
 <Collection("UI")>
 Public Class PartsTests
     Implements IDisposable
@@ -29,7 +29,7 @@ Public Class PartsTests
         End Get
     End Property
 
-    ''' <summary>Jobs 51, 107: toolbar, Run and Window menu each open the window loaded with the main form's substrate.</summary>
+    ''' <summary>Toolbar, Run and Window menu each open the window loaded with the main form's substrate.</summary>
     <Fact>
     Public Sub PartsWindowOpensFromToolbarRunAndWindowMenu()
         For Each opener As ToolStripItem In Ui.Read(Function() New ToolStripItem() {Main.NewpartToolStripButton, Main.NewpartToolStripMenuItem, Main.PartsWindowToolStripMenuItem})
@@ -47,7 +47,7 @@ Public Class PartsTests
         Next
     End Sub
 
-    ''' <summary>Job 108: each of the 17 types offers synthesis, analysis or a device file as its case says, with its picture.</summary>
+    ''' <summary>Each of the 17 types offers synthesis, analysis or a device file as its case says, with its picture.</summary>
     <Fact>
     Public Sub EveryPartTypeSetsUpTheForm()
         For i = 0 To 16
@@ -63,7 +63,7 @@ Public Class PartsTests
         Next
     End Sub
 
-    ''' <summary>Job 109: a 50 ohm line synthesized at the 1 GHz design frequency analyses back to 50 ohm and 60 degrees.</summary>
+    ''' <summary>A 50 ohm line synthesized at the 1 GHz design frequency analyses back to 50 ohm and 60 degrees.</summary>
     <Fact>
     Public Sub MicrostripFor50OhmAnalysesBackTo50Ohm()
         Ui.Run(Sub()
@@ -89,7 +89,7 @@ Public Class PartsTests
         Assert.Empty(Ui.Boxes)
     End Sub
 
-    ''' <summary>Job 109 for coupled lines (with the window's 15 dB coupling), radial stub and via.</summary>
+    ''' <summary>Synthesis for coupled lines (with the window's 15 dB coupling), radial stub and via.</summary>
     <Fact>
     Public Sub CoupledLinesRadialStubAndViaSynthesize()
         Ui.Run(Sub()
@@ -128,7 +128,7 @@ Public Class PartsTests
         Assert.Empty(Ui.Boxes)
     End Sub
 
-    ''' <summary>Job 110: port 1, a 50 ohm line, port 2 and a 50 ohm lumped part go into the library.</summary>
+    ''' <summary>Port 1, a 50 ohm line, port 2 and a 50 ohm lumped part go into the library.</summary>
     <Fact>
     Public Sub AddPutsPartsIntoTheLibrary()
         Dim lines As New List(Of Integer)
@@ -154,7 +154,7 @@ Public Class PartsTests
                End Sub)
     End Sub
 
-    ''' <summary>Job 110 refusals: a port number used twice, a lumped value without its letter, a wire value that is no number.</summary>
+    ''' <summary>Refusals: a port number used twice, a lumped value without its letter, a wire value that is no number.</summary>
     <Theory>
     <InlineData(5, "1")>
     <InlineData(0, "50")>
@@ -173,7 +173,7 @@ Public Class PartsTests
                End Sub)
     End Sub
 
-    ''' <summary>Job 111: Replace with no library line chosen says so and changes nothing.</summary>
+    ''' <summary>Replace with no library line chosen says so and changes nothing.</summary>
     <Fact>
     Public Sub ReplaceWithoutAChosenLineSaysSo()
         Ui.Run(Sub() BoardSteps.AddPort(1))
@@ -183,7 +183,7 @@ Public Class PartsTests
     End Sub
 
     ''' <summary>
-    ''' Job 115: a two-port file chosen in the Open dialog becomes the device, Add puts it in the
+    ''' A two-port file chosen in the Open dialog becomes the device, Add puts it in the
     ''' library, a second click before Add opens nothing. The option line may be indented, and a
     ''' row's last number is read whole.
     ''' </summary>
@@ -211,7 +211,7 @@ Public Class PartsTests
                End Sub)
     End Sub
 
-    ''' <summary>Job 116: the Footprint button opens the footprint window and clears the footprint name.</summary>
+    ''' <summary>The Footprint button opens the footprint window and clears the footprint name.</summary>
     <Fact>
     Public Sub FootprintButtonOpensTheFootprintWindow()
         Ui.Run(Sub()
@@ -226,7 +226,7 @@ Public Class PartsTests
                End Sub)
     End Sub
 
-    ''' <summary>Job 117: substrate boxes write the main form's values as they are typed.</summary>
+    ''' <summary>Substrate boxes write the main form's values as they are typed.</summary>
     <Fact>
     Public Sub SubstrateBoxesWriteTheMainForm()
         Try
@@ -252,7 +252,7 @@ Public Class PartsTests
     End Sub
 
     ''' <summary>
-    ''' Job 117: closing the window writes the global boxes back; the loss tangent reads "value,
+    ''' Closing the window writes the global boxes back; the loss tangent reads "value,
     ''' separator, frequency, unit", and a frequency with no unit (the placeholder units never match)
     ''' is taken in hertz instead of ending in an error.
     ''' </summary>
@@ -277,7 +277,7 @@ Public Class PartsTests
     End Sub
 
     ''' <summary>
-    ''' Job 113: Renumber numbers the library 1, 2, 3 in list order and puts the number before the
+    ''' Renumber numbers the library 1, 2, 3 in list order and puts the number before the
     ''' colon of each line; lines get the "number:text" form the code expects, as the placeholder
     ''' strings carry no colon.
     ''' </summary>
@@ -301,7 +301,7 @@ Public Class PartsTests
                End Sub)
     End Sub
 
-    ''' <summary>Job 52: toolbar, Run and Window menu each show the Properties window; Cancel closes it.</summary>
+    ''' <summary>Toolbar, Run and Window menu each show the Properties window; Cancel closes it.</summary>
     <Fact>
     Public Sub PropertiesWindowOpensAndCancelCloses()
         For Each opener As ToolStripItem In Ui.Read(Function() New ToolStripItem() {Main.PropertiesToolStripButton, Main.PropertiesWindowToolStripMenuItem, Main.PropertiesWindowToolStripMenuItem1})

@@ -3,7 +3,7 @@ Imports PartLayout
 Imports Selrorio
 
 ''' <summary>
-''' Jobs 71-74: printing the board artwork, print preview, page setup and the print options. The
+''' Printing the board artwork, print preview, page setup and the print options. The
 ''' board is two copper pours drawn with the mouse; the Settings window sets the print offsets to
 ''' top (20, 30) mm, bottom (80, 30) mm and the alignment offset to 3 mm. Under Mono the print,
 ''' preview and page setup windows need a running print server with a printer (cups with the

@@ -2,7 +2,7 @@ Imports PartLayout
 Imports Selrorio
 
 ''' <summary>
-''' Jobs 53-54, 84-87 and 124-139: board size, settings, the Debug menu (licence check and
+''' Board size, settings, the Debug menu (licence check and
 ''' deactivation through the refusing stand-in, new file system, About), the Q factor, copper-pour
 ''' rectangle, coil select, net list windows and the splash screen.
 ''' </summary>
