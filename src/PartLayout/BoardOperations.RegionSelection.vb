@@ -122,14 +122,10 @@ Partial Module BoardOperations
                     If partTemp.part.partType = Viass Then
                         Dim foundNodePin5Flag As Boolean = False
                         Dim pin5DevicePart As partObjectClass = Nothing
-                        Dim boardComponentsTopWireTemp1 As ArrayList
-                        ' This is the same ArrayList object as boardComponentsTop, not a copy, so
-                        ' the clears below change boardComponentsTop itself.
-                        boardComponentsTopWireTemp1 = boardComponentsTop
                         Dim newCount1 As Integer
-                        If boardComponentsTopWireTemp1.Count > 0 Then
-                            For newCount1 = 0 To boardComponentsTopWireTemp1.Count - 1
-                                pin5DevicePart = boardComponentsTopWireTemp1(newCount1)
+                        If boardComponentsTop.Count > 0 Then
+                            For newCount1 = 0 To boardComponentsTop.Count - 1
+                                pin5DevicePart = boardComponentsTop(newCount1)
                                 If partTemp.part.node5 = pin5DevicePart.part.node5 Then
                                     duplicateCount.Add(newCount1)
                                     foundNodePin5Flag = True
@@ -138,9 +134,9 @@ Partial Module BoardOperations
                             Next
 
                             If foundNodePin5Flag = True Then
-                                For newCount1 = 0 To boardComponentsTopWireTemp1.Count - 1
+                                For newCount1 = 0 To boardComponentsTop.Count - 1
                                     Dim boardVariable As partObjectClass
-                                    boardVariable = boardComponentsTopWireTemp1(newCount1)
+                                    boardVariable = boardComponentsTop(newCount1)
 
                                     If pin5DevicePart.part.node1 = boardVariable.part.node1 Then
                                         boardVariable.part.node1 = 0
@@ -154,7 +150,7 @@ Partial Module BoardOperations
                                     If pin5DevicePart.part.node2 = boardVariable.part.node2 Then
                                         boardVariable.part.node2 = 0
                                     End If
-                                    boardComponentsTopWireTemp1(newCount1) = boardVariable
+                                    boardComponentsTop(newCount1) = boardVariable
                                 Next
                             End If
                         End If

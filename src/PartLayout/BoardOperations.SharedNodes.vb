@@ -114,7 +114,7 @@ Module BoardOperations
     ''' was newly added to the pool.
     ''' </summary>
     Public Function MergeSharedNodes(ByRef parts As ArrayList, ByRef device As partObjectClass) As Boolean
-        Dim pp1 As New partObjectClass
+        Dim pp1 As partObjectClass
         Dim pp2 As New partObjectClass
         Dim nodes1(4), nodes2(4), nodes2OR(4), nPorts1, nPorts2, i As Integer
         Dim k, l, m, partIndex As Integer
@@ -320,7 +320,7 @@ Module BoardOperations
     Public Sub PlacePartNearNode(ByRef parts As ArrayList, ByRef device As partObjectClass, ByVal length As Single, ByVal offset As Single)
         Dim i As Integer
         Dim nodes1(4), nodes2(4) As Integer
-        Dim pp1 As New partObjectClass
+        Dim pp1 As partObjectClass
         nodes1(1) = device.part.node1
         nodes1(2) = device.part.node2
         nodes1(3) = device.part.node3

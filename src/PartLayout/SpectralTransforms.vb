@@ -32,7 +32,7 @@ Module SpectralTransforms
             orderedValues(valueIndex).re = data(dim0Index, dim1Index, valueIndex, dim3Index)
         Next
 
-        Dim b0SizeIsBinary0Power0 As Boolean = False
+        Dim firstSetBitFound As Boolean = False
         Dim multipleBits As Boolean = False
         ' shiftCount ends as the lowest set bit's position, e.g. 8 gives 3; a second set bit means
         ' not a power of two.
@@ -43,8 +43,8 @@ Module SpectralTransforms
         For bitIndex = 0 To 15
 
             If (remainingBits And &H1) Then
-                If b0SizeIsBinary0Power0 = False Then
-                    b0SizeIsBinary0Power0 = True ' Size is binary power of 0; first bit equal to 1
+                If firstSetBitFound = False Then
+                    firstSetBitFound = True ' Size is binary power of 0; first bit equal to 1
                     shiftCount = bitIndex ' Times of shift
                 Else
                     multipleBits = True
