@@ -91,26 +91,26 @@ Partial Module PartPlacement
                     ' The position shift reads length before it is set to 0, so that order must
                     ' stay.
                     If nodes(n).currentpartNode = 1 Then
-                        partObj.part.positionY = partObj.part.positionY - partObj.part.length * 10000
+                        partObj.part.positionY = partObj.part.positionY - partObj.part.length * Frmmain.partScale
                         ' Width comes from the node points in board units. For example, point2.X -
                         ' point1.X = 50000 gives width 5.
-                        partObj.part.width = (partObj.part.point2.X - partObj.part.point1.X) / 10000
+                        partObj.part.width = (partObj.part.point2.X - partObj.part.point1.X) / Frmmain.partScale
                         partObj.part.length = 0
 
                     ElseIf nodes(n).currentpartNode = 2 Then
-                        partObj.part.width = (partObj.part.point3.X - partObj.part.point4.X) / 10000
+                        partObj.part.width = (partObj.part.point3.X - partObj.part.point4.X) / Frmmain.partScale
                         partObj.part.length = 0
                     End If
 
                 Else
                     If nodes(n).currentpartNode = 1 Then
-                        partObj.part.width = (partObj.part.point2.Y - partObj.part.point1.Y) / 10000
-                        ' On horizontal parts length is scaled by 10000 before the shift. On
-                        ' vertical parts it is too.
-                        partObj.part.positionX = partObj.part.positionX - partObj.part.length * 10000
+                        partObj.part.width = (partObj.part.point2.Y - partObj.part.point1.Y) / Frmmain.partScale
+                        ' Length is scaled by partScale before the shift, on horizontal and vertical
+                        ' parts alike.
+                        partObj.part.positionX = partObj.part.positionX - partObj.part.length * Frmmain.partScale
                         partObj.part.length = 0
                     ElseIf nodes(n).currentpartNode = 2 Then
-                        partObj.part.width = (partObj.part.point3.Y - partObj.part.point4.Y) / 10000
+                        partObj.part.width = (partObj.part.point3.Y - partObj.part.point4.Y) / Frmmain.partScale
                         partObj.part.length = 0
                     End If
                 End If
