@@ -82,8 +82,9 @@ Partial Module BoardOperations
     Public Function PhaseAngleDegrees(ByVal x As Double, ByVal y As Double) As Double
         ' Atan of the quotient gives -90 to 90 degrees; a negative x moves it by 180 into its
         ' quadrant. x = 0 gives +/-90 through an infinite quotient, and x = y = 0 gives NaN.
-        If x < 0 Then Return Atan(y / x) * 180 / PI + If(y >= 0, 180, -180)
-        Return Atan(y / x) * 180 / PI
+        Dim angle As Double = Atan(y / x) * 180 / PI
+        If x < 0 Then angle += If(y >= 0, 180, -180)
+        Return angle
     End Function
 
     Public Function DecibelsFromRatio(ByVal f As Double) As Double
