@@ -631,9 +631,11 @@ Public Class CalculatorTests
                    first = Main.partsListBox.Items.Count
                    Mouse(a.InputImpedanceTextBox, "OnMouseDoubleClick", 2, 2, MouseButtons.Left, 2)
                    Mouse(a.OutputImpedanceTextBox, "OnMouseDoubleClick", 2, 2, MouseButtons.Left, 2)
-                   ' The noise circle puts Z NFmin (from S22, 50 (1 + 0.4) / (1 - 0.4) = 116.67 ohm) in the box.
+                   ' The noise circle puts Z NFmin, the impedance of gamma opt, in the box: 50 (1 + 0.2) / (1 - 0.2),
+                   ' where the device's S22 of 0.4 would give 116.67 ohm. Gamma opt is typed with a capital J.
+                   a.GammaOptTextBox.Text = "0.2 + 0J"
                    a.CalculateNoiseCircleButton.PerformClick()
-                   Near(50 * 1.4 / 0.6, CDbl(a.SpecificGainTextBox.Text.Split(" "c)(0)), 0.0001)
+                   Near(50 * 1.2 / 0.8, CDbl(a.SpecificGainTextBox.Text.Split(" "c)(0)), 0.0001)
                    Mouse(a.SpecificGainTextBox, "OnMouseDoubleClick", 2, 2, MouseButtons.Left, 2)
                    ' doLumped knows a complex value by a marker that is a hidden string, which the
                    ' "a + bi" text lacks here; it reports each value as not parsed, so no part is added.

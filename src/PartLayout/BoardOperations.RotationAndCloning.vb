@@ -201,8 +201,8 @@ Partial Module BoardOperations
     ''' <summary>
     ''' Takes the last "j", or the last "i" if there is none, as the end of the number, then splits
     ''' at the last "+", or the last "-" if there is none. Example: "50-25j" gives re 50, im -25;
-    ''' "50 + 25i" gives re 50, im 25; "-25j" gives re 0, im -25. Text with
-    ''' neither letter gives 0 + 0j.
+    ''' "50 + 25i" gives re 50, im 25; "-25j" gives re 0, im -25. Either letter may be a capital.
+    ''' Text with neither letter gives 0 + 0j.
     ''' </summary>
     Public Function ParseComplexNumber(ByVal text As String) As ComplexNumbersModule.ComplexNumber
         Dim location As Integer
@@ -212,7 +212,7 @@ Partial Module BoardOperations
 
         Dim complexImpedance As ComplexNumbersModule.ComplexNumber
 
-        If text.Contains("j") Or text.Contains("i") Then
+        If LCase(text).Contains("j") Or LCase(text).Contains("i") Then
             value = LCase(text)
             location = InStrRev(value, "j")
             If location = 0 Then

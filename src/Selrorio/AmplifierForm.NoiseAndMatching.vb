@@ -32,7 +32,7 @@ Partial Public Class AmplifierForm
 
             Dim gamma As ComplexNumber
 
-            Dim string1 = S22TextBox.Text
+            Dim string1 = GammaOptTextBox.Text
             gamma = GetComplexNumberFromStringRe_Im(string1)
 
             gamma = ComplexGammaToImpedance(gamma)

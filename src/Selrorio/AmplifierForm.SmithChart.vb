@@ -453,10 +453,11 @@ Partial Public Class AmplifierForm
 #Region "String Converstions"
 
     Public Function GetComplexNumberFromStringRe_Im(ByVal s As String) As ComplexNumber
-        ' The checks run in order. An "i" or "j", as ComplexToString writes, means rectangular
-        ' form, even if a tab is also present; otherwise a tab means magnitude/angle. Anything else
-        ' returns 0+j0 with no error. A Nothing string throws NullReferenceException on Contains.
-        If s.Contains("i") Or s.Contains("j") Then ' we are dealing with Re/Im numbers
+        ' The checks run in order. An "i" or "j" of either case, as ComplexToString writes, means
+        ' rectangular form, even if a tab is also present; otherwise a tab means magnitude/angle.
+        ' Anything else returns 0+j0 with no error. A Nothing string throws NullReferenceException
+        ' on Contains.
+        If LCase(s).Contains("i") Or LCase(s).Contains("j") Then ' we are dealing with Re/Im numbers
             Return BoardOperations.ParseComplexNumber(s)
         ElseIf s.Contains(Chr(9)) Then ' use the Tab to check for (Mag;Ang) pairs
             ' string has the format mag/ang else convert it to complex form
