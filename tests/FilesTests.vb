@@ -341,6 +341,33 @@ Public Class FilesTests
         Assert.Equal(8, y.Length)
         Assert.Equal({0, 0.016754, 0, 0.003578, 170, 0.003903, -170, 0.015778, 0}, numbers(y(3), "7118").Select(Function(v) Math.Round(v, 6)))
         Assert.Equal(Ui.Read(Function() Rows(Frmmain.SParameterData, vbTab)), File.ReadAllLines(Named("s.s2p")).Skip(3))
+        ' In the log format each magnitude is written in dB: 20 log10 |S11|.
+        Try
+            Frmmain.magAngCSVFlag = False : Frmmain.logCSVFlag = True
+            Click(Function() MainWindow().DeviceSParametersToolStripMenuItem, Named("slog"))
+        Finally
+            Frmmain.magAngCSVFlag = True : Frmmain.logCSVFlag = False
+        End Try
+        Dim s11 = Ui.Read(Function() Frmmain.SParameterData.sParameters(0, 0, 0).mag)
+        Assert.Equal(20 * Math.Log10(s11), numbers(File.ReadAllLines(Named("slog.s2p"))(3), vbTab)(1), 3)
+    End Sub
+
+    ''' <summary>A port placed before its line is still linked to the line's node in the saved device.</summary>
+    <Fact>
+    Public Sub SaveAsDeviceLinksAPortPlacedBeforeItsLine()
+        Ui.Run(Sub() FilesSteps.AddLibrary())
+        Ui.Run(Sub()
+                   PlaceAt(0, 113.3, 133.0)
+                   PlaceAt(1, 125, 125, 1)
+                   PlaceAt(2, 113.3, 79.3)
+                   MainWindow().CursorOffToolStripButton.PerformClick()
+                   JoinAt(109.4, 125)
+                   JoinAt(109.4, 71.3)
+                   FillSParameters(Frmmain.SParameterData, 4)
+               End Sub)
+        Click(Function() MainWindow().SParametersToolStripMenuItem2, Named("first"))
+        Click(Function() MainWindow().OpenAsDeviceToolStripMenuItem, Named("first.CKT"))
+        Ui.Run(Sub() Assert.Equal(2, DirectCast(Frmmain.parts(3), partObjectClass).part.numberOfPorts))
     End Sub
 
     ''' <summary>

@@ -437,7 +437,7 @@ Partial Module BoardOperations
                     Else
                         For portIndex = 0 To partArray.Count - 1
                             Dim tempPortObject As partObjectClass = partArray(portIndex)
-                            If tempPortObject.part.partType = Frmmain.Portt Then
+                            If tempPortObject.part.partType = Frmmain.Portt And tempPortObject IsNot tempPart Then
                                 ' Only nodes above zero match, and a renumbered port is negative,
                                 ' so each port links to at most one pin. Within one part, the
                                 ' ElseIf chain lets node1 win over node2 to node4.

@@ -76,10 +76,10 @@ Partial Public Class Frmmain
 
                             ' The log field is derived from mag, so these lines must stay after
                             ' the magnitude lines above.
-                            spd.sParameters(j, 0, 0).log = ChartUtilities.DecibelToLinear(spd.sParameters(j, 0, 0).mag)
-                            spd.sParameters(j, 0, 1).log = ChartUtilities.DecibelToLinear(spd.sParameters(j, 0, 1).mag)
-                            spd.sParameters(j, 1, 0).log = ChartUtilities.DecibelToLinear(spd.sParameters(j, 1, 0).mag)
-                            spd.sParameters(j, 1, 1).log = ChartUtilities.DecibelToLinear(spd.sParameters(j, 1, 1).mag)
+                            spd.sParameters(j, 0, 0).log = BoardOperations.DecibelsFromRatio(spd.sParameters(j, 0, 0).mag)
+                            spd.sParameters(j, 0, 1).log = BoardOperations.DecibelsFromRatio(spd.sParameters(j, 0, 1).mag)
+                            spd.sParameters(j, 1, 0).log = BoardOperations.DecibelsFromRatio(spd.sParameters(j, 1, 0).mag)
+                            spd.sParameters(j, 1, 1).log = BoardOperations.DecibelsFromRatio(spd.sParameters(j, 1, 1).mag)
 
                         Next
 
