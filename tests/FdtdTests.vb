@@ -352,11 +352,16 @@ Public Class FdtdTests
                    Assert.Equal(36, Frmmain.noOfAngles)
                    window.NumberOfAnglesToolStripMenuItem.PerformClick()
                    form = Application.OpenForms.OfType(Of NumberOfAnglesFrm)().Single()
+                   ' Text that is no number gives an error box and leaves the count and the window.
+                   form.NoOfAnglesTextBox.Text = "abc"
+                   form.OKButton.PerformClick()
+                   Assert.Equal(36, Frmmain.noOfAngles)
+                   Assert.Same(form, Application.OpenForms.OfType(Of NumberOfAnglesFrm)().Single())
                    form.NoOfAnglesTextBox.Text = "360"
                    form.OKButton.PerformClick()
                    window.Close()
                End Sub)
-        Assert.Empty(Ui.Boxes)
+        Assert.Contains("Error reading the number of angles.", Assert.Single(Ui.Boxes))
     End Sub
 
     ''' <summary>

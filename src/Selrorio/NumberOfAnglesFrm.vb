@@ -10,8 +10,13 @@ Public Class NumberOfAnglesFrm
     End Sub
 
     Private Sub OKButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OKButton.Click
-        ' Non-numeric text makes CInt throw before the angle count changes.
-        Frmmain.noOfAngles = CInt(NoOfAnglesTextBox.Text)
+        ' Non-numeric text is reported and the angle count stays as it was.
+        Try
+            Frmmain.noOfAngles = CInt(NoOfAnglesTextBox.Text)
+        Catch ex As Exception
+            PartLayout.ChartUtilities.ShowErrorMessage("Error reading the number of angles.", ex)
+            Exit Sub
+        End Try
         ' The far-field storage is resized before redisplay so it matches the new count.
         Frmmain.Redim_Farfield(Frmmain.FDTDNoOfPoints, Frmmain.noOfAngles, 2)
         My.Forms.NumberOfAnglesFrm.Close()
