@@ -586,6 +586,33 @@ Public Class FootprintTests
                End Sub, Answers(tdp, "123"))
     End Sub
 
+    ''' <summary>
+    ''' Send checks each device on its own pads: two two-port devices and a three-port one whose
+    ''' pads are named input, output and input2 are all complete, and every pad keeps its device.
+    ''' </summary>
+    <Fact>
+    Public Sub SendChecksEachDeviceOnItsOwnPads()
+        Dim f = Editor()
+        Dim tdp = TwoPort(), fou = FourPort()
+        Ui.Run(Sub()
+                   For added = 1 To 3
+                       f.AddDeviceButton.PerformClick()
+                   Next
+                   f.PortToolStripMenuItem.PerformClick()
+                   For Each pad In {New With {.Device = 1, .Name = "input", .X = 200, .Y = 200}, New With {.Device = 1, .Name = "output", .X = 400, .Y = 200},
+                                    New With {.Device = 2, .Name = "input", .X = 200, .Y = 350}, New With {.Device = 2, .Name = "output", .X = 400, .Y = 350},
+                                    New With {.Device = 3, .Name = "input", .X = 200, .Y = 500}, New With {.Device = 3, .Name = "output", .X = 400, .Y = 500},
+                                    New With {.Device = 3, .Name = "input2", .X = 300, .Y = 600}}
+                       f.DeviceNumberTextBox.Text = CStr(pad.Device)
+                       PlacePad(f, f.SquarePadToolStripButton, "1", "1", pad.X, pad.Y, pad.Name)
+                   Next
+                   f.SendButton.PerformClick()
+                   Assert.Equal({0, 0, 1, 1, 2, 2, 2}, f.partObj.multipleDevice.padArray.padArrayList.Cast(Of PadClass)().Select(Function(p) p.deviceNumber).ToArray())
+                   Assert.Single(Frmmain.devicePartArrayList)
+                   AppAccessors.Forms.MainForm.partsFrm.Close()
+               End Sub, Answers(tdp, tdp, fou, "123"))
+    End Sub
+
     <Fact>
     Public Sub SendChecksTransformerWindings()
         Dim f = Editor()

@@ -51,8 +51,8 @@ Namespace Selrorio
                 For devicePortNum = 0 To part.multipleDevice.padArray.padArrayList.Count - 1
                     pin = part.multipleDevice.padArray.padArrayList(devicePortNum)
                     pinNum = pin.portName.ToLower
-                    ' Every pad is visited for every device. A pad that lacks this device's number
-                    ' or one of its port names reaches an Else and gets deviceNumber -1.
+                    ' Every pad is visited for every device. A pad of this device that lacks one of
+                    ' its port names gets deviceNumber -1; pads of other devices are left alone.
                     Select Case lookAtDevice.noOfPorts
                         Case DeviceClass.NumberOfPorts.FourPort
                             'four port device
@@ -64,7 +64,7 @@ Namespace Selrorio
                                 pinPort2Input = True
                             ElseIf ((pinNum = "output2") And pin.deviceNumber = deviceNum) Then
                                 pinPort2Output = True
-                            Else
+                            ElseIf (pin.deviceNumber = deviceNum) Then
                                 pin.deviceNumber = -1
                             End If
 
@@ -82,7 +82,7 @@ Namespace Selrorio
                                 pinPort1Output = True
                             ElseIf ((pinNum = "input2") And pin.deviceNumber = deviceNum) Then
                                 pinPort2Input = True
-                            Else
+                            ElseIf (pin.deviceNumber = deviceNum) Then
                                 pin.deviceNumber = -1
                             End If
 
@@ -96,7 +96,7 @@ Namespace Selrorio
                                 pinPort1Input = True
                             ElseIf ((pinNum = "output") And pin.deviceNumber = deviceNum) Then
                                 pinPort1Output = True
-                            Else
+                            ElseIf (pin.deviceNumber = deviceNum) Then
                                 pin.deviceNumber = -1
                             End If
 
@@ -104,7 +104,7 @@ Namespace Selrorio
                             'one port device
                             If (pinNum = "input" And pin.deviceNumber = deviceNum) Then
                                 pinPort1Input = True
-                            Else
+                            ElseIf (pin.deviceNumber = deviceNum) Then
                                 pin.deviceNumber = -1
                             End If
                     End Select
@@ -137,7 +137,8 @@ Namespace Selrorio
 
                     Case DeviceClass.NumberOfPorts.ThreePort
                         'three port device
-                        If (threePortInput2 Or threePortOutput1 Or threePortInput1) Then
+                        ' input2 belongs to both namings, so input1 and output1 alone choose them.
+                        If (threePortOutput1 Or threePortInput1) Then
                             noPortConnectedFlag = False
                         Else : noPortConnectedFlag = True
                         End If
@@ -153,7 +154,7 @@ Namespace Selrorio
                                 ' pin is missing
                                 ChartUtilities.ShowMessage("pin6" & CStr(deviceNum + 1))
                             End If
-                        ElseIf (((pinPort1Input And pinPort1Output And pinPort2Input) = False) And (noPortConnectedFlag = True)) Then
+                        ElseIf (((pinPort1Input And pinPort1Output And threePortInput2) = False) And (noPortConnectedFlag = True)) Then
                             needConnection(deviceNum + 1) = True
                             If (pinPort1Input = False) Then
                                 ' pin is missing
@@ -161,7 +162,7 @@ Namespace Selrorio
                             ElseIf (pinPort1Output = False) Then
                                 ' pin is missing
                                 ChartUtilities.ShowMessage("pin1" & CStr(deviceNum + 1))
-                            ElseIf (pinPort2Input = False) Then
+                            ElseIf (threePortInput2 = False) Then
                                 ' pin is missing
                                 ChartUtilities.ShowMessage("pin2" & CStr(deviceNum + 1))
                             End If
