@@ -213,6 +213,25 @@ Public Class EditingTests
         Assert.Empty(Ui.Boxes)
     End Sub
 
+    ''' <summary>A junction between a radial stub and a line is as wide as the mean of the stub's 1.7 mm, taken in metres, and the line's 2 mm.</summary>
+    <Fact>
+    Public Sub JunctionBesideARadialStubTakesTheStubWidthInMetres()
+        Ui.Run(Sub()
+                   Dim make = Function(type As String, number As Integer, width As Single, node As Integer)
+                                  Dim p As New partObjectClass
+                                  p.part.partType = type : p.part.partNumber = number : p.part.width = width
+                                  p.part.numberOfPorts = 1 : p.part.node1 = node
+                                  Return p
+                              End Function
+                   Dim junction = make(Frmmain.Junctionn, 1, 0.002F, 5)
+                   junction.part.node2 = 6 : junction.part.node3 = 7
+                   Frmmain.boardComponentsTop.AddRange({junction, make(Frmmain.Radial_Stubb, 2, 1.7F, 5), make(Frmmain.Microstriplinee, 3, 0.002F, 6), make(Frmmain.Microstriplinee, 4, 0.002F, 7)})
+                   Dim rect = Frmmain.LayoutBoxMain.ReturnJunctionRectangle(junction.part, New RectangleF(0, 0, 1, 1), 1, 1)
+                   Frmmain.boardComponentsTop.Clear()
+                   Assert.Equal(0.00185, CDbl(rect.Width), 6)
+               End Sub)
+    End Sub
+
     ''' <summary>Edit menu: Cut removes the parts in the rectangle; Paste brings them back at the left click (a right click pastes nothing).</summary>
     <Fact>
     Public Sub CutAndPasteMoveTheRegion()

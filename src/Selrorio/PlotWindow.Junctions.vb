@@ -53,10 +53,10 @@ Partial Public Class PlotWindow
                                             width(0) = P.part.width
                                         End If
 
-                                        ' Radial stub widths are divided by 1000 before use, so
-                                        ' 500 becomes 0.5.
+                                        ' A radial stub keeps its width in mm, so it is compared
+                                        ' in metres, divided by 1000: 500 becomes 0.5.
                                         If P.part.partType = Frmmain.Radial_Stubb Then
-                                            width(0) = width(0) / 1000
+                                            width(0) = Math.Min(junctionPart.width, P.part.width / 1000)
                                         End If
 
                                         ' partHeight keeps only the first counted width.
@@ -83,7 +83,7 @@ Partial Public Class PlotWindow
                                         End If
 
                                         If P.part.partType = Frmmain.Radial_Stubb Then
-                                            width(1) = width(1) / 1000
+                                            width(1) = Math.Min(junctionPart.width, P.part.width / 1000)
                                         End If
 
                                         If partFound = False Then
@@ -109,7 +109,7 @@ Partial Public Class PlotWindow
                                         End If
 
                                         If P.part.partType = Frmmain.Radial_Stubb Then
-                                            width(2) = width(2) / 1000
+                                            width(2) = Math.Min(junctionPart.width, P.part.width / 1000)
                                         End If
 
                                         If partFound = False Then
@@ -135,7 +135,7 @@ Partial Public Class PlotWindow
                                         End If
 
                                         If P.part.partType = Frmmain.Radial_Stubb Then
-                                            width(3) = width(3) / 1000
+                                            width(3) = Math.Min(junctionPart.width, P.part.width / 1000)
                                         End If
 
                                         If partFound = False Then
