@@ -232,6 +232,28 @@ Public Class EditingTests
                End Sub)
     End Sub
 
+    ''' <summary>Copying a via leaves every part on the board: a via's unconnected node 5 matches no part.</summary>
+    <Fact>
+    Public Sub CopyOfAViaLeavesTheBoardWhole()
+        Dim via As Integer
+        Ui.Run(Sub() via = BoardSteps.AddPart(9, Sub(p)
+                                                    p.ImpedanceTextBox.Text = "50"
+                                                    p.SynthesizeButton.PerformClick()
+                                                End Sub))
+        Ui.Run(Sub()
+                   Main.partsFrm.Hide()
+                   BoardSteps.Place(lines.Port1, 5, 5)
+                   BoardSteps.Place(lines.Line, 12, 12)
+                   BoardSteps.Place(via, 20, 20)
+                   Main.CopyToolStripButton.PerformClick()
+                   ClickAt(17, 17)
+                   ClickAt(21, 21)
+                   Assert.Single(Frmmain.clipBoard.multipleDevice.partArray)
+                   Assert.Equal({Frmmain.Portt, Frmmain.Microstriplinee, Frmmain.Viass}, Board().Select(Function(p) p.partType))
+               End Sub)
+        Assert.Empty(Ui.Boxes)
+    End Sub
+
     ''' <summary>Edit menu: Cut removes the parts in the rectangle; Paste brings them back at the left click (a right click pastes nothing).</summary>
     <Fact>
     Public Sub CutAndPasteMoveTheRegion()

@@ -126,28 +126,33 @@ Partial Module BoardOperations
                         If boardComponentsTop.Count > 0 Then
                             For newCount1 = 0 To boardComponentsTop.Count - 1
                                 pin5DevicePart = boardComponentsTop(newCount1)
-                                If partTemp.part.node5 = pin5DevicePart.part.node5 Then
-                                    duplicateCount.Add(newCount1)
+                                ' Node 0 is unconnected, so it matches nothing.
+                                If partTemp.part.node5 <> 0 And partTemp.part.node5 = pin5DevicePart.part.node5 Then
+                                    If Not duplicateCount.Contains(newCount1) Then duplicateCount.Add(newCount1)
                                     foundNodePin5Flag = True
                                     Exit For
                                 End If
                             Next
 
                             If foundNodePin5Flag = True Then
+                                ' The component's own nodes are cleared in the loop too, so they
+                                ' are read once beforehand.
+                                Dim pin5Node1 As Integer = pin5DevicePart.part.node1
+                                Dim pin5Node2 As Integer = pin5DevicePart.part.node2
                                 For newCount1 = 0 To boardComponentsTop.Count - 1
                                     Dim boardVariable As partObjectClass
                                     boardVariable = boardComponentsTop(newCount1)
 
-                                    If pin5DevicePart.part.node1 = boardVariable.part.node1 Then
+                                    If pin5Node1 = boardVariable.part.node1 Then
                                         boardVariable.part.node1 = 0
                                     End If
-                                    If pin5DevicePart.part.node1 = boardVariable.part.node2 Then
+                                    If pin5Node1 = boardVariable.part.node2 Then
                                         boardVariable.part.node2 = 0
                                     End If
-                                    If pin5DevicePart.part.node2 = boardVariable.part.node1 Then
+                                    If pin5Node2 = boardVariable.part.node1 Then
                                         boardVariable.part.node1 = 0
                                     End If
-                                    If pin5DevicePart.part.node2 = boardVariable.part.node2 Then
+                                    If pin5Node2 = boardVariable.part.node2 Then
                                         boardVariable.part.node2 = 0
                                     End If
                                     boardComponentsTop(newCount1) = boardVariable
@@ -169,8 +174,9 @@ Partial Module BoardOperations
             End If
         Next
         ' Removals wait until the scan ends so that itemCount stays aligned with partsList while
-        ' it is being walked.
-        For secondCount = 0 To duplicateCount.Count - 1
+        ' it is being walked, and go from the highest index down so no removal shifts another.
+        duplicateCount.Sort()
+        For secondCount = duplicateCount.Count - 1 To 0 Step -1
             partsList.RemoveAt(CInt(duplicateCount(secondCount)))
         Next
         ' collisionFlag holds the result for the last part tested only.
