@@ -455,6 +455,26 @@ Public Class EditingTests
         Assert.Empty(Ui.Boxes)
     End Sub
 
+    ''' <summary>A node picked before join mode is left is dropped: the next join writes no old copy of its part back.</summary>
+    <Fact>
+    Public Sub JoinNodesForgetsThePickOfAnEarlierJoinMode()
+        Ui.Run(Sub()
+                   BoardSteps.Place(lines.Port1, 5, 5)
+                   BoardSteps.Place(lines.Port2, 15, 5)
+                   BoardSteps.Place(lines.Line, 12, 12)
+                   Main.JoinNodesToolStripButton.PerformClick()
+                   ClickNode(Board()(0).nodePosition1)
+                   Main.JoinNodesToolStripButton.PerformClick()
+                   Main.CursorOffToolStripButton.PerformClick()
+                   ClickAt(4.8, 4.8, MouseButtons.Right)
+                   Main.JoinNodesToolStripButton.PerformClick()
+                   ClickNode(Board()(1).nodePosition1)
+                   Assert.Equal({2, Nothing}, Board().Select(Function(p) p.portNumber(1)))
+                   Assert.Equal({0, 0}, Board().Select(Function(p) p.node1))
+               End Sub)
+        Assert.Empty(Ui.Boxes)
+    End Sub
+
     ''' <summary>The stretch button switches line-stretch mode on and off and leaves the other modes off (the node pick itself is blocked, see the report).</summary>
     <Fact>
     Public Sub StretchButtonSwitchesLineStretchMode()

@@ -134,6 +134,7 @@ Partial Module BoardOperations
             Frmmain.showConnectedNodesFlag = False
         Else
             Frmmain.PictureBox1mode = Frmmain.PictureBoxMode.joinNodesFlag
+            _hasCachedPart = True
 
             Frmmain.showConnectedNodesFlag = True
         End If
@@ -146,10 +147,12 @@ Partial Module BoardOperations
         MainForm.PictureBox1.Refresh()
     End Sub
 
+    ' True means no node is held yet; entering join mode sets it, so a pick made before join
+    ' mode was left is dropped.
+    Private _hasCachedPart As Boolean = True
+
     Public Sub JoinNearbyNodes(ByVal pos As PointF, ByRef partsList As ArrayList)
-        ' These statics keep the first picked node across calls, so a join takes two calls; True
-        ' means no node is held yet.
-        Static _hasCachedPart As Boolean = True
+        ' These statics keep the first picked node across calls, so a join takes two calls.
 
         Static _cachedPart As partObjectClass
         Static _cachedTotal As Integer
