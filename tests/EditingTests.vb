@@ -186,6 +186,34 @@ Public Class EditingTests
     End Sub
 
     ''' <summary>
+    ''' The renumbering of a right click with the cursor off keeps vias that shared a number
+    ''' paired, even when a via's new number was another via's old one.
+    ''' </summary>
+    <Fact>
+    Public Sub RenumberingKeepsPairedViasTogether()
+        Dim via As Integer
+        Ui.Run(Sub() via = BoardSteps.AddPart(9, Sub(p)
+                                                    p.ImpedanceTextBox.Text = "50"
+                                                    p.SynthesizeButton.PerformClick()
+                                                End Sub))
+        Ui.Run(Sub()
+                   Main.partsFrm.Hide()
+                   BoardSteps.Place(via, 5, 5)
+                   BoardSteps.Place(lines.Line, 12, 12)
+                   BoardSteps.Place(via, 20, 20)
+                   BoardSteps.Place(via, 5, 20)
+                   ' The first and last vias are a pair, as the Properties window can number them.
+                   For Each numbered In {0, 1, 2, 3}.Zip({2, 3, 1, 2}, Function(i, n) New With {i, n})
+                       CType(Frmmain.boardComponentsTop(numbered.i), partObjectClass).part.partNumber = numbered.n
+                   Next
+                   Main.CursorOffToolStripButton.PerformClick()
+                   ClickAt(24, 24, MouseButtons.Right)
+                   Assert.Equal({1, 2, 3, 1}, Board().Select(Function(p) p.partNumber))
+               End Sub)
+        Assert.Empty(Ui.Boxes)
+    End Sub
+
+    ''' <summary>
     ''' Toolbar: Copy takes the parts touched by the two-click rectangle; Paste puts copies
     ''' at the click, the first part's corner on it and the others at their old offsets (line 70
     ''' units right and down of the port).

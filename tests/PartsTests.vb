@@ -279,7 +279,8 @@ Public Class PartsTests
     ''' <summary>
     ''' Renumber numbers the library 1, 2, 3 in list order and puts the number before the
     ''' colon of each line; lines get the "number:text" form the code expects, as the placeholder
-    ''' strings carry no colon.
+    ''' strings carry no colon. Board parts follow their line, also when the old numbers were out
+    ''' of order, as a removed line's number given to a new line leaves them.
     ''' </summary>
     <Fact>
     Public Sub RenumberNumbersTheLibraryInListOrder()
@@ -288,15 +289,20 @@ Public Class PartsTests
                    BoardSteps.AddPort(2)
                End Sub)
         Ui.Run(Sub()
-                   CType(Frmmain.parts(0), partObjectClass).part.partTypeNumber = 7
                    For i = 0 To 1
+                       CType(Frmmain.parts(i), partObjectClass).part.partTypeNumber = 2 - i
                        Main.partsListBox.Items(i) = "9:port" & i
+                       Dim placed As New partObjectClass
+                       placed.part.partTypeNumber = 2 - i
+                       Frmmain.boardComponentsTop.Add(placed)
                    Next
                    Parts.RenumberButton.PerformClick()
                End Sub)
         Assert.Empty(Ui.Boxes)
         Ui.Run(Sub()
                    Assert.Equal({1, 2}, Frmmain.parts.Cast(Of partObjectClass)().Select(Function(p) p.part.partTypeNumber))
+                   Assert.Equal({1, 2}, Frmmain.boardComponentsTop.Cast(Of partObjectClass)().Select(Function(p) p.part.partTypeNumber))
+                   Frmmain.boardComponentsTop.Clear()
                    Assert.Equal({"1:port0", "2:port1"}, Main.partsListBox.Items.Cast(Of String)())
                End Sub)
     End Sub

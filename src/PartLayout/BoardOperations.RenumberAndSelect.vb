@@ -6,7 +6,7 @@ Partial Module BoardOperations
     ''' <summary>
     ''' Gives each part in the first list its index plus one as its part number, then does the same
     ''' for the second list. Vias that shared an old number all receive the same new number, in both
-    ''' lists.
+    ''' lists; a via already renumbered is not matched again by its new number.
     ''' </summary>
     Public Sub RenumberParts(ByRef boardComponents1 As ArrayList, ByRef boardComponents2 As ArrayList)
         Dim partObject As Selrorio.partObjectClass
@@ -34,7 +34,7 @@ Partial Module BoardOperations
                 If partObject.part.partType = Frmmain.Viass Then
                     For partNumberCount1 = partNumberCount + 1 To boardComponents1.Count - 1
                         partObject1 = boardComponents1(partNumberCount1)
-                        If (partObject1.part.partType = Frmmain.Viass) And partObject1.part.partNumber = viasNo Then
+                        If (partObject1.part.partType = Frmmain.Viass) And partObject1.part.partNumber = viasNo And partObject1.part.renumberFlag = False Then
                             partObject1.part.partNumber = partNumberCount + 1
                             partObject1.part.renumberFlag = True
                             boardComponents1(partNumberCount1) = partObject1
@@ -42,7 +42,7 @@ Partial Module BoardOperations
                     Next
                     For partNumberCount1 = 0 To boardComponents2.Count - 1
                         partObject1 = boardComponents2(partNumberCount1)
-                        If (partObject1.part.partType = Frmmain.Viass) And partObject1.part.partNumber = viasNo Then
+                        If (partObject1.part.partType = Frmmain.Viass) And partObject1.part.partNumber = viasNo And partObject1.part.renumberFlag = False Then
                             partObject1.part.partNumber = partNumberCount + 1
                             partObject1.part.renumberFlag = True
                             boardComponents2(partNumberCount1) = partObject1
@@ -63,7 +63,7 @@ Partial Module BoardOperations
                 If partObject.part.partType = Frmmain.Viass Then
                     For partNumberCount1 = partNumberCount + 1 To boardComponents2.Count - 1
                         partObject1 = boardComponents2(partNumberCount1)
-                        If (partObject1.part.partType = Frmmain.Viass) And partObject1.part.partNumber = viasNo Then
+                        If (partObject1.part.partType = Frmmain.Viass) And partObject1.part.partNumber = viasNo And partObject1.part.renumberFlag = False Then
                             partObject1.part.partNumber = partNumberCount + 1
                             partObject1.part.renumberFlag = True
                             boardComponents2(partNumberCount1) = partObject1
@@ -290,6 +290,13 @@ Partial Module BoardOperations
         Dim partObject As Selrorio.partObjectClass
         Dim partObject1 As Selrorio.partObjectClass
         Dim partTypeLine As String
+        ' The second list is matched on its type numbers from before the renumbering, so a part
+        ' already moved to a new number is not moved again.
+        Dim oldTypeNumbers(boardComponents2.Count - 1) As Integer
+        For partTypeNumberModifiedCount = 0 To boardComponents2.Count - 1
+            partObject1 = boardComponents2(partTypeNumberModifiedCount)
+            oldTypeNumbers(partTypeNumberModifiedCount) = partObject1.part.partTypeNumber
+        Next
         For partNumberCount = 0 To boardComponents1.Count - 1
             partObject = boardComponents1(partNumberCount)
             existingPartTypeNumber = partObject.part.partTypeNumber
@@ -313,7 +320,7 @@ Partial Module BoardOperations
             ' one.
             For partTypeNumberModifiedCount = 0 To boardComponents2.Count - 1
                 partObject1 = boardComponents2(partTypeNumberModifiedCount)
-                If partObject1.part.partTypeNumber = existingPartTypeNumber Then
+                If oldTypeNumbers(partTypeNumberModifiedCount) = existingPartTypeNumber Then
                     partObject1.part.partTypeNumber = partNumberCount + 1
                 End If
                 boardComponents2(partTypeNumberModifiedCount) = partObject1
