@@ -173,6 +173,35 @@ Public Class PartsTests
                End Sub)
     End Sub
 
+    ''' <summary>A port with an empty number box adds no line and uses up no number.</summary>
+    <Fact>
+    Public Sub AddOfAPortWithoutANumberAddsNothing()
+        Ui.Run(Sub() BoardSteps.AddPort(1))
+        Ui.Run(Sub() BoardSteps.AddPart(5, Sub(p) p.PortNumberTextBox.Text = ""))
+        Ui.Run(Sub()
+                   Assert.Equal(1, Frmmain.parts.Count)
+                   Assert.Equal(1, Main.partsListBox.Items.Count)
+                   Assert.Equal(1, Frmmain.pNumberOld)
+               End Sub)
+    End Sub
+
+    ''' <summary>A Replace refused for its infinite width leaves the placed copies of the line as they were.</summary>
+    <Fact>
+    Public Sub RefusedReplaceLeavesThePlacedParts()
+        Ui.Run(Sub() BoardSteps.Place(BoardSteps.AddMicrostrip(), 12, 12))
+        Ui.Run(Sub()
+                   ' The Parts window's own list reads the chosen number behind a hidden separator, so
+                   ' the number its selection gives is set here.
+                   Parts.partsListBoxSelectedNumber = 1
+                   Parts.partsSelectListBox.SelectedIndex = 1
+                   Parts.WidthTextBox.Text = "Infinity"
+                   Parts.ReplaceButton.PerformClick()
+                   Dim placed = CType(Frmmain.boardComponentsTop(0), partObjectClass).part
+                   Assert.False(Single.IsInfinity(placed.width))
+                   Assert.Equal(CType(Frmmain.parts(0), partObjectClass).part.width, placed.width)
+               End Sub)
+    End Sub
+
     ''' <summary>Replace with no library line chosen says so and changes nothing.</summary>
     <Fact>
     Public Sub ReplaceWithoutAChosenLineSaysSo()

@@ -286,6 +286,8 @@ Partial Public Class partsForm
                             Next
 
                         End If
+                    Else
+                        result2 = True
                     End If
                 Case 6
 
@@ -398,7 +400,7 @@ Partial Public Class partsForm
                                     partTempForm.part.copperPourNode3Flag = True
                                     partTempForm.part.copperPourNode4Flag = True
                                     DoStringOffsets(partTempForm.part, partTempForm.part.RCL)
-                                    If replaceFlag Then
+                                    If replaceFlag And result2 = False Then
 
                                         ' Frmmain.parts and both list boxes are indexed by the row
                                         ' selected in the main form's partsListBox, so all three
@@ -406,7 +408,7 @@ Partial Public Class partsForm
                                         Frmmain.parts(My.Forms.MainForm.partsListBox.SelectedIndex) = partTempForm
                                         My.Forms.MainForm.partsListBox.Items(My.Forms.MainForm.partsListBox.SelectedIndex) = circuitString
                                         partsListBox.Items(My.Forms.MainForm.partsListBox.SelectedIndex) = circuitString
-                                    Else
+                                    ElseIf result2 = False Then
                                         ' Adding to Frmmain.parts and then to both list boxes in
                                         ' the same order keeps each part at the same index as its
                                         ' label.
@@ -808,8 +810,9 @@ Partial Public Class partsForm
             ' When replacing, every placed copy in boardComponentsTop with the same partTypeNumber
             ' passes its label text, label offsets, position, node positions, nodes and
             ' orientation to the new part. The replaced part therefore stays where it was drawn,
-            ' and its orientationVertical overrides the value set for the part type above.
-            If replaceFlag And lengthy = False Then
+            ' and its orientationVertical overrides the value set for the part type above. A part
+            ' that failed validation replaces nothing.
+            If replaceFlag And lengthy = False And result2 = False Then
                 Dim x As partObjectClass
                 Dim m As Integer
                 For m = 0 To Frmmain.boardComponentsTop.Count - 1
