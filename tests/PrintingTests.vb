@@ -117,6 +117,29 @@ Public Class PrintingTests
         Assert.Empty(Ui.Boxes)
     End Sub
 
+    ''' <summary>A horizontal line in a pour keeps its clearance when its own pour box is ticked, as a vertical line does.</summary>
+    <Fact>
+    Public Sub LineInAPourKeepsItsClearanceWithItsPourBoxTicked()
+        BuildBoardAndOffsets()
+        Ui.Run(Sub()
+                   Dim main = AppAccessors.Forms.MainForm
+                   WindowsSteps.Raise(main.PictureBox1, "OnMouseEnter", EventArgs.Empty)
+                   BoardSteps.Place(BoardSteps.AddMicrostrip(50, 5), 16, 14)
+                   main.partsFrm.Hide()
+               End Sub)
+        Dim line = Ui.Read(Function() CType(Frmmain.boardComponentsTop(0), partObjectClass).part)
+        Assert.False(line.orientationVertical)
+        Dim unticked = PrintToBitmap()
+        Ui.Run(Sub() line.topCopperPourFlag = True)
+        Dim ticked = PrintToBitmap()
+        ' The top layer lies at 20..45 mm x 30..55 mm.
+        For x = 200 To 450 Step 2
+            For y = 300 To 550 Step 2
+                Assert.Equal(unticked.GetPixel(x, y), ticked.GetPixel(x, y))
+            Next
+        Next
+    End Sub
+
     <Fact>
     Public Sub PrintPreviewShowsTheBoardPage()
         BuildBoardAndOffsets()

@@ -373,14 +373,14 @@ Partial Module BoardOperations
                     End If
                     If drawClearance = True Then
 
-                        ' On this path, the layer's pour flag decides whether the clearance is
-                        ' drawn for both microstrip lines and vias.
+                        ' As in the vertical orientation, the layer's pour flag decides whether the
+                        ' clearance is drawn for a via only; a line always gets one.
                         If topLayer = True Then
-                            If partObject.part.topCopperPourFlag = False Then
+                            If partObject.part.topCopperPourFlag = False Or partObject.part.partType <> Selrorio.Frmmain.Viass Then
                                 e.Graphics.FillPolygon(backgroundBrush, outlinePoints)
                             End If
                         Else
-                            If partObject.part.bottomCopperPourFlag = False Then
+                            If partObject.part.bottomCopperPourFlag = False Or partObject.part.partType <> Selrorio.Frmmain.Viass Then
                                 e.Graphics.FillPolygon(backgroundBrush, outlinePoints)
                             End If
                         End If
