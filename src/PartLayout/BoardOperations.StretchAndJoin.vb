@@ -254,13 +254,14 @@ Partial Module BoardOperations
         ' than an exception.
         tempLength = (299792448 * thetaDegrees) / (360 * frequency * Math.Sqrt(part.Ereff)) ' used to shift open circuit node
         ' A node number of 0 marks an open end; only horizontal lines are resized, and a line with
-        ' both nodes connected keeps its length.
-        If part.node1 = 0 Then ' shift over first node if open circuited
+        ' both nodes connected keeps its length. Node 2 sits at positionX and node 1 a length to
+        ' its left, so the connected end stays where it is.
+        If part.node2 = 0 Then ' shift over second node if open circuited
             If part.orientationVertical = False Then
                 part.positionX = MainForm.convertMouseToBoardPositionX(Frmmain.LayoutBoxMain.convertBoardToMouseX(part.positionX) - (((part.length) - tempLength) * Frmmain.partScale / 10) / Frmmain.xScale)
                 part.length = tempLength
             End If
-        ElseIf part.node2 = 0 Then
+        ElseIf part.node1 = 0 Then
             If part.orientationVertical = False Then
                 part.length = tempLength
             End If

@@ -156,6 +156,7 @@ Partial Module PartPlacement
                 If Not temp = 0 Then
                     effectiveT -= temp
                 End If
+                tempPartObject.part.length = effectiveT
 
                 collection.item(count) = tempPartObject
             End If
