@@ -17,6 +17,14 @@ Public Class EditingTests
         Ui.Run(Sub() EnterBoard())
     End Sub
 
+    ''' <summary>Adds a via synthesized for 50 ohm in the Parts window; returns its library line.</summary>
+    Private Shared Function AddVia() As Integer
+        Return Ui.Read(Function() BoardSteps.AddPart(9, Sub(p)
+                                                            p.ImpedanceTextBox.Text = "50"
+                                                            p.SynthesizeButton.PerformClick()
+                                                        End Sub))
+    End Function
+
     ''' <summary>Edit>New circuit empties the board, keeps the library and puts the full-board bottom pour back.</summary>
     <Fact>
     Public Sub NewCircuitEmptiesTheBoardAndKeepsTheLibrary()
@@ -191,11 +199,7 @@ Public Class EditingTests
     ''' </summary>
     <Fact>
     Public Sub RenumberingKeepsPairedViasTogether()
-        Dim via As Integer
-        Ui.Run(Sub() via = BoardSteps.AddPart(9, Sub(p)
-                                                    p.ImpedanceTextBox.Text = "50"
-                                                    p.SynthesizeButton.PerformClick()
-                                                End Sub))
+        Dim via = AddVia()
         Ui.Run(Sub()
                    Main.partsFrm.Hide()
                    BoardSteps.Place(via, 5, 5)
@@ -263,11 +267,7 @@ Public Class EditingTests
     ''' <summary>Copying a via leaves every part on the board: a via's unconnected node 5 matches no part.</summary>
     <Fact>
     Public Sub CopyOfAViaLeavesTheBoardWhole()
-        Dim via As Integer
-        Ui.Run(Sub() via = BoardSteps.AddPart(9, Sub(p)
-                                                    p.ImpedanceTextBox.Text = "50"
-                                                    p.SynthesizeButton.PerformClick()
-                                                End Sub))
+        Dim via = AddVia()
         Ui.Run(Sub()
                    Main.partsFrm.Hide()
                    BoardSteps.Place(lines.Port1, 5, 5)
@@ -622,11 +622,7 @@ Public Class EditingTests
     ''' <summary>Bottom mirrors parts, pours and vias across the 25 mm board (x to 250 - x) once; Top mirrors them back.</summary>
     <Fact>
     Public Sub BottomLayerMirrorsPartsPoursAndVias()
-        Dim via As Integer
-        Ui.Run(Sub() via = BoardSteps.AddPart(9, Sub(p)
-                                                    p.ImpedanceTextBox.Text = "50"
-                                                    p.SynthesizeButton.PerformClick()
-                                                End Sub))
+        Dim via = AddVia()
         Ui.Run(Sub()
                    Main.partsFrm.Hide()
                    BoardSteps.Place(lines.Line, 12, 12)
