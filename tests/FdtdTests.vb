@@ -455,7 +455,7 @@ Public Class FdtdTests
     ''' user's 0 to -40 dB limits); Wave switches it to the grid line plot, which draws Ez along the
     ''' line through the cell the pointer reads at the typed place (X from the board's left, Y up from
     ''' its bottom, Z the layer height, in mm): X sweep at Y 18, Z 14 is row 9; Y sweep at X 10, Z 14
-    ''' column 12; Z sweep at X = Y = 11 (it reads both from its first box) cell (13, 16). The plot's
+    ''' column 12; Z sweep at X 11 (first box), Y 14 (second box) cell (13, 13). The plot's
     ''' range is that line's extremes and the curve's highest point lies over its largest sample.
     ''' </summary>
     <Fact>
@@ -501,7 +501,7 @@ Public Class FdtdTests
                    Dim ez = fd.ElectricFieldZ
                    Dim sweeps = {(Main.XSweepToolStripMenuItem, "18", Frmmain._sizeOfX, Function(n As Integer) ez(n, 9, 14)),
                                  (Main.YSweepToolStripMenuItem, "10", Frmmain._sizeOfY, Function(n As Integer) ez(12, n, 14)),
-                                 (Main.ZSweepToolStripMenuItem, "11", Frmmain._sizeOfZ, Function(n As Integer) ez(13, 16, n))}
+                                 (Main.ZSweepToolStripMenuItem, "11", Frmmain._sizeOfZ, Function(n As Integer) ez(13, 13, n))}
                    For Each sweep In sweeps
                        sweep.Item1.PerformClick()
                        Main.Sweep1ToolStripTextBox.Text = sweep.Item2

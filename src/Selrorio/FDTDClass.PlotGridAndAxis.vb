@@ -80,7 +80,7 @@ Partial Public Class FDTDClass
                     i = CInt(_CFS_PML_Depth + FrmMain.FDTDmarginX + FrmMain.portdxLeft + i)
                     If i < _CFS_PML_Depth + FrmMain.portdxLeft Then i = _CFS_PML_Depth + FrmMain.portdxLeft
                     If i > FrmMain._sizeOfX - _CFS_PML_Depth - FrmMain.portdxRight Then i = FrmMain._sizeOfX - _CFS_PML_Depth - FrmMain.portdxRight
-                    j = (CSng(FrmMain.Sweep1ToolStripTextBox.Text) / FrmMain.CellSizeY / 1000)
+                    j = (CSng(FrmMain.Sweep2ToolStripTextBox.Text) / FrmMain.CellSizeY / 1000)
                     plotCursorY = GetYPlotCursor(j)
                     j = CInt(FrmMain._sizeOfY - _CFS_PML_Depth - FrmMain.portdyTop - FrmMain.FDTDmarginY - j)
                     If j < _CFS_PML_Depth + FrmMain.portdyTop Then j = _CFS_PML_Depth + FrmMain.portdyTop
