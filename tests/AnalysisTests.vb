@@ -27,8 +27,8 @@ Public Class AnalysisTests
 
     ''' <summary>
     ''' From a fresh start (frequencyRange as Load sets it): toolbar Start and Run>Start build the
-    ''' netlist of port 1 - 50 ohm line - port 2 and set up the sweep: 0 to 10 GHz in 4 steps, names
-    ''' the x-axis label in name slot (0,0). The element rows are then read through CallByName
+    ''' netlist of port 1 - 50 ohm line - port 2 and set up the sweep: 2 to 10 GHz in 4 steps, both
+    ''' ends of the x axis in Hz, the x-axis label in name slot (0,0). The element rows are then read through CallByName
     ''' with member names that are hidden strings ("55605" for the node count), so every run stops in
     ''' the error box and no S-parameters are stored: the numbers are checked on the elements below.
     ''' </summary>
@@ -42,6 +42,7 @@ Public Class AnalysisTests
         For Each start As ToolStripItem In Ui.Read(Function() New ToolStripItem() {Main.StartToolStripButton, Main.StartToolStripMenuItem})
             Ui.Run(Sub()
                        Main.NoOfPointsTextBox.Text = "4"
+                       Main.StartFrequencyTextBox.Text = "2"
                        start.PerformClick()
                    End Sub)
             Assert.Contains(Ui.Boxes, Function(b) b.Contains("Public member '55605' on type 'Microstrip' not found"))
@@ -49,6 +50,7 @@ Public Class AnalysisTests
                        Dim data = Frmmain.SParameterData
                        Assert.Equal(4, data.noOfPoints)
                        Assert.Equal(10000000000.0F, data.sMax(0).mag)
+                       Assert.Equal(2000000000.0F, data.sMin(0).mag)
                        Assert.Equal("Freq", data.sNames(0, 0))
                        Assert.Contains(" ms", Main.MessageRichTextBox.Text)
                        Assert.True(Frmmain.stopSimulation)

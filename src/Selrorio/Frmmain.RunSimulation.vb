@@ -178,7 +178,7 @@ Partial Public Class Frmmain
                                     SParameterData.sMin(0).mag = 1
                                     SParameterData.sMin(0).ang = 0
                                 Else
-                                    SParameterData.sMin(0).mag = startFrequency
+                                    SParameterData.sMin(0).mag = startFrequency * frequencyRange
                                     SParameterData.sMin(0).ang = 0
                                 End If
                                 ' Slot (0,0) of sNames, sMax and sMin holds the x-axis label and
