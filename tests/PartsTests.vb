@@ -173,16 +173,20 @@ Public Class PartsTests
                End Sub)
     End Sub
 
-    ''' <summary>A port with an empty number box adds no line and uses up no number.</summary>
+    ''' <summary>A port with an empty or non-numeric number box adds no line, no port and uses up no number.</summary>
     <Fact>
     Public Sub AddOfAPortWithoutANumberAddsNothing()
         Ui.Run(Sub() BoardSteps.AddPort(1))
-        Ui.Run(Sub() BoardSteps.AddPart(5, Sub(p) p.PortNumberTextBox.Text = ""))
-        Ui.Run(Sub()
-                   Assert.Equal(1, Frmmain.parts.Count)
-                   Assert.Equal(1, Main.partsListBox.Items.Count)
-                   Assert.Equal(1, Frmmain.pNumberOld)
-               End Sub)
+        For Each number In {"", "a"}
+            Ui.Run(Sub() BoardSteps.AddPart(5, Sub(p) p.PortNumberTextBox.Text = number))
+            Assert.Empty(Ui.Boxes)
+            Ui.Run(Sub()
+                       Assert.Equal(1, Frmmain.parts.Count)
+                       Assert.Equal(1, Main.partsListBox.Items.Count)
+                       Assert.Equal(1, Frmmain.portArrayList.Count)
+                       Assert.Equal(1, Frmmain.pNumberOld)
+                   End Sub)
+        Next
     End Sub
 
     ''' <summary>A Replace refused for its infinite width leaves the placed copies of the line as they were.</summary>

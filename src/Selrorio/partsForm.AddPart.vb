@@ -230,7 +230,7 @@ Partial Public Class partsForm
 
                 Case 5
 
-                    If PortNumberTextBox.Text <> "" Then
+                    If IsNumeric(PortNumberTextBox.Text) Then
                         ' A port number already used in Frmmain.parts is rejected. That path
                         ' restores the numbering here, and the common rollback at the end restores
                         ' it again because result2 is True.
