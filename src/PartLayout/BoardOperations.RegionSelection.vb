@@ -299,6 +299,8 @@ Partial Module BoardOperations
                     Else
                         If pin5Flag = False Then
                             nodeArray(i) = 0
+                        Else
+                            temp(i) = True
                         End If
                     End If
                 End If
